@@ -1,0 +1,12 @@
+namespace TalbeNia.Communicator
+{
+	/// <summary>
+	/// Holds no state.
+	/// </summary>
+	class ValueIdMap
+	{
+		public ValueIdMap()
+		{
+		}
+	}
+}
