@@ -8,7 +8,7 @@ using System.Collections;
 using TalbeNia.Communicator.NASA;
 using TalbeNia.Shared;
 using TalbeNia.Shared.NASA;
-using TalbeNia.Shared.EepromHistoryDataSet;
+using static TalbeNia.Shared.EepromHistoryDataSet;
 using TalbeNia.Communicator;
 
 namespace TalbeNia.Service

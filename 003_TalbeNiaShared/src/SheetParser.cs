@@ -1,6 +1,5 @@
 using System;
 using System.Collections.Generic;
-using Id = TalbeNia.Protocol.ProtocolId;
 using System.Windows.Forms;
 using System.Data;
 using Google.GData.Spreadsheets;

@@ -31,16 +31,23 @@ namespace TalbeNia.Shared
 
             strDriveLetter += ":\\";
 
-            long ret = DllImport.GetVolumeInformation(
-                        strDriveLetter,
-                        VolLabel,
-                        (UInt32)VolLabel.Capacity,
-                        ref serNum,
-                        ref maxCompLen,
-                        ref VolFlags,
-                        FSName,
-                        (UInt32)FSName.Capacity
-                        );
+            try
+            {
+                long ret = DllImport.GetVolumeInformation(
+                            strDriveLetter,
+                            VolLabel,
+                            (UInt32)VolLabel.Capacity,
+                            ref serNum,
+                            ref maxCompLen,
+                            ref VolFlags,
+                            FSName,
+                            (UInt32)FSName.Capacity
+                            );
+            }
+            catch (TypeLoadException)
+            {
+                // No kernel32 here: the call fails and the serial stays 0.
+            }
             // Clears the top bit so the serial always fits in a positive 31-bit value.
             if ((serNum & 0x80000000) != 0) 
                 serNum = (serNum) & 0x7FFFFFFF;

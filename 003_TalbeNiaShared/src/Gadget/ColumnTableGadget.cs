@@ -47,6 +47,14 @@ namespace TalbeNia.Shared.Gadget
             this.OnControlUIChangedEvent();
         }
 
+        public override GadgetBase Clone()
+        {
+            _parser.CurrentNavigator = _rootXml;
+            ColumnTableGadget gadget = new ColumnTableGadget(this._parser, this._thisMetric);
+            gadget.ParentFrame = this.ParentFrame;
+            return gadget;
+        }
+
         /// <summary>
         /// Column 0 is a fixed address column added ahead of the rule columns, so rule column N
         /// sits at table index N+1 while its OriginalX stays N.

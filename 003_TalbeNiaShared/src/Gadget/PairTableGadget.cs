@@ -22,6 +22,14 @@ namespace TalbeNia.Shared.Gadget
             OnControlUIChangedEvent();
         }
 
+        public override GadgetBase Clone()
+        {
+            _parser.CurrentNavigator = _rootXml;
+            PairTableGadget gadget = new PairTableGadget(this._parser, this._thisMetric);
+            gadget.ParentFrame = this.ParentFrame;
+            return gadget;
+        }
+
         protected override void ParseTableStructure()
         {
             // Index 0 of _columnInfos is always the address column, which the loops below skip by

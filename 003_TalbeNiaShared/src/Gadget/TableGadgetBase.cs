@@ -12,12 +12,16 @@ namespace TalbeNia.Shared.Gadget
         protected List<ColumnInfo> _columnInfos;
         protected TableAppearance _tableAppearance;
         protected object _gadgetUI;
+        protected XPathNavigator _rootXml;
 
         public TableGadgetBase(DisplayRuleParser parser, Metric thisMetric)
             : base(parser, thisMetric)
         {
             _dataSourceTable = new DataTable();
             _columnInfos = new List<ColumnInfo>();
+            // Captured before ParseTableStructure moves the parser's navigator, so Clone can
+            // rewind to this gadget element.
+            _rootXml = parser.CurrentNavigator;
 
             XPathNavigator tableNavigator = _parser.SelectSingleNode("ns:TableAppearance");
             if (tableNavigator != null)
