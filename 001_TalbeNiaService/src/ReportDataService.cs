@@ -176,11 +176,9 @@ namespace TalbeNia.Service
             _isCurAutoCheckMode = false;
 
           
-            // The path is the startup folder with ".\Projects\..." appended directly, with no
-            // separator in between.
-            _dataSet.ReadXml(Application.StartupPath + @".\Projects\RuleScript\ReportDataSetTemplate.xml");
+            _dataSet.ReadXml(Application.StartupPath + @"\Projects\RuleScript\ReportDataSetTemplate.xml");
             _testRunResultDataSet = new TestRunResultDataSet();
-            _testRunResultDataSet.ReadXml(Application.StartupPath + @".\Projects\RuleScript\TestRunResultDataSetTemplate.xml");
+            _testRunResultDataSet.ReadXml(Application.StartupPath + @"\Projects\RuleScript\TestRunResultDataSetTemplate.xml");
 
             // Reserved words are resolved after both templates are loaded, because
             // AssignReservedWord walks the template rows to localize them and register their "#"

@@ -11,6 +11,9 @@ namespace TalbeNia.Shared
         OnReplay,
         ReplayPaused,
         IndoorOptionWriting,
-        AbnormalInstallStatus
+        AbnormalInstallStatus,
+        Idle,
+        Started,
+        Stopped
     }
 }

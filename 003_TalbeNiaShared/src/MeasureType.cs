@@ -16,6 +16,7 @@ namespace TalbeNia.Shared
         HP,
         tons,
         Enthalpy,
-        Percent
+        Percent,
+        Watt
     }
 }

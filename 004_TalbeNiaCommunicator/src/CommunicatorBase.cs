@@ -206,7 +206,7 @@ namespace TalbeNia.Communicator
 				{
 					if (this._status != CommunicationStatus.Stopped)
 					{
-						this._status = CommunicationStatus.NormalConnectFail;
+						this._status = CommunicationStatus.AbnormalInstallStatus;
 					}
 				}
 			}
@@ -276,15 +276,15 @@ namespace TalbeNia.Communicator
 		{
 			// Start and Pause apply only when the adapter is a FileAdapter playing back recorded
 			// data.
-			if (this._status != CommunicationStatus.Playing)
+			if (this._status != CommunicationStatus.OnReplay)
 			{
-				if (this._status != CommunicationStatus.Paused)
+				if (this._status != CommunicationStatus.ReplayPaused)
 				{
 					(this._adapter as FileAdapter).Open();
 				}
 
 				(this._adapter as FileAdapter).IsPaused = false;
-				this._status = CommunicationStatus.Playing;
+				this._status = CommunicationStatus.OnReplay;
 			}
 		}
 		/// <summary>
@@ -292,11 +292,11 @@ namespace TalbeNia.Communicator
 		/// </summary>
 		public void Pause()
 		{
-			if (this._status == CommunicationStatus.Playing)
+			if (this._status == CommunicationStatus.OnReplay)
 			{
 				(this._adapter as FileAdapter).IsPaused = true;
 
-				this._status = CommunicationStatus.Paused;
+				this._status = CommunicationStatus.ReplayPaused;
 			}
 		}
 		/// <summary>

@@ -37,6 +37,10 @@ namespace TalbeNia.Communicator
 			: base(parameters)
 		{
 		}
+		public SerialCommunicator(int baudRate, int portNumber)
+			: this(new object[] { portNumber, baudRate })
+		{
+		}
 		#endregion
 
 		protected override NetworkAdapterBase CreateNetworkAdapter(object[] parameters)

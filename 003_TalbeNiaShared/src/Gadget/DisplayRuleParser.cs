@@ -106,7 +106,7 @@ namespace TalbeNia.Shared.Gadget
             XmlSchemaSet schemaSet = new XmlSchemaSet();
             // The schema path is built from the startup directory; the file must exist there for
             // Parse to run.
-            schemaSet.Add("urn:AirKitRuleSchema", Application.StartupPath + ".\\Projects\\RuleScript\\AirKitRuleSchema.xsd");
+            schemaSet.Add("urn:AirKitRuleSchema", Application.StartupPath + "\\Projects\\RuleScript\\AirKitRuleSchema.xsd");
 
             XmlReaderSettings readerSettings = new XmlReaderSettings();
             readerSettings.ValidationType = ValidationType.Schema;

@@ -9,6 +9,7 @@ namespace TalbeNia.Shared.NASA
         Normal = 0X01,
         Gathering = 0X02,
         Install = 0X03,
-        Download = 0X04
+        Download = 0X04,
+        Response = 0X05
     }
 }

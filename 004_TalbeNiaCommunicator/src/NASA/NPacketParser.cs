@@ -63,7 +63,7 @@ namespace TalbeNia.Communicator.NASA
 		private void LoadProtocolRule()
 		{
 			XmlSchemaSet schema = new XmlSchemaSet();
-			schema.Add("urn:AirKitRuleSchema", Application.StartupPath + ".\\Projects\\RuleScript\\AirKitRuleSchema.xsd");
+			schema.Add("urn:AirKitRuleSchema", Application.StartupPath + "\\Projects\\RuleScript\\AirKitRuleSchema.xsd");
 
 			XmlReaderSettings settings = new XmlReaderSettings();
 			settings.ProhibitDtd = false;
@@ -75,7 +75,7 @@ namespace TalbeNia.Communicator.NASA
 			// that does not match the schema fails the whole load.
 			settings.ValidationEventHandler += Event_ValidationError;
 
-			byte[] buffer = GetBufferProtocolXml(Application.StartupPath + ".\\Projects\\RuleScript\\NASA.ptc");
+			byte[] buffer = GetBufferProtocolXml(Application.StartupPath + "\\Projects\\RuleScript\\NASA.ptc");
 			Stream ms = new MemoryStream(buffer);
 
 			XmlReader reader = XmlReader.Create(ms, settings);
@@ -667,7 +667,7 @@ namespace TalbeNia.Communicator.NASA
 						inUckCriterionEnthalpyEntity.ID = "ENUM_IN_UCK_CRITERION_ENTHALPY";
 						inUckCriterionEnthalpyEntity.NumericValue = inUckCriterionEnthalpy;
 						inUckCriterionEnthalpyEntity.TextValue = "";
-						inUckCriterionEnthalpyEntity.Unit = MeasureType.EnthalpyKiloJoulePerKg;
+						inUckCriterionEnthalpyEntity.Unit = MeasureType.Enthalpy;
 						resultEntities.Add(inUckCriterionEnthalpyEntity);
 
 						// High nibble × 10 + 10. For example, 2 gives 30 percent.
@@ -687,7 +687,7 @@ namespace TalbeNia.Communicator.NASA
 						inUckDampOpeningMinimumTempEntity.ID = "ENUM_IN_UCK_DAMPER_OPENING_MINIMUM_TEMP";
 						inUckDampOpeningMinimumTempEntity.NumericValue = inUckDampOpeningMinimumTemp;
 						inUckDampOpeningMinimumTempEntity.TextValue = "";
-						inUckDampOpeningMinimumTempEntity.Unit = MeasureType.CelciusTemperature;
+						inUckDampOpeningMinimumTempEntity.Unit = MeasureType.Celsius;
 						resultEntities.Add(inUckDampOpeningMinimumTempEntity);
 
 						int inUckRoomTempSensorType = (thisMessage.Structure[9] & 0x0F);
@@ -1131,7 +1131,7 @@ namespace TalbeNia.Communicator.NASA
                     varInEmptyRoomSetTemp.TimeStamp = timeStamp;
                     varInEmptyRoomSetTemp.ID = "VAR_in_Empty_Room_Set_Temp";
                     varInEmptyRoomSetTemp.NumericValue = ((thisMessage.MsgValue & 0xFFFF0000) >> 16) / 10.0;
-                    varInEmptyRoomSetTemp.Unit = MeasureType.CelciusTemperature;
+                    varInEmptyRoomSetTemp.Unit = MeasureType.Celsius;
                     EntityReceived(this, new DataEntityEventArgs(varInEmptyRoomSetTemp));
                 }
             }
@@ -1197,7 +1197,7 @@ namespace TalbeNia.Communicator.NASA
                     varInEnterRoomSetTemp.TimeStamp = timeStamp;
                     varInEnterRoomSetTemp.ID = "VAR_in_Enter_Room_Set_Temp";
                     varInEnterRoomSetTemp.NumericValue = ((thisMessage.MsgValue & 0xFFFF0000) >> 16) / 10.0;
-                    varInEnterRoomSetTemp.Unit = MeasureType.CelciusTemperature;
+                    varInEnterRoomSetTemp.Unit = MeasureType.Celsius;
                     EntityReceived(this, new DataEntityEventArgs(varInEnterRoomSetTemp));
                 }
             }
@@ -1227,7 +1227,7 @@ namespace TalbeNia.Communicator.NASA
                     // The upper 16 bits are the temperature in tenths. For example, 0x00FA gives
                     // 25.0.
                     varInEmergencyTemp.NumericValue = ((thisMessage.MsgValue & 0xFFFF0000) >> 16) / 10.0;
-                    varInEmergencyTemp.Unit = TalbeNia.Shared.MeasureType.CelciusTemperature;
+                    varInEmergencyTemp.Unit = TalbeNia.Shared.MeasureType.Celsius;
                     EntityReceived(this, new DataEntityEventArgs(varInEmergencyTemp));
                 }
             }
@@ -1252,7 +1252,7 @@ namespace TalbeNia.Communicator.NASA
                     varInEmergencyTemp.TimeStamp = timeStamp;
                     varInEmergencyTemp.ID = "VAR_IN_EMERGENCY_TEMPERATURE_OUTPUT_HEAT_SET_TEMP";
                     varInEmergencyTemp.NumericValue = ((thisMessage.MsgValue & 0xFFFF0000) >> 16) / 10.0;
-                    varInEmergencyTemp.Unit = TalbeNia.Shared.MeasureType.CelciusTemperature;
+                    varInEmergencyTemp.Unit = TalbeNia.Shared.MeasureType.Celsius;
                     EntityReceived(this, new DataEntityEventArgs(varInEmergencyTemp));
                 }
             }
@@ -1355,7 +1355,7 @@ namespace TalbeNia.Communicator.NASA
 					VarOutSensorHighLowTemp.NSenderAddress = entity.NSenderAddress;
 					VarOutSensorHighLowTemp.NDestAddress = entity.NDestAddress;
 					VarOutSensorHighLowTemp.NCommandPacket.PacketType = NPacketType.Response;
-					VarOutSensorHighLowTemp.Unit = MeasureType.CelciusTemperature;
+					VarOutSensorHighLowTemp.Unit = MeasureType.Celsius;
 					if (this.EntityReceived != null)
 					{
 						this.EntityReceived(this, new TalbeNia.Shared.DataEntityEventArgs(VarOutSensorHighLowTemp));
@@ -1404,7 +1404,7 @@ namespace TalbeNia.Communicator.NASA
 				// The upper 16 bits carry the limit in tenths of a degree. The three install-level
 				// branches below decode the same way.
 				coolModeUpper.NumericValue = ((thisMessage.MsgValue & 0xFFFF0000) >> 16) / 10.0;
-				coolModeUpper.Unit = MeasureType.CelciusTemperature;
+				coolModeUpper.Unit = MeasureType.Celsius;
 
 				EntityReceived(this, new DataEntityEventArgs(coolModeUpper));
 			}
@@ -1414,7 +1414,7 @@ namespace TalbeNia.Communicator.NASA
 				coolModeLower.TimeStamp = timeStamp;
 				coolModeLower.ID = "VAR_IN_COOL_MODE_LOWER";
 				coolModeLower.NumericValue = ((thisMessage.MsgValue & 0xFFFF0000) >> 16) / 10.0;
-				coolModeLower.Unit = MeasureType.CelciusTemperature;
+				coolModeLower.Unit = MeasureType.Celsius;
 
 				EntityReceived(this, new DataEntityEventArgs(coolModeLower));
 			}
@@ -1424,7 +1424,7 @@ namespace TalbeNia.Communicator.NASA
 				heatModeUpper.TimeStamp = timeStamp;
 				heatModeUpper.ID = "VAR_IN_HEAT_MODE_UPPER";
 				heatModeUpper.NumericValue = ((thisMessage.MsgValue & 0xFFFF0000) >> 16) / 10.0;
-				heatModeUpper.Unit = MeasureType.CelciusTemperature;
+				heatModeUpper.Unit = MeasureType.Celsius;
 
 				EntityReceived(this, new DataEntityEventArgs(heatModeUpper));
 			}
@@ -1434,7 +1434,7 @@ namespace TalbeNia.Communicator.NASA
 				heatModeLower.TimeStamp = timeStamp;
 				heatModeLower.ID = "VAR_IN_HEAT_MODE_LOWER";
 				heatModeLower.NumericValue = ((thisMessage.MsgValue & 0xFFFF0000) >> 16) / 10.0;
-				heatModeLower.Unit = MeasureType.CelciusTemperature;
+				heatModeLower.Unit = MeasureType.Celsius;
 
 				EntityReceived(this, new DataEntityEventArgs(heatModeLower));
 			}
