@@ -283,15 +283,15 @@ namespace TalbeNia.Service
         {
             uint volumeSerial = UserAuthentication.GetVolumeSerial("C");
             string enKey = (string)ConfigurationRegistry.GetData("SetInfo", "UserKey");
-            uint key = UserAuthentication.EncryptByTripleXor(volumeSerial, CRYPTO_METHOD.CRYPTO_MID);
+            uint key = UserAuthentication.EncryptByTripleXor(volumeSerial, CRYPTO_METHOD.PC_ENCRYPT);
             // The stored key must equal the volume serial of drive C, encrypted and written as
             // eight uppercase hex digits. A missing key, or one made on another volume, gives
             // Guest.
             if ((enKey != null) && (enKey == string.Format("{0,8:X8}", key)))
             {
-                return UserInfo.Member;
+                return UserInfo.Advanced;
             }
-            return UserInfo.Guest;
+            return UserInfo.General;
         }
 
         /// <summary>

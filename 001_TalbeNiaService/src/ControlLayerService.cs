@@ -37,7 +37,7 @@ namespace TalbeNia.Service
 
 		#region Events
 		public event EventHandler<ControlUnitAddedEventArgs> ControlUnitAdded;
-		public event EventHandler<DataEntityEventArgs<ControlUnit>> EntityReceived;
+		public event EventHandler<DataEntityEventArgs1> EntityReceived;
 		public event EventHandler<ControlUnitChangedEventArgs> ControlUnitChanged;
 		#endregion
 
@@ -130,7 +130,7 @@ namespace TalbeNia.Service
 				// triggers a read request broadcast to outdoor units. During replay nothing is
 				// sent.
 				if (e.DataEntity.ID.Contains("VAR_out_load_outeev1") &&
-					ServiceManager.CommunicationService.Status != CommunicationStatus.Replay &&
+					ServiceManager.CommunicationService.Status != CommunicationStatus.OnReplay &&
 					ServiceManager.CurrentProject.Key == "DVM Chiller")
 				{
 					NPacket packet =
@@ -325,7 +325,7 @@ namespace TalbeNia.Service
 
 			if (EntityReceived != null)
 			{
-				EntityReceived(this, new DataEntityEventArgs<ControlUnit>(controlUnit, e.DataEntity));
+				EntityReceived(this, new DataEntityEventArgs1(controlUnit, e.DataEntity));
 			}
 		}
 		#endregion

@@ -127,7 +127,7 @@ namespace TalbeNia.Service
             NPacket nPacket;
             foreach (DeviceUnit device in devices)
             {
-                nPacket = NPacket.Create(device.Address, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x424E);
+                nPacket = NPacket.Create(device.Address, NPacketType.Normal, NDataType.Read, (ushort)0x424E);
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x424F));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4250));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4251));
@@ -140,7 +140,7 @@ namespace TalbeNia.Service
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4258));
                 ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                nPacket = NPacket.Create(device.Address, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x4259);
+                nPacket = NPacket.Create(device.Address, NPacketType.Normal, NDataType.Read, (ushort)0x4259);
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4093));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4095));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4096));
@@ -154,7 +154,7 @@ namespace TalbeNia.Service
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4098));
                 ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                nPacket = NPacket.Create(device.Address, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x4266);
+                nPacket = NPacket.Create(device.Address, NPacketType.Normal, NDataType.Read, (ushort)0x4266);
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4267));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4099));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x409A));
@@ -164,7 +164,7 @@ namespace TalbeNia.Service
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x409C));
                 ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                nPacket = NPacket.Create(device.Address, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x409E);
+                nPacket = NPacket.Create(device.Address, NPacketType.Normal, NDataType.Read, (ushort)0x409E);
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x426D));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x426E));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4275));
@@ -174,7 +174,7 @@ namespace TalbeNia.Service
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x427B));
                 ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                nPacket = NPacket.Create(device.Address, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x427C);
+                nPacket = NPacket.Create(device.Address, NPacketType.Normal, NDataType.Read, (ushort)0x427C);
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x40A4));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x40A5));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x40A6));
@@ -193,7 +193,7 @@ namespace TalbeNia.Service
             NPacket nPacket;
             foreach (DeviceUnit device in devices)
             {
-                nPacket = NPacket.Create(device.Address, NPacketType.RequestResponse, NDataType.UInt8, (ushort)(0x424A));
+                nPacket = NPacket.Create(device.Address, NPacketType.Normal, NDataType.Read, (ushort)(0x424A));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x424B));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x424C));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x424D));
@@ -206,7 +206,7 @@ namespace TalbeNia.Service
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4254));
                 ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                nPacket = NPacket.Create(device.Address, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x4255);
+                nPacket = NPacket.Create(device.Address, NPacketType.Normal, NDataType.Read, (ushort)0x4255);
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4256));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4257));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4258));
@@ -221,7 +221,7 @@ namespace TalbeNia.Service
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4263));
                 ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                nPacket = NPacket.Create(device.Address, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x4264);
+                nPacket = NPacket.Create(device.Address, NPacketType.Normal, NDataType.Read, (ushort)0x4264);
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4265));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4098));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4266));
@@ -234,7 +234,7 @@ namespace TalbeNia.Service
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x409C));
                 ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                nPacket = NPacket.Create(device.Address, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x409E);
+                nPacket = NPacket.Create(device.Address, NPacketType.Normal, NDataType.Read, (ushort)0x409E);
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x426D));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x426E));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4273));
@@ -244,7 +244,7 @@ namespace TalbeNia.Service
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4279));
                 ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                nPacket = NPacket.Create(device.Address, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x427A);
+                nPacket = NPacket.Create(device.Address, NPacketType.Normal, NDataType.Read, (ushort)0x427A);
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x427B));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x427C));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x40A4));
@@ -264,7 +264,7 @@ namespace TalbeNia.Service
             NPacket nPacket;
             foreach (DeviceUnit device in devices)
             {
-                nPacket = NPacket.Create(device.Address, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x424A);
+                nPacket = NPacket.Create(device.Address, NPacketType.Normal, NDataType.Read, (ushort)0x424A);
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x424B));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x424C));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x424D));
@@ -274,7 +274,7 @@ namespace TalbeNia.Service
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4251));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4252));
                 ServiceManager.CommunicationService.NSendAsync(nPacket);
-                nPacket = NPacket.Create(device.Address, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x4253);
+                nPacket = NPacket.Create(device.Address, NPacketType.Normal, NDataType.Read, (ushort)0x4253);
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4254));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4255));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4256));
@@ -287,7 +287,7 @@ namespace TalbeNia.Service
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x425C));
                 ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                nPacket = NPacket.Create(device.Address, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x425D);
+                nPacket = NPacket.Create(device.Address, NPacketType.Normal, NDataType.Read, (ushort)0x425D);
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x425E));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x425F));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4094));
@@ -300,7 +300,7 @@ namespace TalbeNia.Service
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4263));
                 ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                nPacket = NPacket.Create(device.Address, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x4264);
+                nPacket = NPacket.Create(device.Address, NPacketType.Normal, NDataType.Read, (ushort)0x4264);
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4265));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4098));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4266));
@@ -313,7 +313,7 @@ namespace TalbeNia.Service
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x42CE));
                 ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                nPacket = NPacket.Create(device.Address, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x409B);
+                nPacket = NPacket.Create(device.Address, NPacketType.Normal, NDataType.Read, (ushort)0x409B);
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x426C));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x409C));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x409D));
@@ -325,7 +325,7 @@ namespace TalbeNia.Service
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x40A1));
                 ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                nPacket = NPacket.Create(device.Address, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x4270);
+                nPacket = NPacket.Create(device.Address, NPacketType.Normal, NDataType.Read, (ushort)0x4270);
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4271));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x40A2));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x40A3));
@@ -339,7 +339,7 @@ namespace TalbeNia.Service
                 ServiceManager.CommunicationService.NSendAsync(nPacket);
 
 
-                nPacket = NPacket.Create(device.Address, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x40C2);
+                nPacket = NPacket.Create(device.Address, NPacketType.Normal, NDataType.Read, (ushort)0x40C2);
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x428A));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x40C3));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4273));
@@ -352,7 +352,7 @@ namespace TalbeNia.Service
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x427A));
                 ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                nPacket = NPacket.Create(device.Address, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x427B);
+                nPacket = NPacket.Create(device.Address, NPacketType.Normal, NDataType.Read, (ushort)0x427B);
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x427C));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x40A4));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x40A5));
@@ -365,7 +365,7 @@ namespace TalbeNia.Service
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x411A));
                 ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                nPacket = NPacket.Create(device.Address, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x42ED);
+                nPacket = NPacket.Create(device.Address, NPacketType.Normal, NDataType.Read, (ushort)0x42ED);
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x42EE));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x42EF));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x42F0));
@@ -389,7 +389,7 @@ namespace TalbeNia.Service
             NPacket nPacket;
             foreach (DeviceUnit device in devices)
             {
-                nPacket = NPacket.Create(device.Address, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x424A);
+                nPacket = NPacket.Create(device.Address, NPacketType.Normal, NDataType.Read, (ushort)0x424A);
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x424B));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x424C));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x424D));
@@ -399,7 +399,7 @@ namespace TalbeNia.Service
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4251));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4252));
                 ServiceManager.CommunicationService.NSendAsync(nPacket);
-                nPacket = NPacket.Create(device.Address, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x4253);
+                nPacket = NPacket.Create(device.Address, NPacketType.Normal, NDataType.Read, (ushort)0x4253);
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4254));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4255));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4256));
@@ -412,7 +412,7 @@ namespace TalbeNia.Service
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x425C));
                 ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                nPacket = NPacket.Create(device.Address, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x425D);
+                nPacket = NPacket.Create(device.Address, NPacketType.Normal, NDataType.Read, (ushort)0x425D);
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x425E));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x425F));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4094));
@@ -425,7 +425,7 @@ namespace TalbeNia.Service
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4263));
                 ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                nPacket = NPacket.Create(device.Address, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x4264);
+                nPacket = NPacket.Create(device.Address, NPacketType.Normal, NDataType.Read, (ushort)0x4264);
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4265));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4098));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4266));
@@ -437,7 +437,7 @@ namespace TalbeNia.Service
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x426B));
                 ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                nPacket = NPacket.Create(device.Address, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x409B);
+                nPacket = NPacket.Create(device.Address, NPacketType.Normal, NDataType.Read, (ushort)0x409B);
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x426C));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x409C));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x409D));
@@ -449,7 +449,7 @@ namespace TalbeNia.Service
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x40A1));
                 ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                nPacket = NPacket.Create(device.Address, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x4270);
+                nPacket = NPacket.Create(device.Address, NPacketType.Normal, NDataType.Read, (ushort)0x4270);
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4271));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x40A2));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x40A3));
@@ -462,7 +462,7 @@ namespace TalbeNia.Service
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4289));
                 ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                nPacket = NPacket.Create(device.Address, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x40C2);
+                nPacket = NPacket.Create(device.Address, NPacketType.Normal, NDataType.Read, (ushort)0x40C2);
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x428A));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x40C3));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4273));
@@ -475,7 +475,7 @@ namespace TalbeNia.Service
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x427A));
                 ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                nPacket = NPacket.Create(device.Address, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x427B);
+                nPacket = NPacket.Create(device.Address, NPacketType.Normal, NDataType.Read, (ushort)0x427B);
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x427C));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x427D));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x427E));
@@ -485,7 +485,7 @@ namespace TalbeNia.Service
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x40A7));
                 ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                nPacket = NPacket.Create(device.Address, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x42CE);
+                nPacket = NPacket.Create(device.Address, NPacketType.Normal, NDataType.Read, (ushort)0x42CE);
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4107));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x411B));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x42DB));
@@ -497,7 +497,7 @@ namespace TalbeNia.Service
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4127));
                 ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                nPacket = NPacket.Create(device.Address, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x42ED);
+                nPacket = NPacket.Create(device.Address, NPacketType.Normal, NDataType.Read, (ushort)0x42ED);
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x42EE));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x42EF));
                 nPacket.MessageSetList.Add(new NMessageSet((ushort)0x411A));
@@ -523,19 +523,19 @@ namespace TalbeNia.Service
                 NPacket nPacket;
                 // The zero-filled buffers are request payloads of the sizes these message numbers
                 // use here: 10 bytes, and 5 bytes for 0x461E.
-                nPacket = NPacket.Create(device.Address, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x600, new byte[10]);
+                nPacket = NPacket.Create(device.Address, NPacketType.Normal, NDataType.Read, (ushort)0x600, new byte[10]);
                 ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                nPacket = NPacket.Create(device.Address, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x601, new byte[10]);
+                nPacket = NPacket.Create(device.Address, NPacketType.Normal, NDataType.Read, (ushort)0x601, new byte[10]);
                 ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                nPacket = NPacket.Create(device.Address, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x602, new byte[10]);
+                nPacket = NPacket.Create(device.Address, NPacketType.Normal, NDataType.Read, (ushort)0x602, new byte[10]);
                 ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                nPacket = NPacket.Create(device.Address, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x608, new byte[10]);
+                nPacket = NPacket.Create(device.Address, NPacketType.Normal, NDataType.Read, (ushort)0x608, new byte[10]);
                 ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                nPacket = NPacket.Create(device.Address, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x461E, new byte[5]);
+                nPacket = NPacket.Create(device.Address, NPacketType.Normal, NDataType.Read, (ushort)0x461E, new byte[5]);
                 ServiceManager.CommunicationService.NSendAsync(nPacket);
             }
         }
@@ -545,12 +545,12 @@ namespace TalbeNia.Service
         /// </summary>
         internal void ClearErrorHistory()
         {
-            NPacket nPacket = NPacket.Create(NAddress.SetBoradCastIndoor, NPacketType.RequestResponse, NDataType.Enumeration, (ushort)0x40D6, 0x01);
+            NPacket nPacket = NPacket.Create(NAddress.SetBoradCastIndoor, NPacketType.Normal, NDataType.Request, (ushort)0x40D6, 0x01);
             ServiceManager.CommunicationService.NSendAsync(nPacket);
         }
         internal void ClearErrorHistoryForDiffuser()
         {
-            NPacket nPacket = NPacket.Create(NAddress.SelfLayerBoradCastDiffuser, NPacketType.RequestResponse, NDataType.Enumeration, (ushort)0x40D6, 0x01);
+            NPacket nPacket = NPacket.Create(NAddress.SelfLayerBoradCastDiffuser, NPacketType.Normal, NDataType.Request, (ushort)0x40D6, 0x01);
             ServiceManager.CommunicationService.NSendAsync(nPacket);
         }
         #endregion
@@ -681,37 +681,37 @@ namespace TalbeNia.Service
                     )
                 {
                     NPacket nPacket;
-                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x408);
+                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.Normal, NDataType.Read, (ushort)0x408);
                     ServiceManager.CommunicationService.NSendAsync(nPacket);
-                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x402);
+                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.Normal, NDataType.Read, (ushort)0x402);
                     nPacket.MessageSetList.Add(new NMessageSet((ushort)0x4229));
                     ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x605, new byte[10]);
+                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.Normal, NDataType.Read, (ushort)0x605, new byte[10]);
                     ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x607, new byte[10]);
+                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.Normal, NDataType.Read, (ushort)0x607, new byte[10]);
                     ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x608, new byte[10]);
+                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.Normal, NDataType.Read, (ushort)0x608, new byte[10]);
                     ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x600, new byte[10]);
+                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.Normal, NDataType.Read, (ushort)0x600, new byte[10]);
                     ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x601, new byte[10]);
+                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.Normal, NDataType.Read, (ushort)0x601, new byte[10]);
                     ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x602, new byte[10]);
+                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.Normal, NDataType.Read, (ushort)0x602, new byte[10]);
                     ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x603, new byte[10]);
+                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.Normal, NDataType.Read, (ushort)0x603, new byte[10]);
                     ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x461E, new byte[5]);
+                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.Normal, NDataType.Read, (ushort)0x461E, new byte[5]);
                     ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x61F, new byte[10]);
+                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.Normal, NDataType.Read, (ushort)0x61F, new byte[10]);
                     ServiceManager.CommunicationService.NSendAsync(nPacket);
                 }
                 else if (e.DataEntity.NSenderAddress.Class == NAddress.AddressClass.Outdoor)
@@ -725,45 +725,45 @@ namespace TalbeNia.Service
 
                     NPacket nPacket;
 
-                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x605, new byte[10]);
+                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.Normal, NDataType.Read, (ushort)0x605, new byte[10]);
                     ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x607, new byte[10]);
+                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.Normal, NDataType.Read, (ushort)0x607, new byte[10]);
                     ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x608, new byte[10]);
+                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.Normal, NDataType.Read, (ushort)0x608, new byte[10]);
                     ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x60C, new byte[10]);
+                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.Normal, NDataType.Read, (ushort)0x60C, new byte[10]);
                     ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x8601, new byte[1]);
+                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.Normal, NDataType.Read, (ushort)0x8601, new byte[1]);
                     ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x860A, new byte[1]);
+                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.Normal, NDataType.Read, (ushort)0x860A, new byte[1]);
                     ServiceManager.CommunicationService.NSendAsync(nPacket);
 
                     // This request goes only to the outdoor unit with set address 0, which
                     // GetOutdoorMain and the "Main" filter also treat as the main outdoor unit.
                     if (e.DataEntity.NSenderAddress.SetAddress == 0)
                     {
-                        nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.RequestResponse, NDataType.Enumeration, (ushort)0x8092, Convert.ToInt32(1));
+                        nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.Normal, NDataType.Request, (ushort)0x8092, Convert.ToInt32(1));
                         ServiceManager.CommunicationService.NSendAsync(nPacket);
                     }
 
-                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x8202);
+                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.Normal, NDataType.Read, (ushort)0x8202);
                     nPacket.MessageSetList.Add(new NMessageSet((ushort)0x8099));
                     nPacket.MessageSetList.Add(new NMessageSet((ushort)0x840B));
                     nPacket.MessageSetList.Add(new NMessageSet((ushort)0x840C));
                     ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x860F, new byte[10]);
+                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.Normal, NDataType.Read, (ushort)0x860F, new byte[10]);
                     ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x860D, new byte[5]);
+                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.Normal, NDataType.Read, (ushort)0x860D, new byte[5]);
                     ServiceManager.CommunicationService.NSendAsync(nPacket);
 
-                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x61F, new byte[10]);
+                    nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.Normal, NDataType.Read, (ushort)0x61F, new byte[10]);
                     ServiceManager.CommunicationService.NSendAsync(nPacket);
                 }
             }
@@ -786,7 +786,7 @@ namespace TalbeNia.Service
                         // matches none of those filters.
                         if (e.DataEntity.NumericValue >= 110 && e.DataEntity.NumericValue <= 130)
                         {
-                            NPacket nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.RequestResponse, NDataType.UInt8, (ushort)0x406F);
+                            NPacket nPacket = NPacket.Create(e.DataEntity.NSenderAddress, NPacketType.Normal, NDataType.Read, (ushort)0x406F);
                             ServiceManager.CommunicationService.NSendAsync(nPacket);
                         }
                     }

@@ -177,16 +177,16 @@ namespace TalbeNia.Service
                 NPacket update;
                 // Device-class targets receive data by module broadcast. Other targets receive it
                 // directly when there is a single target, and by set broadcast otherwise.
-                if (_targetAddressList[0].Address.Class == NAddress.AddressClass.Device)
+                if (_targetAddressList[0].Address.Class == NAddress.AddressClass.Outdoor)
                 {
-                    update = NPacket.Create(NAddress.ModuleBroadCast, NPacketType.Command, NDataType.Structure, nMsgSet);
+                    update = NPacket.Create(NAddress.ModuleBroadCast, NPacketType.Normal, NDataType.Write, nMsgSet);
                 }
                 else
                 {
                     if (_targetAddressList.Length == 1)
-                        update = NPacket.Create(_targetAddressList[0].Address, NPacketType.Command, NDataType.Structure, nMsgSet);
+                        update = NPacket.Create(_targetAddressList[0].Address, NPacketType.Normal, NDataType.Write, nMsgSet);
                     else
-                        update = NPacket.Create(NAddress.SetBoradCast, NPacketType.Command, NDataType.Structure, nMsgSet);
+                        update = NPacket.Create(NAddress.SetBoradCast, NPacketType.Normal, NDataType.Write, nMsgSet);
                 }
 
                 update.SkipPreamble = true;
@@ -221,7 +221,7 @@ namespace TalbeNia.Service
                     continue;
 
                 // write crc check
-                NPacket crc = NPacket.Create(info.Address, NPacketType.Command, NDataType.Write, 0x2200, (int)_crcCalculator.ComputeChecksum(data));
+                NPacket crc = NPacket.Create(info.Address, NPacketType.Normal, NDataType.Write, 0x2200, (int)_crcCalculator.ComputeChecksum(data));
                 crc.TimeOut = 1000;
                 crc.SkipPreamble = true;
                 CrpResult result = ServiceManager.CommunicationService.NSend(crc);
@@ -397,7 +397,7 @@ namespace TalbeNia.Service
 
             // When the targets sit behind a device with a set address, the matching set-0 device
             // is also reset to silent mode so it leaves its gateway role.
-            if (_targetAddressList[0].Address.Class == NAddress.AddressClass.Device && _targetAddressList[0].Address.SetAddress != 0)
+            if (_targetAddressList[0].Address.Class == NAddress.AddressClass.Outdoor && _targetAddressList[0].Address.SetAddress != 0)
             {
                 targetAddr = _targetAddressList[0].Address.Clone();
                 targetAddr.SetAddress = 0;
@@ -426,7 +426,7 @@ namespace TalbeNia.Service
                 return true;
             }
 
-            if (_targetAddressList[0].Address.Class == NAddress.AddressClass.Device)
+            if (_targetAddressList[0].Address.Class == NAddress.AddressClass.Outdoor)
             {
                 targetAddr = _targetAddressList[0].Address.Clone();
                 targetAddr.SetAddress = 0;
@@ -437,11 +437,11 @@ namespace TalbeNia.Service
                 {
                     // Message 0x200E carries the mode: 2 before the download, and 0 after it for
                     // an immediate reset. The reply is not checked, so this always returns true.
-                    assign = NPacket.Create(targetAddr, NPacketType.Command, NDataType.Structure, 0x200E, 0 /*Done, 바로 리셋*/);
+                    assign = NPacket.Create(targetAddr, NPacketType.Normal, NDataType.Write, 0x200E, 0 /*Done, 바로 리셋*/);
                 }
                 else
                 {
-                    assign = NPacket.Create(targetAddr, NPacketType.Command, NDataType.Structure, 0x200E, 2);
+                    assign = NPacket.Create(targetAddr, NPacketType.Normal, NDataType.Write, 0x200E, 2);
                 }
 
                 assign.TimeOut = 1000;
@@ -464,14 +464,14 @@ namespace TalbeNia.Service
             // separate gateway reset below is skipped, because that device is reset directly.
             foreach (DeviceUpdateItemInfo info in _targetAddressList)
             {
-                if (info.Address.Class == NAddress.AddressClass.Device && info.Address.SetAddress == 0)
+                if (info.Address.Class == NAddress.AddressClass.Outdoor && info.Address.SetAddress == 0)
                 {
                     isFindGateway = true;
                     break;
                 }
             }
 
-            if (_targetAddressList[0].Address.Class == NAddress.AddressClass.Device && isFindGateway == false)
+            if (_targetAddressList[0].Address.Class == NAddress.AddressClass.Outdoor && isFindGateway == false)
             {
                 targetAddr = _targetAddressList[0].Address.Clone();
                 targetAddr.SetAddress = 0;
@@ -547,7 +547,7 @@ namespace TalbeNia.Service
         {
             resetType = ResetType.Undefined;
 
-            NPacket read = NPacket.Create(target, NPacketType.Command, NDataType.Primitive, 0x200C, 0);
+            NPacket read = NPacket.Create(target, NPacketType.Normal, NDataType.Read, 0x200C, 0);
             read.TimeOut = 1000;
             read.SkipPreamble = true;
             CrpResult result = ServiceManager.CommunicationService.NSend(read);
@@ -586,7 +586,7 @@ namespace TalbeNia.Service
                 while (true)
                 {
                     NAddress t = target.Address;
-                    NPacket read = NPacket.Create(t, NPacketType.Command, NDataType.Primitive, 0x201A, 0);
+                    NPacket read = NPacket.Create(t, NPacketType.Normal, NDataType.Read, 0x201A, 0);
                     read.SkipPreamble = true;
                     result = ServiceManager.CommunicationService.NSend(read);
 
@@ -635,7 +635,7 @@ namespace TalbeNia.Service
             int num = 0;
             while (true)
             {
-                NPacket read = NPacket.Create(target, NPacketType.Command, NDataType.Primitive, 0x201A, 0);
+                NPacket read = NPacket.Create(target, NPacketType.Normal, NDataType.Read, 0x201A, 0);
                 read.TimeOut = 1000;
                 read.SkipPreamble = true;
                 CrpResult result = ServiceManager.CommunicationService.NSend(read);

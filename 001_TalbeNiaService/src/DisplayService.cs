@@ -5,7 +5,6 @@ using System.Text;
 using System.Xml;
 using TalbeNia.Service.EEPROM;
 using TalbeNia.Shared;
-using TalbeNia.Shared.CoSo;
 
 
 using TalbeNia.Shared.Gadget;
@@ -66,7 +65,7 @@ namespace TalbeNia.Service
         ///      Frame Display Data  Gadget 
         /// </summary>
         /// <param name="device"></param>
-        public void AddContent(DeviceUnit device, bool IsForDMS)
+        public void AddContent(DeviceUnit device, bool IsForDMS = false)
         {
             // NAME Gadget
             if (IsForDMS == true)
@@ -133,7 +132,7 @@ namespace TalbeNia.Service
             // Menu clicks are wired only when the status is neither Connected nor DisConnected; in
             // those two states the menu bar is disabled and no click handler is attached.
             if (ServiceManager.CommunicationService.Status == CommunicationStatus.Connected ||
-                ServiceManager.CommunicationService.Status == CommunicationStatus.DisConnected)
+                ServiceManager.CommunicationService.Status == CommunicationStatus.Disconnected)
             {
                 if (e.Content.Menu != null)
                     e.Content.Menu.DisableMenuBar();
@@ -176,11 +175,11 @@ namespace TalbeNia.Service
                     break;
 
                 case "UpdateSDcardFsv":
-                    if (EHSButtonClick != null) EHSButtonClick(this, new ButtonEventArgs(EHSEvents.UPDATE_SD_CARD_ALL_FSV));
+                    if (EHSButtonClick != null) EHSButtonClick(this, new ButtonEventArgs(EHSEvents.UpdateSDcardFsv));
                     break;
 
                 case "UpdateSDcardTDMFsv":
-                    if (EHSButtonClick != null) EHSButtonClick(this, new ButtonEventArgs(EHSEvents.UPDATE_SD_CARD_ALL_TDM_FSV));
+                    if (EHSButtonClick != null) EHSButtonClick(this, new ButtonEventArgs(EHSEvents.UpdateSDcardTDMFsv));
                     break;
 
                 case "UpdateInstallOption":
@@ -196,35 +195,35 @@ namespace TalbeNia.Service
                     break;
 
                 case "ExportAllLtFsv":
-                     if (EHSButtonClick != null) EHSButtonClick(this, new ButtonEventArgs(EHSEvents.EXPORT_ALL_LT_FSV));
+                     if (EHSButtonClick != null) EHSButtonClick(this, new ButtonEventArgs(EHSEvents.ExportAllLtFsv));
                      break;
 
                 case "ExportAllHtFsv":
-                     if (EHSButtonClick != null) EHSButtonClick(this, new ButtonEventArgs(EHSEvents.EXPORT_ALL_HT_FSV));
+                     if (EHSButtonClick != null) EHSButtonClick(this, new ButtonEventArgs(EHSEvents.ExportAllHtFsv));
                      break;
 
                 case "ExportAllMonoFsv":
-                    if (EHSButtonClick != null) EHSButtonClick(this, new ButtonEventArgs(EHSEvents.EXPORT_ALL_MONO_FSV));
+                    if (EHSButtonClick != null) EHSButtonClick(this, new ButtonEventArgs(EHSEvents.ExportAllMonoFsv));
                     break;
 
                 case "ExportAllTdmFsv":
-                    if (EHSButtonClick != null) EHSButtonClick(this, new ButtonEventArgs(EHSEvents.EXPORT_ALL_TDM_FSV));
+                    if (EHSButtonClick != null) EHSButtonClick(this, new ButtonEventArgs(EHSEvents.ExportAllTdmFsv));
                     break;
 
                 case "ImportAllLtFsv":
-                     if (EHSButtonClick != null) EHSButtonClick(this, new ButtonEventArgs(EHSEvents.IMPORT_ALL_LT_FSV));
+                     if (EHSButtonClick != null) EHSButtonClick(this, new ButtonEventArgs(EHSEvents.ImportAllLtFsv));
                      break;
 
                 case "ImportAllHtFsv":
-                     if (EHSButtonClick != null) EHSButtonClick(this, new ButtonEventArgs(EHSEvents.IMPORT_ALL_HT_FSV));
+                     if (EHSButtonClick != null) EHSButtonClick(this, new ButtonEventArgs(EHSEvents.ImportAllHtFsv));
                      break;
 
                 case "ImportAllMonoFsv":
-                     if (EHSButtonClick != null) EHSButtonClick(this, new ButtonEventArgs(EHSEvents.IMPORT_ALL_MONO_FSV));
+                     if (EHSButtonClick != null) EHSButtonClick(this, new ButtonEventArgs(EHSEvents.ImportAllMonoFsv));
                      break;
             
                 case "ImportAllTdmFsv":
-                     if (EHSButtonClick != null) EHSButtonClick(this, new ButtonEventArgs(EHSEvents.IMPORT_ALL_TDM_FSV));
+                     if (EHSButtonClick != null) EHSButtonClick(this, new ButtonEventArgs(EHSEvents.ImportAllTdmFsv));
                      break;
             
             }
@@ -324,7 +323,7 @@ namespace TalbeNia.Service
                 {
                     foreach (TalbeNia.Shared.Gadget.GadgetBase gadget in ((TalbeNia.Shared.Gadget.GadgetFrame)Frame).ChildGadgets)
                     {
-                        if (gadget.GetValueEntity(key, ref value))
+                        if (gadget.GetValueEntity(key, out value))
                         {
                             if (value != null)
                                 return value;
@@ -377,6 +376,30 @@ namespace TalbeNia.Service
         }
 
         #endregion
+        /// <summary>
+        /// Clears the values of every gadget; a reset the user caused (a new control unit) clears
+        /// the selectable marks too.
+        /// </summary>
+        public void ResetDataField(bool isUserDisplayReset)
+        {
+            foreach (FrameBase frame in _frames)
+            {
+                GadgetFrame gadgetFrame = frame as GadgetFrame;
+                if (gadgetFrame != null)
+                {
+                    foreach (GadgetBase gadget in gadgetFrame.ChildGadgets)
+                    {
+                        gadget.ResetDataField();
+                    }
+                }
+            }
+
+            if (isUserDisplayReset)
+            {
+                ResetGadgetEntitySelectable();
+            }
+        }
+
         /// <summary>
         /// Held across Start calls, because Start and Reset clear only _frames.
         /// </summary>

@@ -5900,23 +5900,23 @@ namespace TalbeNia.Service
             double returnValue;
             switch (thisMetric)
             {
-                case MeasureType.FahrenheitDegree:
-                    returnValue = Metric.Convert(MeasureType.CelsiusDegree, MeasureType.FahrenheitDegree, value);
+                case MeasureType.Fahrenheit:
+                    returnValue = Metric.Convert(MeasureType.Celsius, MeasureType.Fahrenheit, value);
                     return returnValue.ToString();
                     
-                case MeasureType.Btuph:
-                    returnValue = Metric.Convert(MeasureType.KiloWatt, MeasureType.Btuph, value);
+                case MeasureType.Btu:
+                    returnValue = Metric.Convert(MeasureType.kW, MeasureType.Btu, value);
                     return returnValue.ToString();
                     
-                case MeasureType.PSI:
-                    returnValue = Metric.Convert(MeasureType.MPa, MeasureType.PSI, value);
+                case MeasureType.psi:
+                    returnValue = Metric.Convert(MeasureType.MPa, MeasureType.psi, value);
                     return returnValue.ToString();
                     
                 case MeasureType.psia:
                     returnValue = Metric.Convert(MeasureType.MPa, MeasureType.psia, value);
                     return returnValue.ToString();
-                case MeasureType.Ton:
-                    returnValue = Metric.Convert(MeasureType.CapaKiloWatt, MeasureType.Ton, value);
+                case MeasureType.tons:
+                    returnValue = Metric.Convert(MeasureType.kW, MeasureType.tons, value);
                     return returnValue.ToString();
                 default:
                     return value.ToString();

@@ -199,7 +199,7 @@ namespace TalbeNia.Service
                     }
 
                     List<EepromOutdoorDataTable> outptables = _errorHistoryFileBackup.ExtractOutdoorTables(_eepromData);
-                    List<DeviceUnit> outdoors = ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.AC_OUTDOOR);
+                    List<DeviceUnit> outdoors = ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.Outdoor);
                     // Tables beyond the number of outdoor units found are cut from the end.
                     int mismatchCount = outptables.Count - outdoors.Count;
                     if (mismatchCount > 0)
@@ -406,7 +406,7 @@ namespace TalbeNia.Service
                     break;
             }
             // request eeprom at once
-            NPacket packet = NPacket.Create(backupDevice.Address, NPacketType.Notification, NDataType.Structure, 0x864B, body);
+            NPacket packet = NPacket.Create(backupDevice.Address, NPacketType.Normal, NDataType.Write, 0x864B, body);
 
             // The flag is set before sending so a quick reply is not ignored, and it is cleared
             // again only if the send fails.

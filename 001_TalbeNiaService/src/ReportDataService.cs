@@ -213,7 +213,7 @@ namespace TalbeNia.Service
             UpdateIndoorInfoTable(e);
 
               //장치 정보 등록    
-            if(ServiceManager.CommunicationService.Status == CommunicationStatus.Normal && ServiceManager.ExcelRecordService != null && ServiceManager.CurrentProject != null && e.DataEntity.NSenderAddress.SetAddress == 0 &&
+            if(ServiceManager.CommunicationService.Status == CommunicationStatus.Connected && ServiceManager.ExcelRecordService != null && ServiceManager.CurrentProject != null && e.DataEntity.NSenderAddress.SetAddress == 0 &&
    e.DataEntity.NSenderAddress.Class == NAddress.AddressClass.Outdoor)
             {
                 //AddressNumber  = 16.02.01

@@ -78,7 +78,7 @@ namespace TalbeNia.Service
 
             NAddress senderAddress2 = new NAddress();
             senderAddress2.Channel = ServiceManager.ControlLayerService.SelectedControlUnit.Address.Channel;
-            senderAddress2.Class = NAddress.AddressClass.OutdoorUnit;
+            senderAddress2.Class = NAddress.AddressClass.Outdoor;
             senderAddress2.SetAddress = 0x00;
             // The outdoor total is published with SetAddress 0x00 on the selected channel.
             UpdateDeviceTotalNum(senderAddress2, DateTime.Now);
@@ -90,7 +90,7 @@ namespace TalbeNia.Service
             entity.NSenderAddress = new NAddress();
             entity.NSenderAddress.Channel = ServiceManager.ControlLayerService.SelectedControlUnit.Address.Channel;
             entity.ID = "VAR_out_install_capa";
-            entity.NCommandPacket.PacketType = NPacketType.Notification;
+            entity.NCommandPacket.PacketType = NPacketType.Normal;
             // No NumericValue is assigned, so this relies on DataEntity's default. It republishes
             // the current channel sum and stores no new reading only if that default is NaN. The
             // ID is summed only if a gadget registered it.
@@ -101,7 +101,7 @@ namespace TalbeNia.Service
             entity2.NSenderAddress = new NAddress();
             entity2.NSenderAddress.Channel = ServiceManager.ControlLayerService.SelectedControlUnit.Address.Channel;
             entity2.ID = "VAR_in_capacity_request";
-            entity2.NCommandPacket.PacketType = NPacketType.Notification;
+            entity2.NCommandPacket.PacketType = NPacketType.Normal;
             UpdateSumOfEntity(entity2);
             
 
@@ -251,11 +251,11 @@ namespace TalbeNia.Service
                 int currentOutdoorCount = 0;
                 foreach (KeyValuePair<int, DeviceUnit> deviceKeyValuePair in keyValuePair.Value.DeviceUnits)
                 {
-                    if (deviceKeyValuePair.Value.Address.Class == NAddress.AddressClass.IndoorUnit)
+                    if (deviceKeyValuePair.Value.Address.Class == NAddress.AddressClass.Indoor)
                     {
                         currentIndoorCount++;
                     }
-                    else if (deviceKeyValuePair.Value.Address.Class == NAddress.AddressClass.OutdoorUnit)
+                    else if (deviceKeyValuePair.Value.Address.Class == NAddress.AddressClass.Outdoor)
                     {
                         // Outdoor units are added to the overall total directly. Indoor units are
                         // added per channel after the loop.
@@ -276,7 +276,7 @@ namespace TalbeNia.Service
                 currentOutdoorCountEntity.ID = "VAR_No_Outdoor_Unit";
                 currentOutdoorCountEntity.NumericValue = currentOutdoorCount;
                 currentOutdoorCountEntity.TextValue = currentOutdoorCount.ToString();
-                currentOutdoorCountEntity.NCommandPacket.PacketType = NPacketType.Notification;
+                currentOutdoorCountEntity.NCommandPacket.PacketType = NPacketType.Normal;
                 ServiceManager.CommunicationService.FlowEntityStream(currentOutdoorCountEntity); // 각 Channel 별로 outdoor 값을 갱신한다.
 
                 DataEntity currentIndoorCountEntity = new DataEntity();
@@ -285,7 +285,7 @@ namespace TalbeNia.Service
                 currentIndoorCountEntity.NSenderAddress.Channel = keyValuePair.Value.Address.Channel;
                 currentIndoorCountEntity.NSenderAddress.SetAddress = keyValuePair.Value.Address.SetAddress;
                 currentIndoorCountEntity.ID = "VAR_No_Indoor_Unit";
-                currentIndoorCountEntity.NCommandPacket.PacketType = NPacketType.Notification;
+                currentIndoorCountEntity.NCommandPacket.PacketType = NPacketType.Normal;
                 currentIndoorCountEntity.NumericValue = currentIndoorCount;
                 currentIndoorCountEntity.TextValue = currentIndoorCount.ToString();
                 ServiceManager.CommunicationService.FlowEntityStream(currentIndoorCountEntity); // 각 Channel 별로 indoor 값을 갱신한다.
@@ -297,7 +297,7 @@ namespace TalbeNia.Service
             // values span every control unit.
             totalOutdoorCountEntity.NSenderAddress.Channel = ServiceManager.ControlLayerService.SelectedControlUnit.Address.Channel;
             totalOutdoorCountEntity.ID = "#Total_No_Outdoor_Unit";
-            totalOutdoorCountEntity.NCommandPacket.PacketType = NPacketType.Notification;
+            totalOutdoorCountEntity.NCommandPacket.PacketType = NPacketType.Normal;
             totalOutdoorCountEntity.NumericValue = outdoorTotalCount;
             totalOutdoorCountEntity.TextValue = outdoorTotalCount.ToString();
             ServiceManager.CommunicationService.FlowEntityStream(totalOutdoorCountEntity); // total outdoor 값을 갱신한다.
@@ -306,7 +306,7 @@ namespace TalbeNia.Service
             totalIndoorCountEntity.NSenderAddress = new NAddress();
             totalIndoorCountEntity.NSenderAddress.Channel = ServiceManager.ControlLayerService.SelectedControlUnit.Address.Channel;
             totalIndoorCountEntity.ID = "#Total_No_Indoor_Unit";
-            totalIndoorCountEntity.NCommandPacket.PacketType = NPacketType.Notification;
+            totalIndoorCountEntity.NCommandPacket.PacketType = NPacketType.Normal;
             totalIndoorCountEntity.NumericValue = indoorTotalCount;
             totalIndoorCountEntity.TextValue = indoorTotalCount.ToString();
             ServiceManager.CommunicationService.FlowEntityStream(totalIndoorCountEntity); // total indoor 값을 갱신한다.
@@ -357,7 +357,7 @@ namespace TalbeNia.Service
                     // The published sum takes the sender address of the triggering reading, so the
                     // display sees it as coming from that reading's channel.
                     entity.NSenderAddress = dataEntity.NSenderAddress;
-                    entity.NCommandPacket.PacketType = NPacketType.Notification;
+                    entity.NCommandPacket.PacketType = NPacketType.Normal;
                     ServiceManager.CommunicationService.FlowEntityStream(entity);
                 }
             }
@@ -373,15 +373,15 @@ namespace TalbeNia.Service
             // are not passed to the search.
             dataEntity.NumericValue = ServiceManager.DeviceUnitService.FindDeviceUnits(senderAddress.Class).Count;
             dataEntity.NSenderAddress = senderAddress;
-            dataEntity.NCommandPacket.PacketType = NPacketType.Notification;
+            dataEntity.NCommandPacket.PacketType = NPacketType.Normal;
             dataEntity.TimeStamp = timeStamp;
 
             switch (senderAddress.Class)
             {
-                case NAddress.AddressClass.IndoorUnit:
+                case NAddress.AddressClass.Indoor:
                     dataEntity.ID = "#IndoorUnit";
                     break;
-                case NAddress.AddressClass.OutdoorUnit:
+                case NAddress.AddressClass.Outdoor:
                     dataEntity.ID = "#OutdoorUnit";
                     break;
                 // Classes other than indoor and outdoor units publish nothing.
@@ -413,7 +413,7 @@ namespace TalbeNia.Service
                 {
                     double sum = 0d;
                     bool calculatable = false;
-                    if (dataEntity.NSenderAddress.Class == NAddress.AddressClass.IndoorUnit)
+                    if (dataEntity.NSenderAddress.Class == NAddress.AddressClass.Indoor)
                     {
                         // These direct indexer lookups need both keys, which Initialize always
                         // adds. If Initialize has not run, they throw KeyNotFoundException.
@@ -470,7 +470,7 @@ namespace TalbeNia.Service
                     // the default case below.
                     double sum = -1;
                     bool calculatable = false;
-                    if (dataEntity.NSenderAddress.Class == NAddress.AddressClass.IndoorUnit)
+                    if (dataEntity.NSenderAddress.Class == NAddress.AddressClass.Indoor)
                     {
                         // A unit takes part only after it has reported all three of operation
                         // power, water heater power and 3-way valve.

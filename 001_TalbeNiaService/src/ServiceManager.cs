@@ -102,7 +102,7 @@ namespace TalbeNia.Service
                 // Only the first selection while communication is Ready opens directly. Every
                 // other different value goes through ChangeProject. Assigning the same project
                 // again skips both branches but still raises ProjectSelected.
-                if (CurrentProject == null && CommunicationService.Status == CommunicationStatus.Ready)
+                if (CurrentProject == null && CommunicationService.Status == CommunicationStatus.Disconnected)
                 {
                     _currentProject = value;
                     OpenProject();
@@ -320,7 +320,7 @@ namespace TalbeNia.Service
         {
             // Backup and Excel recording are stopped only in the Ready or install-network states.
             // Close runs in every state.
-            if (CommunicationService.Status == CommunicationStatus.Ready || CommunicationService.IsStateInstallNetwork)
+            if (CommunicationService.Status == CommunicationStatus.Disconnected || CommunicationService.IsStateInstallNetwork)
             {
                 CommunicationService.StopBackupData();
                 ExcelRecordService.Stop();

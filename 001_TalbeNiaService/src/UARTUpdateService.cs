@@ -68,7 +68,7 @@ namespace TalbeNia.Service
             if (!_communicator.Open())
             {
                 _updateWorker.ReportProgress(0, new SystemFeedbackArgs(LocalText.GetInstance().GetAppText("DlgUARTUpdate_FailOpenSerialPort") + ServiceManager.ConfigService.SelectedPort.ToString(), 
-                    SystemFeedbackContext.Error));
+                    SystemFeedbackContext.Failed));
                 result = "error";
             }
             else
@@ -83,7 +83,7 @@ namespace TalbeNia.Service
                 {                
                     target = NAddress.SelfBroadCast;
                 }
-                NPacket packet = NPacket.Create(target, NPacketType.Read, NDataType.UInt8, (ushort)ControlMessageBag.MODEL_NUMBER, 0);
+                NPacket packet = NPacket.Create(target, NPacketType.Normal, NDataType.Read, (ushort)ControlMessageBag.MODEL_NUMBER, 0);
                 packet.TimeOut = 150;
                 packet.SkipPreamble = true;
                 Crp crp = new Crp(packet);
@@ -119,7 +119,7 @@ namespace TalbeNia.Service
             {
 
                 NAddress target = NAddress.SelfBroadCast;
-                NPacket packet = NPacket.Create(target, NPacketType.RequestRead, NDataType.UInt8, (ushort)ControlMessageBag.SELECT_BOOTLOADER_SIZE, 0);
+                NPacket packet = NPacket.Create(target, NPacketType.Normal, NDataType.Read, (ushort)ControlMessageBag.SELECT_BOOTLOADER_SIZE, 0);
                 packet.SkipPreamble = true;
                 Crp crp = new Crp(packet);
                 _communicator.Send(crp);
@@ -185,7 +185,7 @@ namespace TalbeNia.Service
             if (!_communicator.Open())
             {
                 _updateWorker.ReportProgress(0, new SystemFeedbackArgs(LocalText.GetInstance().GetAppText("DlgUARTUpdate_FailOpenSerialPort") + ServiceManager.ConfigService.SelectedPort.ToString(), 
-                    SystemFeedbackContext.Error));
+                    SystemFeedbackContext.Failed));
                 return;
             }
             #endregion
@@ -194,12 +194,12 @@ namespace TalbeNia.Service
             #region Change UART
             if (_baudrate == 115200)
             {
-                _updateWorker.ReportProgress(0, new SystemFeedbackArgs(LocalText.GetInstance().GetAppText("UART Mode로 변경 중 입니다."), SystemFeedbackContext.Normal));
+                _updateWorker.ReportProgress(0, new SystemFeedbackArgs(LocalText.GetInstance().GetAppText("UART Mode로 변경 중 입니다."), SystemFeedbackContext.OnProcess));
                 // The watchdog request is sent at most 3 times, each tried once. The loop stops at
                 // the first reply, and no reply is not treated as an error.
                 for (int i = 0; i < 3; i++)
                 {
-                    NPacket packet = NPacket.Create(NAddress.Parse("80.ff.01"), NPacketType.Read, NDataType.UInt16, (ushort)ControlMessageBag.DISABLE_WATCHDOG, 1);
+                    NPacket packet = NPacket.Create(NAddress.Parse("80.ff.01"), NPacketType.Normal, NDataType.Read, (ushort)ControlMessageBag.DISABLE_WATCHDOG, 1);
 
                     packet.SkipPreamble = true;
                     packet.Command.IsTryOnce = true;
@@ -209,7 +209,7 @@ namespace TalbeNia.Service
                     if (crp.Result.State != CrpState.TryTimeOut)
 
                     {
-                        _updateWorker.ReportProgress(0, new SystemFeedbackArgs(LocalText.GetInstance().GetAppText("UART 모드로 변경되었습니다."), SystemFeedbackContext.Normal, null, 95));
+                        _updateWorker.ReportProgress(0, new SystemFeedbackArgs(LocalText.GetInstance().GetAppText("UART 모드로 변경되었습니다."), SystemFeedbackContext.OnProcess, null, 95));
                         break;
                     }
                 }
@@ -230,7 +230,7 @@ namespace TalbeNia.Service
                 {                
                     target = NAddress.SelfBroadCast;
                 }
-                NPacket packet = NPacket.Create(target, NPacketType.RequestRead, NDataType.UInt16, (ushort)ControlMessageBag.BLOCK_WRITE_PROTECT, 0);
+                NPacket packet = NPacket.Create(target, NPacketType.Normal, NDataType.Read, (ushort)ControlMessageBag.BLOCK_WRITE_PROTECT, 0);
                 packet.TimeOut = 150;
                 packet.SkipPreamble = true;
                 Crp crp = new Crp(packet);
@@ -238,7 +238,7 @@ namespace TalbeNia.Service
                 crp.TransactionFinishWaitHandle.WaitOne();
                 if (crp.Result.State == CrpState.TryTimeOut)
                 {
-                    _updateWorker.ReportProgress(0, new SystemFeedbackArgs(LocalText.GetInstance().GetAppText("DlgUARTUpdate_WaitReplyPCB"), SystemFeedbackContext.Normal));
+                    _updateWorker.ReportProgress(0, new SystemFeedbackArgs(LocalText.GetInstance().GetAppText("DlgUARTUpdate_WaitReplyPCB"), SystemFeedbackContext.OnProcess));
                     retry++;
                     // The loop allows up to 51 timed-out attempts of 150 ms each before it reports
                     // failure.
@@ -248,13 +248,13 @@ namespace TalbeNia.Service
                     }
                     else
                     {
-                        _updateWorker.ReportProgress(0, new SystemFeedbackArgs(LocalText.GetInstance().GetAppText("DlgUARTUpdate_Fail"), SystemFeedbackContext.Error));
+                        _updateWorker.ReportProgress(0, new SystemFeedbackArgs(LocalText.GetInstance().GetAppText("DlgUARTUpdate_Fail"), SystemFeedbackContext.Failed));
                         break;
                     }
                 }
                 else
                 {
-                    _updateWorker.ReportProgress(0, new SystemFeedbackArgs(LocalText.GetInstance().GetAppText("DlgUARTUpdate_DownloadStart"), SystemFeedbackContext.Normal));
+                    _updateWorker.ReportProgress(0, new SystemFeedbackArgs(LocalText.GetInstance().GetAppText("DlgUARTUpdate_DownloadStart"), SystemFeedbackContext.OnProcess));
                     #region Change Mode
 
                     target = NAddress.SelfBroadCast;
@@ -265,13 +265,13 @@ namespace TalbeNia.Service
                     {
                         if (responseMode != ResetType.SystemResetEraseData)
                         {
-                            _updateWorker.ReportProgress(0, new SystemFeedbackArgs(LocalText.GetInstance().GetAppText("DlgUARTUpdate_FailModeChange"), SystemFeedbackContext.Error));
+                            _updateWorker.ReportProgress(0, new SystemFeedbackArgs(LocalText.GetInstance().GetAppText("DlgUARTUpdate_FailModeChange"), SystemFeedbackContext.Failed));
                             break;
                         }
                     }
                     else
                     {
-                        _updateWorker.ReportProgress(0, new SystemFeedbackArgs(LocalText.GetInstance().GetAppText("DlgUARTUpdate_FailNoAck"), SystemFeedbackContext.Error));
+                        _updateWorker.ReportProgress(0, new SystemFeedbackArgs(LocalText.GetInstance().GetAppText("DlgUARTUpdate_FailNoAck"), SystemFeedbackContext.Failed));
                         break;
                     }
                     #endregion
@@ -279,7 +279,7 @@ namespace TalbeNia.Service
                     #region Check bootloader size
                     if (_baudrate == 115200)
                     {
-                        NPacket setSpeedPacket = NPacket.Create(target, NPacketType.RequestRead, NDataType.UInt16, (ushort)ControlMessageBag.SET_BAUD_RATE, 2);
+                        NPacket setSpeedPacket = NPacket.Create(target, NPacketType.Normal, NDataType.Read, (ushort)ControlMessageBag.SET_BAUD_RATE, 2);
                         setSpeedPacket.TimeOut = 1000;
                         setSpeedPacket.SkipPreamble = true;
                         Crp setSpeedCrp = new Crp(setSpeedPacket);
@@ -294,12 +294,12 @@ namespace TalbeNia.Service
                         if (!_communicator.Open())
                         {
                             _updateWorker.ReportProgress(0, new SystemFeedbackArgs(LocalText.GetInstance().GetAppText("DlgUARTUpdate_FailOpenSerialPort") + ServiceManager.ConfigService.SelectedPort.ToString(),
-                                SystemFeedbackContext.Error));
+                                SystemFeedbackContext.Failed));
                         }
                     }
                     else
                     {
-                        NPacket setSpeedPacket = NPacket.Create(target, NPacketType.RequestRead, NDataType.UInt16, (ushort)ControlMessageBag.SET_BAUD_RATE, 1);
+                        NPacket setSpeedPacket = NPacket.Create(target, NPacketType.Normal, NDataType.Read, (ushort)ControlMessageBag.SET_BAUD_RATE, 1);
                         setSpeedPacket.TimeOut = 1000;
                         setSpeedPacket.SkipPreamble = true;
                         Crp setSpeedCrp = new Crp(setSpeedPacket);
@@ -314,13 +314,13 @@ namespace TalbeNia.Service
                     {
                         if (responseMode != ResetType.SystemResetEraseData)
                         {
-                            _updateWorker.ReportProgress(0, new SystemFeedbackArgs(LocalText.GetInstance().GetAppText("DlgUARTUpdate_FailModeChange"), SystemFeedbackContext.Error));
+                            _updateWorker.ReportProgress(0, new SystemFeedbackArgs(LocalText.GetInstance().GetAppText("DlgUARTUpdate_FailModeChange"), SystemFeedbackContext.Failed));
                             break;
                         }
                     }
                     else
                     {
-                        _updateWorker.ReportProgress(0, new SystemFeedbackArgs(LocalText.GetInstance().GetAppText("DlgUARTUpdate_FailNoAck"), SystemFeedbackContext.Error));
+                        _updateWorker.ReportProgress(0, new SystemFeedbackArgs(LocalText.GetInstance().GetAppText("DlgUARTUpdate_FailNoAck"), SystemFeedbackContext.Failed));
                         break;
                     }
                     #endregion
@@ -331,18 +331,18 @@ namespace TalbeNia.Service
                     if (GetBootloaderSize() == -1)
                     {
                         _updateWorker.ReportProgress(0, new SystemFeedbackArgs("펌웨어 파일의 부트로더 사이즈와 선택한 기기의 부트로더 사이즈가 다릅니다.", 
-                            SystemFeedbackContext.Error));
+                            SystemFeedbackContext.Failed));
                         break;
                     }
                     #endregion
 
                     #region HEX to BIN
-                    _updateWorker.ReportProgress(0, new SystemFeedbackArgs(LocalText.GetInstance().GetAppText("Dlg_Update_HexConvert"), SystemFeedbackContext.Normal, null, 5));
+                    _updateWorker.ReportProgress(0, new SystemFeedbackArgs(LocalText.GetInstance().GetAppText("Dlg_Update_HexConvert"), SystemFeedbackContext.OnProcess, null, 5));
 
                     HexToBin.downloadFile = _filePath;
                     HexToBin.Hex2BinIntel();
 
-                    _updateWorker.ReportProgress(0, new SystemFeedbackArgs(LocalText.GetInstance().GetAppText("DlgUARTUpdate_CompleteHexConvert"), SystemFeedbackContext.Normal, null, 10));
+                    _updateWorker.ReportProgress(0, new SystemFeedbackArgs(LocalText.GetInstance().GetAppText("DlgUARTUpdate_CompleteHexConvert"), SystemFeedbackContext.OnProcess, null, 10));
                     // After conversion the path points at the binary output, so GetDataBuffer
                     // reads the converted file and not the hex.
                     _filePath = HexToBin.downloadFile;
@@ -387,7 +387,7 @@ namespace TalbeNia.Service
                         // at 0.
                         NMessageSet dataSet = new NMessageSet(9728);
                         dataSet.Structure = GenerateDataMsg(i, DATA_PAYLOAD_SIZE, data);
-                        NPacket dataPacket = NPacket.Create(target, NPacketType.RequestRead, NDataType.Bytes, dataSet);
+                        NPacket dataPacket = NPacket.Create(target, NPacketType.Normal, NDataType.Write, dataSet);
                         dataPacket.SkipPreamble = true;
                         dataPacket.Command.IsTryOnce = true;
                         dataPacket.TimeOut = tryCount;
@@ -404,37 +404,37 @@ namespace TalbeNia.Service
                         {
                             tmpProgress = 95;
                         }
-                        _updateWorker.ReportProgress(0, new SystemFeedbackArgs(LocalText.GetInstance().GetAppText("DlgUARTUpdate_Downloading"), SystemFeedbackContext.Normal, null, tmpProgress));
+                        _updateWorker.ReportProgress(0, new SystemFeedbackArgs(LocalText.GetInstance().GetAppText("DlgUARTUpdate_Downloading"), SystemFeedbackContext.OnProcess, null, tmpProgress));
                     }
                     #endregion
 
                     // The checksum covers the whole buffer after the offset is removed, which is
                     // the same bytes that were chunked above. The board's reply value of 1 means a
                     // match, and any other value is reported as a CRC error.
-                    NPacket crcPacket = NPacket.Create(target, NPacketType.RequestRead, NDataType.UInt16, (ushort)ControlMessageBag.CHECK_CRC, (int)_crcCalculator.ComputeChecksum(data));
+                    NPacket crcPacket = NPacket.Create(target, NPacketType.Normal, NDataType.Read, (ushort)ControlMessageBag.CHECK_CRC, (int)_crcCalculator.ComputeChecksum(data));
                     crcPacket.SkipPreamble = true;
                     Crp crcCrp = new Crp(crcPacket);
                     _communicator.Send(crcCrp);
                     crcCrp.TransactionFinishWaitHandle.WaitOne();
                     if (crcCrp.Result.State == CrpState.TryTimeOut || crcCrp.Result.ResponsePacket.MessageSetList == null || crcCrp.Result.ResponsePacket.MessageSetList.Count == 0)
                     {
-                        _updateWorker.ReportProgress(0, new SystemFeedbackArgs(LocalText.GetInstance().GetAppText("DlgUARTUpdate_FailNoCRCAck"), SystemFeedbackContext.Error));
+                        _updateWorker.ReportProgress(0, new SystemFeedbackArgs(LocalText.GetInstance().GetAppText("DlgUARTUpdate_FailNoCRCAck"), SystemFeedbackContext.Failed));
                     }
                     else if (crcCrp.Result.ResponsePacket.MessageSetList[0].MsgValue != 1)
                     {
-                        _updateWorker.ReportProgress(0, new SystemFeedbackArgs(LocalText.GetInstance().GetAppText("DlgUARTUpdate_CRCError"), SystemFeedbackContext.Error));
+                        _updateWorker.ReportProgress(0, new SystemFeedbackArgs(LocalText.GetInstance().GetAppText("DlgUARTUpdate_CRCError"), SystemFeedbackContext.Failed));
                     }
                     else
                     {
-                        _updateWorker.ReportProgress(0, new SystemFeedbackArgs(LocalText.GetInstance().GetAppText("Dlg_Update_ConfirmCRC"), SystemFeedbackContext.Normal, null, 95));
-                        _updateWorker.ReportProgress(0, new SystemFeedbackArgs(LocalText.GetInstance().GetAppText("DlgUARTUpdate_ResetDevice"), SystemFeedbackContext.Normal, null, 97));
-                        NPacket resetPacket = NPacket.Create(target, NPacketType.RequestRead, NDataType.Bytes, (ushort)ControlMessageBag.REBOOT, 2);
+                        _updateWorker.ReportProgress(0, new SystemFeedbackArgs(LocalText.GetInstance().GetAppText("Dlg_Update_ConfirmCRC"), SystemFeedbackContext.OnProcess, null, 95));
+                        _updateWorker.ReportProgress(0, new SystemFeedbackArgs(LocalText.GetInstance().GetAppText("DlgUARTUpdate_ResetDevice"), SystemFeedbackContext.OnProcess, null, 97));
+                        NPacket resetPacket = NPacket.Create(target, NPacketType.Normal, NDataType.Write, (ushort)ControlMessageBag.REBOOT, 2);
                         resetPacket.Command.IsTryOnce = true;
                         resetPacket.SkipPreamble = true;
                         Crp resetCrp = new Crp(resetPacket);
                         _communicator.Send(resetCrp);
                         resetCrp.TransactionFinishWaitHandle.WaitOne();
-                        _updateWorker.ReportProgress(0, new SystemFeedbackArgs(LocalText.GetInstance().GetAppText("Dlg_Update_SuccessDownload"), SystemFeedbackContext.Error, null, 100));
+                        _updateWorker.ReportProgress(0, new SystemFeedbackArgs(LocalText.GetInstance().GetAppText("Dlg_Update_SuccessDownload"), SystemFeedbackContext.Failed, null, 100));
                     }
 
                     break;
@@ -447,7 +447,7 @@ namespace TalbeNia.Service
         private bool TryReadDownloadMode(NAddress target, out ResetType resetType)
         {
             resetType = ResetType.Undefined;
-            NPacket packet = NPacket.Create(target, NPacketType.RequestRead, NDataType.UInt8, (ushort)8204, 0);
+            NPacket packet = NPacket.Create(target, NPacketType.Normal, NDataType.Read, (ushort)8204, 0);
             packet.TimeOut = 1000;
             packet.SkipPreamble = true;
             Crp crp = new Crp(packet);
@@ -480,7 +480,7 @@ namespace TalbeNia.Service
             int retry = 0;
             while (true)
             {
-                NPacket packet = NPacket.Create(target, NPacketType.RequestRead, NDataType.UInt8, (ushort)ControlMessageBag.SELECT_BOOTLOADER_SIZE, 0);
+                NPacket packet = NPacket.Create(target, NPacketType.Normal, NDataType.Read, (ushort)ControlMessageBag.SELECT_BOOTLOADER_SIZE, 0);
                 packet.TimeOut = 1000;
                 packet.SkipPreamble = true;
                 Crp crp = new Crp(packet);

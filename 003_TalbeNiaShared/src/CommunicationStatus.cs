@@ -14,6 +14,7 @@ namespace TalbeNia.Shared
         AbnormalInstallStatus,
         Idle,
         Started,
-        Stopped
+        Stopped,
+        ReplayFinished
     }
 }

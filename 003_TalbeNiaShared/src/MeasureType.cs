@@ -17,6 +17,8 @@ namespace TalbeNia.Shared
         tons,
         Enthalpy,
         Percent,
-        Watt
+        Watt,
+        MPa,
+        psia
     }
 }

@@ -24,5 +24,10 @@ namespace TalbeNia.Shared
             TargetAddress = target;
             Progress = progress;
         }
+
+        public SystemFeedbackArgs(string message, SystemFeedbackContext context)
+            : this(message, context, null, 0)
+        {
+        }
     }
 }

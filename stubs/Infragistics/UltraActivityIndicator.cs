@@ -1,28 +1,33 @@
-// Stand-in for Infragistics.Win.UltraActivityIndicator: a marquee progress bar on Windows Forms, holding only the
-// members the program calls. Not the vendor's code.
+// Stand-in for Infragistics.Win.UltraActivityIndicator, a marquee progress bar built on Windows Forms; only the members the program calls. Not the vendor's code.
 using System.Windows.Forms;
 
 namespace Infragistics.Win.UltraActivityIndicator
 {
-    public enum MarqueeAnimationStyle { Continuous, BounceBack }
+    public enum MarqueeAnimationStyle
+    {
+        Continuous, BounceBack
+    }
 
     public class UltraActivityIndicator : ProgressBar
     {
-        public UltraActivityIndicator() { Style = ProgressBarStyle.Marquee; }
+        public UltraActivityIndicator()
+        {
+            Style = ProgressBarStyle.Marquee;
+        }
 
         public MarqueeAnimationStyle MarqueeAnimationStyle { get; set; }
 
         public short AnimationSpeed
         {
-            get { return (short)MarqueeAnimationSpeed; }
-            set { MarqueeAnimationSpeed = value; }
+            get => (short)MarqueeAnimationSpeed;
+            set => MarqueeAnimationSpeed = value;
         }
 
         /// <summary>Runs the marquee while true; a stopped indicator stands still.</summary>
         public bool AnimationEnabled
         {
-            get { return Style == ProgressBarStyle.Marquee; }
-            set { Style = value ? ProgressBarStyle.Marquee : ProgressBarStyle.Blocks; }
+            get => Style == ProgressBarStyle.Marquee;
+            set => Style = value ? ProgressBarStyle.Marquee : ProgressBarStyle.Blocks;
         }
     }
 }

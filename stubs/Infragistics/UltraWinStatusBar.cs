@@ -1,66 +1,109 @@
-// Stand-in for Infragistics.Win.UltraWinStatusBar: a status bar on Windows Forms' StatusStrip, holding only the
-// members the program calls. Not the vendor's code.
+// Stand-in for Infragistics.Win.UltraWinStatusBar built on Windows Forms' StatusStrip; only the members the program calls. Not the vendor's code.
 using System;
 using System.Collections.ObjectModel;
+using System.ComponentModel;
 using System.Windows.Forms;
 
 namespace Infragistics.Win.UltraWinStatusBar
 {
-    public enum PanelSizingMode { Fixed, Automatic, Spring }
+    public enum PanelSizingMode
+    {
+        Automatic, Spring
+    }
 
-    public enum PanelStyle { Text, Button }
+    public enum PanelStyle
+    {
+        Text, Button
+    }
 
     public class PanelEventArgs : EventArgs
     {
-        public PanelEventArgs(UltraStatusPanel panel) { Panel = panel; }
-        public UltraStatusPanel Panel { get; private set; }
+        public PanelEventArgs(UltraStatusPanel panel)
+        {
+            Panel = panel;
+        }
+
+        public UltraStatusPanel Panel { get; }
     }
 
-    /// <summary>One panel of the bar, shown as a label or, with the Button style, as a clickable button.</summary>
+    /// <summary>One panel of the bar: a label or, with the Button style, a clickable button; it shows its Appearance's colours and image.</summary>
     public class UltraStatusPanel
     {
-        internal ToolStripItem Item;
+        private Appearance _appearance;
         private PanelStyle _style;
+        private PanelSizingMode _sizingMode;
 
-        public UltraStatusPanel() { Item = new ToolStripStatusLabel(); }
+        public UltraStatusPanel()
+        {
+            Item = new ToolStripStatusLabel();
+            Appearance = null;
+        }
+
+        internal ToolStripItem Item { get; private set; }
 
         public PanelStyle Style
         {
-            get { return _style; }
+            get => _style;
             set
             {
-                if (value == _style) return;
-                _style = value;
                 ToolStripItem old = Item;
+                _style = value;
                 Item = value == PanelStyle.Button ? (ToolStripItem)new ToolStripButton() : new ToolStripStatusLabel();
                 Item.Text = old.Text;
+                Item.Enabled = old.Enabled;
+                Item.ToolTipText = old.ToolTipText;
                 Item.Tag = this;
-                SizingMode = SizingMode;
+                SizingMode = _sizingMode;
+                Appearance = _appearance;
             }
         }
 
         public PanelSizingMode SizingMode
         {
-            get { return _sizingMode; }
+            get => _sizingMode;
             set
             {
                 _sizingMode = value;
                 ToolStripStatusLabel label = Item as ToolStripStatusLabel;
-                if (label != null) label.Spring = value == PanelSizingMode.Spring;
-                else Item.AutoSize = value != PanelSizingMode.Spring;
+                if (label != null)
+                {
+                    label.Spring = value == PanelSizingMode.Spring;
+                }
+                else
+                {
+                    Item.AutoSize = value != PanelSizingMode.Spring;
+                }
             }
         }
-        private PanelSizingMode _sizingMode = PanelSizingMode.Automatic;
 
-        public string Text { get { return Item.Text; } set { Item.Text = value; } }
+        public Appearance Appearance
+        {
+            get => _appearance;
+            set => Appearance.Swap(ref _appearance, value, (s, e) =>
+            {
+                Item.BackColor = _appearance.BackColor;
+                Item.ForeColor = _appearance.ForeColor;
+                Item.Image = _appearance.Image;
+            });
+        }
+
+        public string Text { get => Item.Text; set => Item.Text = value; }
+
+        public bool Enabled { get => Item.Enabled; set => Item.Enabled = value; }
+
+        public string ToolTipText { get => Item.ToolTipText; set => Item.ToolTipText = value; }
 
         public object Tag { get; set; }
     }
 
-    public class StatusPanelsCollection : Collection<UltraStatusPanel>
+    public class UltraStatusPanelsCollection : Collection<UltraStatusPanel>
     {
         private readonly UltraStatusBar _owner;
-        internal StatusPanelsCollection(UltraStatusBar owner) { _owner = owner; }
+
+        internal UltraStatusPanelsCollection(UltraStatusBar owner)
+        {
+            _owner = owner;
+        }
 
         protected override void InsertItem(int index, UltraStatusPanel item)
         {
@@ -77,37 +120,56 @@ namespace Infragistics.Win.UltraWinStatusBar
     }
 
     /// <summary>A bar of panels; a click on a Button-style panel raises ButtonClick with that panel.</summary>
-    public class UltraStatusBar : StatusStrip
+    public class UltraStatusBar : StatusStrip, ISupportInitialize
     {
-        public event EventHandler<PanelEventArgs> ButtonClick;
-
         public UltraStatusBar()
         {
-            Panels = new StatusPanelsCollection(this);
+            Panels = new UltraStatusPanelsCollection(this);
             SizingGrip = false;
+            ShowItemToolTips = true;
         }
 
-        public StatusPanelsCollection Panels { get; private set; }
+        public event EventHandler<PanelEventArgs> ButtonClick;
+
+        public UltraStatusPanelsCollection Panels { get; }
 
         /// <summary>The bar's padding as an object whose sides can be set one by one.</summary>
-        public new BarPadding Padding { get { return new BarPadding(this); } }
+        public new BarPadding Padding => new BarPadding(this);
 
         public class BarPadding
         {
             private readonly Control _bar;
-            internal BarPadding(Control bar) { _bar = bar; }
-            public int Top { get { return _bar.Padding.Top; } set { _bar.Padding = new Padding(Left, value, Right, Bottom); } }
-            public int Bottom { get { return _bar.Padding.Bottom; } set { _bar.Padding = new Padding(Left, Top, Right, value); } }
-            public int Left { get { return _bar.Padding.Left; } set { _bar.Padding = new Padding(value, Top, Right, Bottom); } }
-            public int Right { get { return _bar.Padding.Right; } set { _bar.Padding = new Padding(Left, Top, value, Bottom); } }
+
+            internal BarPadding(Control bar)
+            {
+                _bar = bar;
+            }
+
+            public int Top { get => _bar.Padding.Top; set => _bar.Padding = new Padding(Left, value, Right, Bottom); }
+
+            public int Bottom { get => _bar.Padding.Bottom; set => _bar.Padding = new Padding(Left, Top, Right, value); }
+
+            public int Left { get => _bar.Padding.Left; set => _bar.Padding = new Padding(value, Top, Right, Bottom); }
+
+            public int Right { get => _bar.Padding.Right; set => _bar.Padding = new Padding(Left, Top, value, Bottom); }
         }
 
         protected override void OnItemClicked(ToolStripItemClickedEventArgs e)
         {
             base.OnItemClicked(e);
             UltraStatusPanel panel = e.ClickedItem.Tag as UltraStatusPanel;
-            if (panel != null && panel.Style == PanelStyle.Button && ButtonClick != null)
-                ButtonClick(this, new PanelEventArgs(panel));
+            if (panel != null && panel.Style == PanelStyle.Button)
+            {
+                ButtonClick?.Invoke(this, new PanelEventArgs(panel));
+            }
+        }
+
+        void ISupportInitialize.BeginInit()
+        {
+        }
+
+        void ISupportInitialize.EndInit()
+        {
         }
     }
 }

@@ -1,6 +1,5 @@
 using System;
 using TalbeNia.Shared.NASA;
-using TalbeNia.Shared.CoSo;
 
 
 namespace TalbeNia.Service.EEPROM

@@ -169,7 +169,7 @@ namespace TalbeNia.Service.EEPROM
 		/// </summary>
 		public void StartOutdoorDownload()
 		{
-            NPacket packet = NPacket.Create(NAddress.ModuleBroadCast, NPacketType.REQUEST_ACK, NDataType.EEPROM, NMessageCode.EEPROM_PowerOFF, 1);
+            NPacket packet = NPacket.Create(NAddress.ModuleBroadCast, NPacketType.Download, NDataType.Request, NMessageCode.EEPROM_PowerOFF, 1);
             ServiceManager.CommunicationService.NSend(packet);
             count = 0;
         }
@@ -212,17 +212,17 @@ namespace TalbeNia.Service.EEPROM
 
             if (thisTask.IsRMCAddressChangeTask)
             {
-                packet = NPacket.Create(thisTask.Destination, NPacketType.REQUEST_ACK, NDataType.DOWNLOAD,
+                packet = NPacket.Create(thisTask.Destination, NPacketType.Download, NDataType.Request,
                     NMessageCode.EEPROM_AddressChangeRMC, 0xffff00 + thisTask.AddressToChange);
             }
             else if (thisTask.IsMCUAddressChangeTask)
             {
-                packet = NPacket.Create(thisTask.Destination, NPacketType.REQUEST_ACK, NDataType.DOWNLOAD,
+                packet = NPacket.Create(thisTask.Destination, NPacketType.Download, NDataType.Request,
                     NMessageCode.EEPROM_AddressChangeMCU, 0xffff00 + thisTask.AddressToChange);
             }
             else
             {
-                packet = NPacket.Create(thisTask.Destination, NPacketType.REQUEST_ACK, NDataType.DOWNLOAD,
+                packet = NPacket.Create(thisTask.Destination, NPacketType.Download, NDataType.Request,
                     NMessageCode.EEPROM_AddressChange, 0xffff00 + thisTask.AddressToChange);
             }
 
@@ -267,7 +267,7 @@ namespace TalbeNia.Service.EEPROM
             Debug.Assert (thisTask.Status == TaskStatus.Initial);
 
             NAddress SendPacketToWhat = NAddress.ModuleBroadCast;
-            NPacketType packType = NPacketType.REQUEST_ACK;
+            NPacketType packType = NPacketType.Download;
             // Direct communication addresses the tool itself and uses the to-self request type for
             // every packet of this task.
             if (thisTask.IsDirectComm)
@@ -276,7 +276,7 @@ namespace TalbeNia.Service.EEPROM
                 packType = NPacketType.REQUEST_ACK_TO_SELF;
             }
             // Download Mode
-            NPacket packet = NPacket.Create(thisTask.Destination, packType, NDataType.DOWNLOAD, NMessageCode.Download_Mode, NMessageCode.Download_Mode_Action_Download_Mode);
+            NPacket packet = NPacket.Create(thisTask.Destination, packType, NDataType.Request, NMessageCode.Download_Mode, NMessageCode.Download_Mode_Action_Download_Mode);
 
             packet.MessageSetList.Add(
                 new NMessageSet(NMessageCode.Download_Action_Code,
@@ -296,45 +296,45 @@ namespace TalbeNia.Service.EEPROM
                 // without further steps; earlier tasks just log and return.
                 if (dRetry == 0)
                 {
-                    _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("Fail to change download mode", SystemFeedbackContext.Message, thisTask.Destination, 0));
-                    NPacket p = NPacket.Create(SendPacketToWhat, packType, NDataType.EEPROM, NMessageCode.EEPROM_PowerOFF, 2);
+                    _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("Fail to change download mode", SystemFeedbackContext.Finished, thisTask.Destination, 0));
+                    NPacket p = NPacket.Create(SendPacketToWhat, packType, NDataType.Request, NMessageCode.EEPROM_PowerOFF, 2);
                     ServiceManager.CommunicationService.NSend(p);
                 }
                 else
                 {
-                    _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("Fail to change download mode", SystemFeedbackContext.LogOnly, thisTask.Destination, 0));
+                    _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("Fail to change download mode", SystemFeedbackContext.OnProcess, thisTask.Destination, 0));
                     return;
                 }
             }
             else
             {
                 // request crc pre check
-                _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("Start to download", SystemFeedbackContext.LogOnly, thisTask.Destination, 3));
+                _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("Start to download", SystemFeedbackContext.OnProcess, thisTask.Destination, 3));
                 ushort crc = _crcCalculator.ComputeChecksum(thisTask.Data);
                 // Pre-check payload: content type, data length high and low byte, CRC high and low
                 // byte; e.g. 300 bytes gives 0x01, 0x2C. Lengths above 65535 would be truncated.
                 byte[] crcMsg = new byte[5] { (byte)thisTask.ContentType,
                 (byte)(thisTask.Data.Length >> 8), (byte)(thisTask.Data.Length & 0xff),
                 (byte)(crc >> 8), (byte)(crc & 0xff) };
-                NPacket crcPktPrecheck = NPacket.Create(thisTask.Destination, packType, NDataType.DOWNLOAD, NMessageCode.Download_Pre_Check, crcMsg);
+                NPacket crcPktPrecheck = NPacket.Create(thisTask.Destination, packType, NDataType.Request, NMessageCode.Download_Pre_Check, crcMsg);
                 response = ServiceManager.CommunicationService.NSend(crcPktPrecheck);
 
                 if (response.State != CrpState.ACK)
                 {
                     if (dRetry == 0)
                     {
-                        _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("Fail to get CRC Pre-Check Ack", SystemFeedbackContext.Message, thisTask.Destination, 0));
-                        NPacket p = NPacket.Create(SendPacketToWhat, packType, NDataType.EEPROM, NMessageCode.EEPROM_PowerOFF, 2);
+                        _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("Fail to get CRC Pre-Check Ack", SystemFeedbackContext.Finished, thisTask.Destination, 0));
+                        NPacket p = NPacket.Create(SendPacketToWhat, packType, NDataType.Request, NMessageCode.EEPROM_PowerOFF, 2);
                         ServiceManager.CommunicationService.NSend(p);
                     }
                     else
                     {
-                        _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("Fail to get CRC Pre-Check Ack", SystemFeedbackContext.LogOnly, thisTask.Destination, 0));
+                        _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("Fail to get CRC Pre-Check Ack", SystemFeedbackContext.OnProcess, thisTask.Destination, 0));
                     }
                     return;
                 }
 
-                _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("Success to get CRC Pre-Check Ack", SystemFeedbackContext.LogOnly, thisTask.Destination, 6));
+                _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("Success to get CRC Pre-Check Ack", SystemFeedbackContext.OnProcess, thisTask.Destination, 6));
                 if (thisTask.ContentType == EepromContentType.DuctATFOption)
                 {
                     // Duct option data goes as one 40 byte segment then three of 24, covering 112
@@ -349,25 +349,25 @@ namespace TalbeNia.Service.EEPROM
                         }
 
                         byte[] data = GenerateDataMsgForDuct(startIndex, i, segmentSize, thisTask.Data);
-                        NPacket p = NPacket.Create(thisTask.Destination, packType, NDataType.DOWNLOAD, NMessageCode.Download_Data_Op300, data);
+                        NPacket p = NPacket.Create(thisTask.Destination, packType, NDataType.Request, NMessageCode.Download_Data_Op300, data);
                         response = ServiceManager.CommunicationService.NSend(p);
                         if (response.State != CrpState.ACK)
                         {
                             if (dRetry == 0)
                             {
-                                _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("Fail to get Data ACK", SystemFeedbackContext.Message, thisTask.Destination, 0));
-                                NPacket pe = NPacket.Create(SendPacketToWhat, packType, NDataType.EEPROM, NMessageCode.EEPROM_PowerOFF, 2);
+                                _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("Fail to get Data ACK", SystemFeedbackContext.Finished, thisTask.Destination, 0));
+                                NPacket pe = NPacket.Create(SendPacketToWhat, packType, NDataType.Request, NMessageCode.EEPROM_PowerOFF, 2);
                                 ServiceManager.CommunicationService.NSend(pe);
                             }
                             else
                             {
-                                _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("Fail to get Data ACK", SystemFeedbackContext.LogOnly, thisTask.Destination, 0));
+                                _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("Fail to get Data ACK", SystemFeedbackContext.OnProcess, thisTask.Destination, 0));
                             }
                             return;
                         }
                         else
                         {
-                            _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("On Downloading...", SystemFeedbackContext.LogOnly, thisTask.Destination,
+                            _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("On Downloading...", SystemFeedbackContext.OnProcess, thisTask.Destination,
                                    (int)((6) + (double)i / (double)4 * 82)));
                         }
 
@@ -382,25 +382,25 @@ namespace TalbeNia.Service.EEPROM
                     for (int i = 0; i < segmentCount; i++)
                     {
                         byte[] data = GenerateDataMsg(i, OPTION_SEGEMENT_SIZE, thisTask.Data);
-                        NPacket p = NPacket.Create(thisTask.Destination, packType, NDataType.DOWNLOAD, NMessageCode.Download_Data_Op300, data);
+                        NPacket p = NPacket.Create(thisTask.Destination, packType, NDataType.Request, NMessageCode.Download_Data_Op300, data);
                         response = ServiceManager.CommunicationService.NSend(p);
                         if (response.State != CrpState.ACK)
                         {
                             if (dRetry == 0)
                             {
-                                _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("Fail to get Data ACK", SystemFeedbackContext.Message, thisTask.Destination, 0));
-                                NPacket pe = NPacket.Create(SendPacketToWhat, packType, NDataType.EEPROM, NMessageCode.EEPROM_PowerOFF, 2);
+                                _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("Fail to get Data ACK", SystemFeedbackContext.Finished, thisTask.Destination, 0));
+                                NPacket pe = NPacket.Create(SendPacketToWhat, packType, NDataType.Request, NMessageCode.EEPROM_PowerOFF, 2);
                                 ServiceManager.CommunicationService.NSend(pe);
                             }
                             else
                             {
-                                _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("Fail to get Data ACK", SystemFeedbackContext.LogOnly, thisTask.Destination, 0));
+                                _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("Fail to get Data ACK", SystemFeedbackContext.OnProcess, thisTask.Destination, 0));
                             }
                             return;
                         }
                         else
                         {
-                            _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("On Downloading...", SystemFeedbackContext.LogOnly, thisTask.Destination,
+                            _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("On Downloading...", SystemFeedbackContext.OnProcess, thisTask.Destination,
                                    (int)((6) + (double)i / (double)segmentCount * 82)));
                         }
                     }
@@ -408,20 +408,20 @@ namespace TalbeNia.Service.EEPROM
 
                 // The same CRC message is sent as a READ; the unit must echo back all five bytes
                 // exactly for the write to count as matched.
-                NPacket crcPktWrite = NPacket.Create(thisTask.Destination, packType, NDataType.READ, NMessageCode.Download_Pre_Check, crcMsg);
+                NPacket crcPktWrite = NPacket.Create(thisTask.Destination, packType, NDataType.Read, NMessageCode.Download_Pre_Check, crcMsg);
                 response = ServiceManager.CommunicationService.NSend(crcPktWrite);
 
                 if (response.State != CrpState.ACK)
                 {
                     if (dRetry == 0)
                     {
-                        _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("Fail to get CRC data", SystemFeedbackContext.Message, thisTask.Destination, 0));
-                        NPacket p = NPacket.Create(SendPacketToWhat, packType, NDataType.EEPROM, NMessageCode.EEPROM_PowerOFF, 2);
+                        _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("Fail to get CRC data", SystemFeedbackContext.Finished, thisTask.Destination, 0));
+                        NPacket p = NPacket.Create(SendPacketToWhat, packType, NDataType.Request, NMessageCode.EEPROM_PowerOFF, 2);
                         ServiceManager.CommunicationService.NSend(p);
                     }
                     else
                     {
-                        _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("Fail to get CRC data", SystemFeedbackContext.LogOnly, thisTask.Destination, 0));
+                        _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("Fail to get CRC data", SystemFeedbackContext.OnProcess, thisTask.Destination, 0));
                     }
                     return;
                 }
@@ -431,38 +431,38 @@ namespace TalbeNia.Service.EEPROM
                 {
                     if (dRetry == 0)
                     {
-                        _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("CRC is not matched", SystemFeedbackContext.Message, thisTask.Destination, 0));
-                        NPacket p = NPacket.Create(SendPacketToWhat, packType, NDataType.EEPROM, NMessageCode.EEPROM_PowerOFF, 2);
+                        _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("CRC is not matched", SystemFeedbackContext.Finished, thisTask.Destination, 0));
+                        NPacket p = NPacket.Create(SendPacketToWhat, packType, NDataType.Request, NMessageCode.EEPROM_PowerOFF, 2);
                         ServiceManager.CommunicationService.NSend(p);
                     }
                     else
                     {
-                        _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("CRC is not matched", SystemFeedbackContext.LogOnly, thisTask.Destination, 0));
+                        _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("CRC is not matched", SystemFeedbackContext.OnProcess, thisTask.Destination, 0));
                     }
                     return;
                 }
                 else
                 {
-                    _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("CRC is matched", SystemFeedbackContext.LogOnly, thisTask.Destination, 91));
+                    _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("CRC is matched", SystemFeedbackContext.OnProcess, thisTask.Destination, 91));
                     int retry = 0;
                     // Polls the download status up to four times, one second apart, while the unit
                     // still reports download in progress.
                     while (true)
                     {
-                        NPacket PktDonwloadStatus = NPacket.Create(thisTask.Destination, packType, NDataType.DOWNLOAD, NMessageCode.Download_Action_Code, NMessageCode.Download_Action_Status_Code);
+                        NPacket PktDonwloadStatus = NPacket.Create(thisTask.Destination, packType, NDataType.Request, NMessageCode.Download_Action_Code, NMessageCode.Download_Action_Status_Code);
                         response = ServiceManager.CommunicationService.NSend(PktDonwloadStatus);
 
                         if (response.State != CrpState.ACK)
                         {
                             if (dRetry == 0)
                             {
-                                _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("Fail to get Download end ack", SystemFeedbackContext.Message, thisTask.Destination, 0));
-                                NPacket p = NPacket.Create(SendPacketToWhat, packType, NDataType.EEPROM, NMessageCode.EEPROM_PowerOFF, 2);
+                                _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("Fail to get Download end ack", SystemFeedbackContext.Finished, thisTask.Destination, 0));
+                                NPacket p = NPacket.Create(SendPacketToWhat, packType, NDataType.Request, NMessageCode.EEPROM_PowerOFF, 2);
                                 ServiceManager.CommunicationService.NSend(p);
                             }
                             else
                             {
-                                _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("Fail to get Download end ack", SystemFeedbackContext.LogOnly, thisTask.Destination, 0));
+                                _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("Fail to get Download end ack", SystemFeedbackContext.OnProcess, thisTask.Destination, 0));
                             }
                             return;
                         }
@@ -480,36 +480,36 @@ namespace TalbeNia.Service.EEPROM
                     {
                         if (dRetry == 0)
                         {
-                            _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("Fail to change to download end", SystemFeedbackContext.Message, thisTask.Destination, 0));
-                            NPacket p = NPacket.Create(SendPacketToWhat, packType, NDataType.EEPROM, NMessageCode.EEPROM_PowerOFF, 2);
+                            _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("Fail to change to download end", SystemFeedbackContext.Finished, thisTask.Destination, 0));
+                            NPacket p = NPacket.Create(SendPacketToWhat, packType, NDataType.Request, NMessageCode.EEPROM_PowerOFF, 2);
                             ServiceManager.CommunicationService.NSend(p);
                         }
                         else
                         {
-                            _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("Fail to change to download end", SystemFeedbackContext.LogOnly, thisTask.Destination, 0));
+                            _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("Fail to change to download end", SystemFeedbackContext.OnProcess, thisTask.Destination, 0));
                         }
                     }
                     else
                     {
-                        _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("Ready to download end", SystemFeedbackContext.LogOnly, thisTask.Destination, 94));
+                        _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("Ready to download end", SystemFeedbackContext.OnProcess, thisTask.Destination, 94));
                         if (thisTask.ShouldReset)
                         {
-                            NPacket resetPacket = NPacket.Create(thisTask.Destination, packType, NDataType.DOWNLOAD, NMessageCode.Download_Mode, NMessageCode.Download_Mode_Action_Reset);
+                            NPacket resetPacket = NPacket.Create(thisTask.Destination, packType, NDataType.Request, NMessageCode.Download_Mode, NMessageCode.Download_Mode_Action_Reset);
                             // Sent once without retry and its response is ignored, since the unit
                             // restarts on reset.
                             resetPacket.Command.IsTryOnce = true;
                             ServiceManager.CommunicationService.NSend(resetPacket);
-                            _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("Device Reset", SystemFeedbackContext.LogOnly, thisTask.Destination, 94));
+                            _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("Device Reset", SystemFeedbackContext.OnProcess, thisTask.Destination, 94));
                         }
                         if (dRetry == 0)
                         {
-                            NPacket p = NPacket.Create(SendPacketToWhat, packType, NDataType.EEPROM, NMessageCode.EEPROM_PowerOFF, 2);
+                            NPacket p = NPacket.Create(SendPacketToWhat, packType, NDataType.Request, NMessageCode.EEPROM_PowerOFF, 2);
                             ServiceManager.CommunicationService.NSend(p);
-                            _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("Download Success", SystemFeedbackContext.Message, thisTask.Destination, 100));
+                            _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("Download Success", SystemFeedbackContext.Finished, thisTask.Destination, 100));
                         }
                         else
                         {
-                            _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("Download Success", SystemFeedbackContext.LogOnly, thisTask.Destination, 100));
+                            _queueWorkerThread.ReportProgress(0, new SystemFeedbackArgs("Download Success", SystemFeedbackContext.OnProcess, thisTask.Destination, 100));
                         }
                     }
                 }
@@ -608,7 +608,7 @@ namespace TalbeNia.Service.EEPROM
         public void ResetUnit (NAddress nAddress)
         {
             NPacket resetPacket = NPacket.Create (nAddress,
-                NPacketType.REQUEST_ACK, NDataType.DOWNLOAD, NMessageCode.EEPROM_StandbyControl, 1);
+                NPacketType.Download, NDataType.Request, NMessageCode.EEPROM_StandbyControl, 1);
             CrpResult response = ServiceManager.CommunicationService.NSend (resetPacket);
         }
     }

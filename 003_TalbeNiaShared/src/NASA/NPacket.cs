@@ -282,6 +282,11 @@ namespace TalbeNia.Shared.NASA
             return packet;
         }
 
+        public static NPacket Create(NAddress da, NPacketType pt, NDataType dt, UInt16 msgNumber)
+        {
+            return CreatePartialPacket(da, pt, dt, msgNumber);
+        }
+
         private static NPacket CreatePartialPacket(NAddress da, NPacketType pt, NDataType dt, UInt16 msgNumber)
         {
             NPacket packet = new NPacket();

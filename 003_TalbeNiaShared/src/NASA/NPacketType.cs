@@ -10,6 +10,7 @@ namespace TalbeNia.Shared.NASA
         Gathering = 0X02,
         Install = 0X03,
         Download = 0X04,
-        Response = 0X05
+        Response = 0X05,
+        REQUEST_ACK_TO_SELF = 0X06
     }
 }
