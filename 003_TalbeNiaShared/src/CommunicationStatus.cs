@@ -15,6 +15,7 @@ namespace TalbeNia.Shared
         Idle,
         Started,
         Stopped,
-        ReplayFinished
+        ReplayFinished,
+        Disablize
     }
 }

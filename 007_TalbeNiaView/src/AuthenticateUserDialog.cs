@@ -103,7 +103,7 @@ namespace TalbeNia.View
 
             volumeSerial = TalbeNia.Shared.UserAuthentication.GetVolumeSerial("C");
 
-            uint encrypted = TalbeNia.Shared.UserAuthentication.EncryptByTripleXor(volumeSerial, TalbeNia.Shared.CRYPTO_METHOD.XOR_1);
+            uint encrypted = TalbeNia.Shared.UserAuthentication.EncryptByTripleXor(volumeSerial, TalbeNia.Shared.CRYPTO_METHOD.PC_ENCRYPT);
         }
 
         /// <summary>
@@ -119,7 +119,7 @@ namespace TalbeNia.View
             {
                 try
                 {
-                    uint encrypted = TalbeNia.Shared.UserAuthentication.EncryptByTripleXor(volumeSerial, TalbeNia.Shared.CRYPTO_METHOD.XOR_3);
+                    uint encrypted = TalbeNia.Shared.UserAuthentication.EncryptByTripleXor(volumeSerial, TalbeNia.Shared.CRYPTO_METHOD.PC_ENCRYPT);
                     string keyString = String.Format("{0,8:X8}", encrypted);
                     SetUserKeyRegistry("Software\\S-NET pro2\\SetInfo", keyString);
 

@@ -10,7 +10,6 @@ using TalbeNia.Communicator.NASA;
 using TalbeNia.Service;
 using TalbeNia.Shared;
 using TalbeNia.Shared.NASA;
-using TalbeNia.Shared.Util;
 using Infragistics.Win.UltraWinListView;
 using System.Diagnostics;
 
@@ -242,7 +241,7 @@ namespace TalbeNia.View
 
                 DeviceUpdateItemInfo targetFInfo = new DeviceUpdateItemInfo();
                 targetFInfo.Address = address;
-                targetFInfo.Status = DeviceUpdateItemInfo.DownloadStatus.Waiting;
+                targetFInfo.Status = DeviceUpdateItemInfo.DownloadStatus.Processing;
 
 
                 targetAddressList.Add(targetFInfo);
@@ -275,7 +274,7 @@ namespace TalbeNia.View
             // Moves outdoor units whose SetAddress is 0 to the end of the list, so they are passed
             // to the update service after the other outdoor units.
             for(int i=0;i<targetAddressList.Count;i++){
-                if( (targetAddressList[i].Address.Class == NAddress.AddressClass.OutdoorUnit) &&
+                if( (targetAddressList[i].Address.Class == NAddress.AddressClass.Outdoor) &&
                     (targetAddressList[i].Address.SetAddress == 0)) {
                         DeviceUpdateItemInfo tmpDUII = targetAddressList[i];
                         targetAddressList.RemoveAt(i);
@@ -317,7 +316,7 @@ namespace TalbeNia.View
                     // whole check returns false, and the selection is then treated as mixed.
                     while (true)
                     {
-                        NPacket request = NPacket.Create(address, NPacketType.Command, NDataType.Structure,
+                        NPacket request = NPacket.Create(address, NPacketType.Normal, NDataType.Write,
                                                         (ushort)0x0608, new byte[10]);
 
                         request.SkipPreamble = true;
@@ -367,7 +366,7 @@ namespace TalbeNia.View
             foreach (DeviceUpdateItemInfo item in targetAddressList)
             {
                 NAddress address = item.Address;
-                NPacket request = NPacket.Create(address, NPacketType.Command, NDataType.Structure, (ushort)0x0447, 0);
+                NPacket request = NPacket.Create(address, NPacketType.Normal, NDataType.Write, (ushort)0x0447, 0);
 
                 request.SkipPreamble = true;
                 CrpResult result = ServiceManager.CommunicationService.NSend(request);
@@ -417,8 +416,8 @@ namespace TalbeNia.View
             // Adds a device that is discovered while the dialog is open. It is added only when it
             // matches the selected type and is on the channel of the selected control unit. It is
             // added unchecked and without a duplicate warning.
-            if ((_uiDeviceTypeCombo.SelectedIndex == 0 && e.Device.Address.Class == NAddress.AddressClass.IndoorUnit) ||
-                (_uiDeviceTypeCombo.SelectedIndex == 1 && e.Device.Address.Class == NAddress.AddressClass.OutdoorUnit) ||
+            if ((_uiDeviceTypeCombo.SelectedIndex == 0 && e.Device.Address.Class == NAddress.AddressClass.Indoor) ||
+                (_uiDeviceTypeCombo.SelectedIndex == 1 && e.Device.Address.Class == NAddress.AddressClass.Outdoor) ||
                 (_uiDeviceTypeCombo.SelectedIndex == 2 && e.Device.Address.Class == NAddress.AddressClass.MCU) ||
                 (_uiDeviceTypeCombo.SelectedIndex == 3 && e.Device.Address.Class == NAddress.AddressClass.OnOffController) ||
                 (_uiDeviceTypeCombo.SelectedIndex == 4 && e.Device.Address.Class == NAddress.AddressClass.PIM) ||
@@ -462,8 +461,8 @@ namespace TalbeNia.View
                     _uiMessageLabel.Text = LocalText.GetInstance().GetDomainText("MSGFormatMismatch");
                     return;
                 }
-                if ((_uiDeviceTypeCombo.SelectedIndex == 0 && address.Class != NAddress.AddressClass.IndoorUnit) ||
-                    (_uiDeviceTypeCombo.SelectedIndex == 1 && address.Class != NAddress.AddressClass.OutdoorUnit) ||
+                if ((_uiDeviceTypeCombo.SelectedIndex == 0 && address.Class != NAddress.AddressClass.Indoor) ||
+                    (_uiDeviceTypeCombo.SelectedIndex == 1 && address.Class != NAddress.AddressClass.Outdoor) ||
                     (_uiDeviceTypeCombo.SelectedIndex == 2 && address.Class != NAddress.AddressClass.MCU) ||
                     (_uiDeviceTypeCombo.SelectedIndex == 3 && address.Class != NAddress.AddressClass.OnOffController) ||
                     (_uiDeviceTypeCombo.SelectedIndex == 4 && address.Class != NAddress.AddressClass.PIM) ||
@@ -571,10 +570,10 @@ namespace TalbeNia.View
             switch (_uiDeviceTypeCombo.SelectedIndex)
             {
                 case 0:
-                    deviceList = ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.IndoorUnit);
+                    deviceList = ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.Indoor);
                     break;
                 case 1:
-                    deviceList = ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.OutdoorUnit);
+                    deviceList = ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.Outdoor);
                     break;
                 case 2:
                     deviceList = ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.MCU);
@@ -738,8 +737,8 @@ namespace TalbeNia.View
                 if (myBook.Sheets[0].GetCell(i, 1).Value != null)
                 {
                     NAddress address = NAddress.Parse(myBook.Sheets[0].GetCell(i, 1).Text, false);
-                    if ((_uiDeviceTypeCombo.SelectedIndex == 0 && address.Class != NAddress.AddressClass.IndoorUnit) ||
-                        (_uiDeviceTypeCombo.SelectedIndex == 1 && address.Class != NAddress.AddressClass.OutdoorUnit) ||
+                    if ((_uiDeviceTypeCombo.SelectedIndex == 0 && address.Class != NAddress.AddressClass.Indoor) ||
+                        (_uiDeviceTypeCombo.SelectedIndex == 1 && address.Class != NAddress.AddressClass.Outdoor) ||
                         (_uiDeviceTypeCombo.SelectedIndex == 2 && address.Class != NAddress.AddressClass.MCU) ||
                         (_uiDeviceTypeCombo.SelectedIndex == 3 && address.Class != NAddress.AddressClass.OnOffController) ||
                         (_uiDeviceTypeCombo.SelectedIndex == 4 && address.Class != NAddress.AddressClass.PIM) ||

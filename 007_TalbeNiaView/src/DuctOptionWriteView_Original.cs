@@ -40,7 +40,7 @@ namespace TalbeNia.View
             // The write button starts disabled, because no option file has been loaded yet.
             EnterState(State.Initial);
 
-            List<DeviceUnit> temp = ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.DuctStar);
+            List<DeviceUnit> temp = ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.Indoor);
 
             // The feedback and device-added handlers are subscribed before the units already found
             // are listed.
@@ -72,7 +72,7 @@ namespace TalbeNia.View
             }
 
             // An EEPROMLoad feedback ends the processing state and makes the form usable again.
-            if (e != null && e.Context == SystemFeedbackContext.EEPROMLoad)
+            if (e != null && e.Context == SystemFeedbackContext.Finished)
             {
                 EnterState(DuctOptionWriteView.State.FileOpened);
             }
@@ -210,7 +210,7 @@ namespace TalbeNia.View
 
         private void DeviceUnitService_DeviceAdded(object sender, DeviceAddedEventArgs e)
         {
-            if (e.Device.Address.Class == NAddress.AddressClass.DuctStar)
+            if (e.Device.Address.Class == NAddress.AddressClass.Indoor)
             {
                 // Only units on the same channel as the currently selected control unit are added.
                 if (e.Device.Address.Channel == ServiceManager.ControlLayerService.SelectedControlUnit.Address.Channel)
@@ -520,7 +520,7 @@ namespace TalbeNia.View
                         NAddress addr = temp.Tag as NAddress;
                         // Each checked unit gets its own task carrying the same packed option
                         // bytes. OptionData returns a new array on every read.
-                        EEPROMWriteTask writeTask = new EEPROMWriteTask(addr, EepromContentType.DuctOptionData, this.OptionData);
+                        EEPROMWriteTask writeTask = new EEPROMWriteTask(addr, EepromContentType.DuctATFOption, this.OptionData);
                         // Each unit is asked to reset after the write.
                         writeTask.ShouldReset = true;
                         ServiceManager.EEPROMWriteService.PushTask(writeTask);

@@ -32,7 +32,7 @@ namespace TalbeNia.View
             languageResource();
             ehsType = "EhsMono";
 
-            List<DeviceUnit> indoorUnits = ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.InDoor, ehsType);
+            List<DeviceUnit> indoorUnits = ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.Indoor, ehsType);
 
             if (indoorUnits.Count == 0)
             {
@@ -58,7 +58,7 @@ namespace TalbeNia.View
             languageResource();
             this.ehsType = ehsType;
 
-            List<DeviceUnit> indoorUnits = ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.InDoor, ehsType);
+            List<DeviceUnit> indoorUnits = ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.Indoor, ehsType);
 
             if (indoorUnits.Count == 0)
             {
@@ -85,7 +85,7 @@ namespace TalbeNia.View
         {
             // Querying again on each click picks up a unit found after the dialog opened. An empty
             // result keeps whatever unit was stored before.
-            List<DeviceUnit> indoorUnits = ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.InDoor, ehsType);
+            List<DeviceUnit> indoorUnits = ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.Indoor, ehsType);
             foreach (DeviceUnit unit in indoorUnits)
             {
                 indoorUnit = unit;
@@ -134,7 +134,7 @@ namespace TalbeNia.View
 
         private void btn_Write_Click(object sender, EventArgs e)
         {
-            List<DeviceUnit> indoorUnits = ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.InDoor, ehsType);
+            List<DeviceUnit> indoorUnits = ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.Indoor, ehsType);
             foreach (DeviceUnit unit in indoorUnits)
             {
                 indoorUnit = unit;

@@ -52,11 +52,11 @@ namespace TalbeNia.View
             // MonoSplit takes 115–116, TDM takes exactly 117, HYDRO00 takes 110–119 and HYDRO01
             // takes 120–129. Units that have not yet reported that value are skipped.
             var deviceUnits = new List<DeviceUnit>();
-            if (type == EHSEvents.MonoSplit)
+            if (type == EHSEvents.ExportAllMonoFsv)
             {
                 foreach (var du in ServiceManager.ControlLayerService.SelectedControlUnit.DeviceUnits)
                 {
-                    if (du.Value.Address.Class == NAddress.AddressClass.EHSOutdoorUnit)
+                    if (du.Value.Address.Class == NAddress.AddressClass.Indoor)
                     {
                         if (!du.Value.DataEntities.ContainsKey("VAR_in_model_information"))
                             continue;
@@ -70,11 +70,11 @@ namespace TalbeNia.View
                     }
                 }
             }
-            else if(type == EHSEvents.TDM)
+            else if(type == EHSEvents.ExportAllTdmFsv)
             {
                 foreach (var du in ServiceManager.ControlLayerService.SelectedControlUnit.DeviceUnits)
                 {
-                    if (du.Value.Address.Class == NAddress.AddressClass.EHSOutdoorUnit)
+                    if (du.Value.Address.Class == NAddress.AddressClass.Indoor)
                     {
                         if (!du.Value.DataEntities.ContainsKey("VAR_in_model_information"))
                             continue;
@@ -88,11 +88,11 @@ namespace TalbeNia.View
                     }
                 }
             }
-            else if (type == EHSEvents.HYDRO00)
+            else if (type == EHSEvents.ExportAllLtFsv)
             {
                 foreach (var du in ServiceManager.ControlLayerService.SelectedControlUnit.DeviceUnits)
                 {
-                    if (du.Value.Address.Class == NAddress.AddressClass.EHSOutdoorUnit)
+                    if (du.Value.Address.Class == NAddress.AddressClass.Indoor)
                     {
                         if (!du.Value.DataEntities.ContainsKey("VAR_in_model_information"))
                             continue;
@@ -106,11 +106,11 @@ namespace TalbeNia.View
                     }
                 }
             }
-            else if (type == EHSEvents.HYDRO01)
+            else if (type == EHSEvents.ExportAllHtFsv)
             {
                 foreach (var du in ServiceManager.ControlLayerService.SelectedControlUnit.DeviceUnits)
                 {
-                    if (du.Value.Address.Class == NAddress.AddressClass.EHSOutdoorUnit)
+                    if (du.Value.Address.Class == NAddress.AddressClass.Indoor)
                     {
                         if (!du.Value.DataEntities.ContainsKey("VAR_in_model_information"))
                             continue;
@@ -177,13 +177,13 @@ namespace TalbeNia.View
             // Picks the display frame whose gadgets hold the field settings for the chosen family.
             // Any other type leaves the id empty, so no frame matches and no cells are filled.
             string frameId = string.Empty;
-            if (EHSType == EHSEvents.HYDRO01)
+            if (EHSType == EHSEvents.ExportAllHtFsv)
                 frameId = "ID_HYDRO_HT_FSV";
-            else if (EHSType == EHSEvents.HYDRO00)
+            else if (EHSType == EHSEvents.ExportAllLtFsv)
                 frameId = "ID_HYDRO_LT_FSV";
-            else if (EHSType == EHSEvents.MonoSplit)
+            else if (EHSType == EHSEvents.ExportAllMonoFsv)
                 frameId = "ID_EHS_Mono_Split_FSV";
-            else if (EHSType == EHSEvents.TDM)
+            else if (EHSType == EHSEvents.ExportAllTdmFsv)
                 frameId = "ID_EHS_TDM_PLUS_FSV";
 
 

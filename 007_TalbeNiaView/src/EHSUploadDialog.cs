@@ -58,12 +58,12 @@ namespace TalbeNia.View
             // The branches differ only in the accepted model_information range (inclusive):
             // 115–116, 117 only, 110–119, 120–129. Because 110–119 covers 115–117, one unit can
             // appear under more than one type.
-            if (type == EHSEvents.EWPInfoDownload)
+            if (type == EHSEvents.ImportAllMonoFsv)
             {
                 foreach (KeyValuePair<int, DeviceUnit> device in ServiceManager.ControlLayerService.SelectedControlUnit.DeviceUnits)
                 {
                     KeyValuePair<int, DeviceUnit> devicepair = device;
-                    if (devicepair.Value.Address.Class == (TalbeNia.Shared.NASA.NAddress.AddressClass.FUJITSU))
+                    if (devicepair.Value.Address.Class == (TalbeNia.Shared.NASA.NAddress.AddressClass.Indoor))
                     {
                         if (devicepair.Value.DataEntities.ContainsKey("VAR_in_model_information"))
                         {
@@ -75,12 +75,12 @@ namespace TalbeNia.View
                     }
                 }
             }
-            else if (type == EHSEvents.MonoBathroomPanelInfoDownload)
+            else if (type == EHSEvents.ImportAllTdmFsv)
             {
                 foreach (KeyValuePair<int, DeviceUnit> device in ServiceManager.ControlLayerService.SelectedControlUnit.DeviceUnits)
                 {
                     KeyValuePair<int, DeviceUnit> devicepair = device;
-                    if (devicepair.Value.Address.Class == (TalbeNia.Shared.NASA.NAddress.AddressClass.FUJITSU))
+                    if (devicepair.Value.Address.Class == (TalbeNia.Shared.NASA.NAddress.AddressClass.Indoor))
                     {
                         if (devicepair.Value.DataEntities.ContainsKey("VAR_in_model_information"))
                         {
@@ -92,12 +92,12 @@ namespace TalbeNia.View
                     }
                 }
             }
-            else if (type == EHSEvents.EHSHydroLTInfoDownload)
+            else if (type == EHSEvents.ImportAllLtFsv)
             {
                 foreach (KeyValuePair<int, DeviceUnit> device in ServiceManager.ControlLayerService.SelectedControlUnit.DeviceUnits)
                 {
                     KeyValuePair<int, DeviceUnit> devicepair = device;
-                    if (devicepair.Value.Address.Class == (TalbeNia.Shared.NASA.NAddress.AddressClass.FUJITSU))
+                    if (devicepair.Value.Address.Class == (TalbeNia.Shared.NASA.NAddress.AddressClass.Indoor))
                     {
                         if (devicepair.Value.DataEntities.ContainsKey("VAR_in_model_information"))
                         {
@@ -110,12 +110,12 @@ namespace TalbeNia.View
                     }
                 }
             }
-            else if (type == EHSEvents.EHSHydroHTInfoDownload)
+            else if (type == EHSEvents.ImportAllHtFsv)
             {
                 foreach (KeyValuePair<int, DeviceUnit> device in ServiceManager.ControlLayerService.SelectedControlUnit.DeviceUnits)
                 {
                     KeyValuePair<int, DeviceUnit> devicepair = device;
-                    if (devicepair.Value.Address.Class == (TalbeNia.Shared.NASA.NAddress.AddressClass.FUJITSU))
+                    if (devicepair.Value.Address.Class == (TalbeNia.Shared.NASA.NAddress.AddressClass.Indoor))
                     {
                         if (devicepair.Value.DataEntities.ContainsKey("VAR_in_model_information"))
                         {
@@ -209,13 +209,13 @@ namespace TalbeNia.View
             }
             string frameid = string.Empty;
             // If no frame in DisplayService.Frames has this ID, the loops below send nothing.
-            if (this.EHSType == EHSEvents.EHSHydroHTInfoDownload)
+            if (this.EHSType == EHSEvents.ImportAllHtFsv)
                 frameid = "ID_HYDRO_HT_FSV";
-            else if (this.EHSType == EHSEvents.EHSHydroLTInfoDownload)
+            else if (this.EHSType == EHSEvents.ImportAllLtFsv)
                 frameid = "ID_HYDRO_LT_FSV";
-            else if (this.EHSType == EHSEvents.EWPInfoDownload)
+            else if (this.EHSType == EHSEvents.ImportAllMonoFsv)
                 frameid = "ID_EHS_Mono_Split_FSV";
-            else if (this.EHSType == EHSEvents.MonoBathroomPanelInfoDownload)
+            else if (this.EHSType == EHSEvents.ImportAllTdmFsv)
                 frameid = "ID_EHS_TDM_PLUS_FSV";
             XmlDocument xmlDoc = new XmlDocument();
             C1XLBook workingBookNew = new C1XLBook();
@@ -235,7 +235,7 @@ namespace TalbeNia.View
             {
                 // Reset per device so every selected unit gets the same values from the first row.
                 lstcount = 0;
-                NPacket Pkt = NPacket.Create(myDevice.Address, NPacketType.NOTIFICATION_REQUEST, NDataType.STRUCT);
+                NPacket Pkt = NPacket.Create(myDevice.Address, NPacketType.Normal, NDataType.Write);
                 foreach (GadgetFrame myFrame in ServiceManager.DisplayService.Frames)
                 {
                     if (myFrame.ID == frameid)

@@ -5,7 +5,6 @@ using System.Windows.Forms;
 using TalbeNia.Shared;
 using TalbeNia.Shared.NASA;
 using TalbeNia.Service;
-using TalbeNia.Service.Logging;
 using TalbeNia.Communicator.NASA;
 
 namespace TalbeNia.View
@@ -36,7 +35,7 @@ namespace TalbeNia.View
             // The columns must exist before any row is created, because the subitems are built
             // from the column names.
             this.SetupIndoorListView();
-            List<DeviceUnit> indoorUnits = ServiceManager.DeviceUnitService.FindDeviceUnits((NAddress.AddressClass)AddressClass.Indoor32);
+            List<DeviceUnit> indoorUnits = ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.Indoor);
             foreach (DeviceUnit indoorUnit in indoorUnits)
             {
                 // Dictionary.Add throws if two units share an address key.
@@ -299,7 +298,7 @@ namespace TalbeNia.View
         {
             // Only indoor units on the channel of the selected control unit are taken. This method
             // checks the channel, while Initialize lists every indoor unit it finds.
-            if (e.Device.Address.Class == (NAddress.AddressClass)AddressClass.Indoor32 && e.Device.Address.Channel == ServiceManager.ControlLayerService.SelectedControlUnit.Address.Channel)
+            if (e.Device.Address.Class == NAddress.AddressClass.Indoor && e.Device.Address.Channel == ServiceManager.ControlLayerService.SelectedControlUnit.Address.Channel)
             {
                 // A duplicate key is ignored, so the EntityUpdated handler is attached at most
                 // once per unit from here.
@@ -479,7 +478,7 @@ namespace TalbeNia.View
                 // enable flag in the low byte, time/10 in the next byte, temperature*10 above
                 // those. Example: 25 °C for 120 min gives 0x00FA0000 + 0x0C00 + 1 = 0x00FA0C01.
                 calTemp = forAllowValue + settingTime + settingTemp;
-                packet = NPacket.Create(nAddress, NPacketType.Read, NDataType.ByteArray, (UInt16)0x441F, calTemp);
+                packet = NPacket.Create(nAddress, NPacketType.Normal, NDataType.Write, (UInt16)0x441F, calTemp);
                 result = ServiceManager.CommunicationService.NSend(packet);
 
                 // A failure is reported per unit, so several checked units can produce several
@@ -493,7 +492,7 @@ namespace TalbeNia.View
             {
                 // To disable, the low byte is 0x00 and the other three bytes are 0xFF, so the time
                 // and temperature fields are not taken from the text boxes.
-                npacket = NPacket.CreatePartialPacket(nAddress, NPacketType.Read, NDataType.ByteArray, (UInt16)0x441F, new byte[] {0x00, 0xFF, 0xFF, 0xFF});
+                npacket = NPacket.CreatePartialPacket(nAddress, NPacketType.Normal, NDataType.Write, (UInt16)0x441F, new byte[] {0x00, 0xFF, 0xFF, 0xFF});
                 result2 = ServiceManager.CommunicationService.NSend(npacket);
 
                 if (result2.State != CrpState.Completed)
@@ -701,7 +700,7 @@ namespace TalbeNia.View
                 calTemp = forAllowValue + settingTime + settingTemp;
                 // The heat setting uses its own code, 0x4420, with the same value layout as
                 // cooling's 0x441F.
-                packet = NPacket.Create(nAddress, NPacketType.Read, NDataType.ByteArray, (UInt16)0x4420, calTemp);
+                packet = NPacket.Create(nAddress, NPacketType.Normal, NDataType.Write, (UInt16)0x4420, calTemp);
                 result = ServiceManager.CommunicationService.NSend(packet);
 
                 if (result.State != CrpState.Completed)
@@ -712,7 +711,7 @@ namespace TalbeNia.View
             else    //not allow for use
             {
                 // Disables heating with the same fixed bytes as the cool tab.
-                npacket = NPacket.CreatePartialPacket(nAddress, NPacketType.Read, NDataType.ByteArray, (UInt16)0x4420, new byte[] { 0x00, 0xFF, 0xFF, 0xFF });
+                npacket = NPacket.CreatePartialPacket(nAddress, NPacketType.Normal, NDataType.Write, (UInt16)0x4420, new byte[] { 0x00, 0xFF, 0xFF, 0xFF });
                 result2 = ServiceManager.CommunicationService.NSend(npacket);
 
                 if (result2.State != CrpState.Completed)

@@ -144,7 +144,7 @@ namespace TalbeNia.View
             }
             // The packet goes to the last matching outdoor unit found in the loop. Value 0x02
             // selects the test run on this message.
-            NPacket packet = NPacket.Create(deviceunit.Address, NPacketType.Control, NDataType.Binary, 0x8081, 0x02);
+            NPacket packet = NPacket.Create(deviceunit.Address, NPacketType.Normal, NDataType.Write, 0x8081, 0x02);
             var result = ServiceManager.CommunicationService.NSend(packet);
             // The dialog closes only when the send completes; on failure it stays open so the
             // technician can retry.
@@ -205,7 +205,7 @@ namespace TalbeNia.View
                 }
             }
             // Same message as the test run, but with value 0x03.
-            NPacket packet = NPacket.Create(deviceunit.Address, NPacketType.Control, NDataType.Binary, 0x8081, 0x03);
+            NPacket packet = NPacket.Create(deviceunit.Address, NPacketType.Normal, NDataType.Write, 0x8081, 0x03);
             var result = ServiceManager.CommunicationService.NSend(packet);
             if (result.State.Equals(Communicator.NASA.CrpState.Completed))
             {

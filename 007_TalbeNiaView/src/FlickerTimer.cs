@@ -16,11 +16,13 @@ namespace TalbeNia.View
         {
             add
             {
+                if (s_FlickerToggled == null) Start();
                 s_FlickerToggled += value;
             }
             remove
             {
                 s_FlickerToggled -= value;
+                if (s_FlickerToggled == null) Stop();
             }
         }
 

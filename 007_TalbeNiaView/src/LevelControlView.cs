@@ -29,7 +29,7 @@ namespace TalbeNia.View
         public LevelControlView()
         {
             InitializeComponent();
-            ActiveForm.Text = LocalText.GetInstance().GetDomainText("CntrlLvlCMDPriority");
+            Text = LocalText.GetInstance().GetDomainText("CntrlLvlCMDPriority");
             ultraLabel1.Text = LocalText.GetInstance().GetDomainText("HWTestViewSelectedIndoor");
             ultraLabel17.Text = LocalText.GetInstance().GetDomainText("CntrlLvlLevelValue");
             ultraLabel8.Text = LocalText.GetInstance().GetDomainText("CntrlLvlCmdLevel");
@@ -64,14 +64,13 @@ namespace TalbeNia.View
             _uiApplyContactControlButton.Text = LocalText.GetInstance().GetDomainText("HWTestViewApply");
             _uiApplyKeyOperationButton.Text = LocalText.GetInstance().GetDomainText("HWTestViewApply");
             Close.Text = LocalText.GetInstance().GetDomainText("UARTMSGClose");
-            ActiveForm.Text = LocalText.GetInstance().GetDomainText("");
 
             // Only indoor units go into the selection list. The class is checked again per unit,
             // so anything else the search returns is skipped.
-            List<DeviceUnit> foundDeviceUnits = ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.indoor);
+            List<DeviceUnit> foundDeviceUnits = ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.Indoor);
             foreach (DeviceUnit unit in foundDeviceUnits)
             {
-                if (unit.Address.Class == NAddress.AddressClass.indoor)
+                if (unit.Address.Class == NAddress.AddressClass.Indoor)
                 {
                     SelectedIndoor selectedUnit = new SelectedIndoor(unit.Address);
                     _foundIndoorUnits.Add(unit.Address.Key, selectedUnit);
@@ -100,11 +99,11 @@ namespace TalbeNia.View
 
             if (result == DialogResult.Yes)
             {
-                e.UserChoice = UserChoiceInException.Confirmed;
+                e.UserChoice = UserChoiceInException.Continue;
             }
             else
             {
-                e.UserChoice = UserChoiceInException.Rejected;
+                e.UserChoice = UserChoiceInException.Cancel;
             }
         }
 
@@ -299,7 +298,7 @@ namespace TalbeNia.View
             // sent.
             if (sendingButton == _uiApplyOutdoorButton)
             {
-                List<DeviceUnit> allOuts = ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.outdoor, "Main");
+                List<DeviceUnit> allOuts = ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.Outdoor, "Main");
                 if (0 == allOuts.Count)
                 {
                     return;
@@ -314,8 +313,8 @@ namespace TalbeNia.View
 
                 NPacket packet =
                             NPacket.Create(outdoor.Address,
-                                             NPacketType.SetGet,
-                                             NDataType.C4V4,
+                                             NPacketType.Normal,
+                                             NDataType.Write,
                                              (ushort)EEPROM_DATA.LVAR_AD_INSTALL_LEVEL_OPERATION_MODE_ONLY,
                                              data);
                 ServiceManager.CommunicationService.NSend(packet);
@@ -341,8 +340,8 @@ namespace TalbeNia.View
 
                     NPacket packet =
                             NPacket.Create(selectedUnit.Address,
-                                            NPacketType.SetGet,
-                                            NDataType.C4V4,
+                                            NPacketType.Normal,
+                                            NDataType.Write,
                                             (ushort) EEPROM_DATA.LVAR_AD_INSTALL_LEVEL_ALL,
                                             data);
                     ServiceManager.CommunicationService.NSend(packet);
@@ -354,8 +353,8 @@ namespace TalbeNia.View
 
                     NPacket packet =
                             NPacket.Create(selectedUnit.Address,
-                                            NPacketType.SetGet,
-                                            NDataType.C4V4,
+                                            NPacketType.Normal,
+                                            NDataType.Write,
                                             (ushort) EEPROM_DATA.LVAR_AD_INSTALL_LEVEL_OPERATION_POWER,
                                             data);
                     ServiceManager.CommunicationService.NSend(packet);
@@ -367,8 +366,8 @@ namespace TalbeNia.View
 
                     NPacket packet =
                             NPacket.Create(selectedUnit.Address,
-                                            NPacketType.SetGet,
-                                            NDataType.C4V4,
+                                            NPacketType.Normal,
+                                            NDataType.Write,
                                             (ushort) EEPROM_DATA.LVAR_AD_INSTALL_LEVEL_OPERATION_MODE,
                                             data);
                     ServiceManager.CommunicationService.NSend(packet);
@@ -380,8 +379,8 @@ namespace TalbeNia.View
 
                     NPacket packet =
                             NPacket.Create(selectedUnit.Address,
-                                            NPacketType.SetGet,
-                                            NDataType.C4V4,
+                                            NPacketType.Normal,
+                                            NDataType.Write,
                                             (ushort) EEPROM_DATA.LVAR_AD_INSTALL_LEVEL_FAN_MODE,
                                             data);
                     ServiceManager.CommunicationService.NSend(packet);
@@ -393,8 +392,8 @@ namespace TalbeNia.View
 
                     NPacket packet =
                             NPacket.Create(selectedUnit.Address,
-                                            NPacketType.SetGet,
-                                            NDataType.C4V4,
+                                            NPacketType.Normal,
+                                            NDataType.Write,
                                             (ushort) EEPROM_DATA.LVAR_AD_INSTALL_LEVEL_FAN_DIRECTION,
                                             data);
                     ServiceManager.CommunicationService.NSend(packet);
@@ -406,8 +405,8 @@ namespace TalbeNia.View
 
                     NPacket packet =
                             NPacket.Create(selectedUnit.Address,
-                                            NPacketType.SetGet,
-                                            NDataType.C4V4,
+                                            NPacketType.Normal,
+                                            NDataType.Write,
                                             (ushort) EEPROM_DATA.LVAR_AD_INSTALL_LEVEL_TEMP_TARGET,
                                             data);
                     ServiceManager.CommunicationService.NSend(packet);
@@ -420,8 +419,8 @@ namespace TalbeNia.View
 
                     NPacket packet =
                             NPacket.Create(selectedUnit.Address,
-                                            NPacketType.SetGet,
-                                            NDataType.C4V4,
+                                            NPacketType.Normal,
+                                            NDataType.Write,
                                             (ushort) EEPROM_DATA.LVAR_AD_INSTALL_LEVEL_OPERATION_MODE_ONLY,
                                             data);
                     ServiceManager.CommunicationService.NSend(packet);
@@ -436,8 +435,8 @@ namespace TalbeNia.View
                     data += ((int)(setValue*10)) << 16;  
                     NPacket packet =
                             NPacket.Create(selectedUnit.Address,
-                                            NPacketType.SetGet,
-                                            NDataType.C4V4,
+                                            NPacketType.Normal,
+                                            NDataType.Write,
                                             (ushort)EEPROM_DATA.LVAR_AD_INSTALL_LEVEL_COOL_MODE_UPPER,
                                             data);
                     ServiceManager.CommunicationService.NSend(packet);
@@ -450,8 +449,8 @@ namespace TalbeNia.View
                     data += ((int)(setValue * 10)) << 16;  
                     NPacket packet =
                             NPacket.Create(selectedUnit.Address,
-                                            NPacketType.SetGet,
-                                            NDataType.C4V4,
+                                            NPacketType.Normal,
+                                            NDataType.Write,
                                             (ushort)EEPROM_DATA.LVAR_AD_INSTALL_LEVEL_COOL_MODE_LOWER,
                                             data);
                     ServiceManager.CommunicationService.NSend(packet);
@@ -464,8 +463,8 @@ namespace TalbeNia.View
                     data += ((int)(setValue*10)) << 16;  
                     NPacket packet =
                             NPacket.Create(selectedUnit.Address,
-                                            NPacketType.SetGet,
-                                            NDataType.C4V4,
+                                            NPacketType.Normal,
+                                            NDataType.Write,
                                             (ushort)EEPROM_DATA.LVAR_AD_INSTALL_LEVEL_HEAT_MODE_UPPER,
                                             data);
                     ServiceManager.CommunicationService.NSend(packet);
@@ -478,8 +477,8 @@ namespace TalbeNia.View
                     data += ((int)(setValue * 10)) << 16;                        
                     NPacket packet =
                             NPacket.Create(selectedUnit.Address,
-                                            NPacketType.SetGet,
-                                            NDataType.C4V4,
+                                            NPacketType.Normal,
+                                            NDataType.Write,
                                             (ushort)EEPROM_DATA.LVAR_AD_INSTALL_LEVEL_HEAT_MODE_LOWER,
                                             data);
                     ServiceManager.CommunicationService.NSend(packet);
@@ -491,8 +490,8 @@ namespace TalbeNia.View
 
                     NPacket packet =
                             NPacket.Create(selectedUnit.Address,
-                                            NPacketType.SetGet,
-                                            NDataType.C4V4,
+                                            NPacketType.Normal,
+                                            NDataType.Write,
                                             (ushort) EEPROM_DATA.LVAR_AD_INSTALL_LEVEL_CONTACT_CONTROL,
                                             data);
                     ServiceManager.CommunicationService.NSend(packet);
@@ -504,8 +503,8 @@ namespace TalbeNia.View
 
                     NPacket packet =
                             NPacket.Create(selectedUnit.Address,
-                                            NPacketType.SetGet,
-                                            NDataType.C4V4,
+                                            NPacketType.Normal,
+                                            NDataType.Write,
                                             (ushort) EEPROM_DATA.LVAR_AD_INSTALL_LEVEL_KEY_OPERATION_INPUT,
                                             data);
                     ServiceManager.CommunicationService.NSend(packet);
@@ -520,7 +519,7 @@ namespace TalbeNia.View
         /// </summary>
         private void LevelControlView_Load(object sender, EventArgs e)
         {
-            List<DeviceUnit> allOuts = ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.outdoor, "Main");
+            List<DeviceUnit> allOuts = ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.Outdoor, "Main");
             if (0 == allOuts.Count)
             {
                 return;

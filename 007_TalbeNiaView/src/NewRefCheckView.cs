@@ -117,7 +117,7 @@ namespace TalbeNia.View
                 NPacket reqPacket = null;
                 CrpResult crpResult = null;
 
-                reqPacket = NPacket.Create(outdoor.Address, NPacketType.STC, NDataType.SVC, 0x809C);
+                reqPacket = NPacket.Create(outdoor.Address, NPacketType.Normal, NDataType.Read, 0x809C);
                 crpResult = ServiceManager.CommunicationService.NSend(reqPacket);
                 // Any failed send, a missing or multi-item reply, or a wrong message number counts
                 // as one failed try. There are 3 tries in total.
@@ -142,7 +142,7 @@ namespace TalbeNia.View
                     // 지원 여부 확인 시도
                     while (true)
                     {
-                        reqPacket = NPacket.Create(outdoor.Address, NPacketType.STC, NDataType.SVC, 0x8613, new byte[5]);
+                        reqPacket = NPacket.Create(outdoor.Address, NPacketType.Normal, NDataType.Read, 0x8613, new byte[5]);
                         crpResult = ServiceManager.CommunicationService.NSend(reqPacket);
                         if (crpResult.State == CrpState.Fail || crpResult.ResponsePacket.MessageSetList[0].MessageNumber != 0x8613)
                         {
@@ -343,7 +343,7 @@ namespace TalbeNia.View
 
                 while(true)
                 {
-                    NPacket reqPacket = NPacket.Create(outDevice.Address, NPacketType.STC, NDataType.SVC, 0x82AF);
+                    NPacket reqPacket = NPacket.Create(outDevice.Address, NPacketType.Normal, NDataType.Read, 0x82AF);
                     CrpResult crpResult = ServiceManager.CommunicationService.NSend(reqPacket);
                     if (crpResult.State == CrpState.Fail || crpResult.ResponsePacket.MessageSetList == null || crpResult.ResponsePacket.MessageSetList.Count != 1
                         || crpResult.ResponsePacket.MessageSetList[0].MessageNumber != 0x82AF)
@@ -382,7 +382,7 @@ namespace TalbeNia.View
 
                 while (true)
                 {
-                    NPacket reqPacket = NPacket.Create(sub1Address, NPacketType.STC, NDataType.SVC, 0x82AF);
+                    NPacket reqPacket = NPacket.Create(sub1Address, NPacketType.Normal, NDataType.Read, 0x82AF);
                     CrpResult crpResult = ServiceManager.CommunicationService.NSend(reqPacket);
                     if (crpResult.State == CrpState.Fail || crpResult.ResponsePacket.MessageSetList == null || crpResult.ResponsePacket.MessageSetList.Count != 1
                         || crpResult.ResponsePacket.MessageSetList[0].MessageNumber != 0x82AF)
@@ -418,7 +418,7 @@ namespace TalbeNia.View
 
                 while (true)
                 {
-                    NPacket reqPacket = NPacket.Create(sub1Address, NPacketType.STC, NDataType.SVC, 0x82AF);
+                    NPacket reqPacket = NPacket.Create(sub1Address, NPacketType.Normal, NDataType.Read, 0x82AF);
                     CrpResult crpResult = ServiceManager.CommunicationService.NSend(reqPacket);
                     if (crpResult.State == CrpState.Fail || crpResult.ResponsePacket.MessageSetList == null || crpResult.ResponsePacket.MessageSetList.Count != 1
                         || crpResult.ResponsePacket.MessageSetList[0].MessageNumber != 0x82AF)
@@ -453,7 +453,7 @@ namespace TalbeNia.View
 
                 while (true)
                 {
-                    NPacket reqPacket = NPacket.Create(sub1Address, NPacketType.STC, NDataType.SVC, 0x82AF);
+                    NPacket reqPacket = NPacket.Create(sub1Address, NPacketType.Normal, NDataType.Read, 0x82AF);
                     CrpResult crpResult = ServiceManager.CommunicationService.NSend(reqPacket);
                     if (crpResult.State == CrpState.Fail || crpResult.ResponsePacket.MessageSetList == null || crpResult.ResponsePacket.MessageSetList.Count != 1
                         || crpResult.ResponsePacket.MessageSetList[0].MessageNumber != 0x82AF)

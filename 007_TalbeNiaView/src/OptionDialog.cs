@@ -48,13 +48,13 @@ namespace TalbeNia.View
             Metric metric = ServiceManager.ConfigService.CurrentMetric;
 
             // Any temperature other than Celcius is shown as Fahrenheit.
-            if (metric.Temperature == MeasureType.Celcius)
+            if (metric.Temperature == MeasureType.Celsius)
                 _uiRadioCelcius.Checked = true;
             else
                 _uiRadioFahrenheit.Checked = true;
 
             // Any power unit other than Kw is shown as Btu.
-            if (metric.Power == MeasureType.Kw)
+            if (metric.Power == MeasureType.kW)
                 _uiRadiokW.Checked = true;
             else
                 _uiRadioBtu.Checked = true;
@@ -62,13 +62,13 @@ namespace TalbeNia.View
             // If the pressure matches none of these cases, no pressure button is checked.
             switch (metric.Pressure)
             {
-                case MeasureType.Kgfcm2:
+                case MeasureType.kgfcm2:
                     _uiRadiokgfcm2.Checked = true;
                     break;
-                case MeasureType.Kpa:
+                case MeasureType.kPa:
                     _uiRadiokPa.Checked = true;
                     break;
-                case MeasureType.Psi:
+                case MeasureType.psi:
                     _uiRadioPsi.Checked = true;
                     break;
             }
@@ -238,11 +238,11 @@ namespace TalbeNia.View
             }
             if (_uiRadioCelcius.Checked == true)
             {
-                newMetric.Temperature = MeasureType.Celcius;
+                newMetric.Temperature = MeasureType.Celsius;
             }
             if (_uiRadiokW.Checked == true)
             {
-                newMetric.Power = MeasureType.Kw;
+                newMetric.Power = MeasureType.kW;
             }
             if (_uiRadioBtu.Checked == true)
             {
@@ -250,15 +250,15 @@ namespace TalbeNia.View
             }
             if (_uiRadiokgfcm2.Checked == true)
             {
-                newMetric.Pressure = MeasureType.Kgfcm2;
+                newMetric.Pressure = MeasureType.kgfcm2;
             }
             if (_uiRadiokPa.Checked == true)
             {
-                newMetric.Pressure = MeasureType.Kpa;
+                newMetric.Pressure = MeasureType.kPa;
             }
             else if (_uiRadioPsi.Checked == true)
             {
-                newMetric.Pressure = MeasureType.Psi;
+                newMetric.Pressure = MeasureType.psi;
             }
 
             // Units are compared by their serialized form, so a new Metric holding the same units

@@ -54,7 +54,7 @@ namespace TalbeNia.View
         {
             EnterState(State.Initial);
 
-            List<DeviceUnit> foundOutdoorNASADeviceUnits = ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.OutdoorUnit);
+            List<DeviceUnit> foundOutdoorNASADeviceUnits = ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.Outdoor);
 
             // These subscriptions outlive the form unless removed. Only DeviceAdded is removed on
             // close.
@@ -77,13 +77,13 @@ namespace TalbeNia.View
         {
             // Read and write feedback both update the unit's row. Only a write result re-enables
             // the form.
-            if (e != null && (e.Context == SystemFeedbackContext.EEPROMRead ||
-                             e.Context == SystemFeedbackContext.EEPROMWrite))
+            if (e != null && (e.Context == SystemFeedbackContext.OnProcess ||
+                             e.Context == SystemFeedbackContext.Finished))
             {
                 UpdateListViewItem(e.TargetAddress, e.SystemMessage, e.Progress);
             }
 
-            if (e != null && e.Context == SystemFeedbackContext.EEPROMWrite)
+            if (e != null && e.Context == SystemFeedbackContext.Finished)
             {
                 EnterState(State.FileOpened);
             }
@@ -216,7 +216,7 @@ namespace TalbeNia.View
             {
                 // Direct mode sends one broadcast task and skips the unit list. It does not enter
                 // OnProcessing, so the form stays enabled.
-                EEPROMWriteTask task = new EEPROMWriteTask(NAddress.SelfLayerBoradCastOutdoor, EepromContentType.Indoor, OptionData);
+                EEPROMWriteTask task = new EEPROMWriteTask(NAddress.SelfLayerBoradCastOutdoor, EepromContentType.E2p, OptionData);
                 task.IsDirectComm = true;
                 task.ShouldReset = true;
                 ServiceManager.EEPROMWriteService.PushTask(task);
@@ -244,7 +244,7 @@ namespace TalbeNia.View
 
                             NAddress tempAdd = (NAddress)item2.Tag;
 
-                            EEPROMWriteTask task = new EEPROMWriteTask(tempAdd, EepromContentType.Indoor, OptionData);
+                            EEPROMWriteTask task = new EEPROMWriteTask(tempAdd, EepromContentType.E2p, OptionData);
                             ServiceManager.EEPROMWriteService.PushTask(task);
                         }
                     }
@@ -344,7 +344,7 @@ namespace TalbeNia.View
         {
             // Only outdoor units on the selected control unit's channel are accepted. This needs
             // SelectedControlUnit to be non-null.
-            if (e.Device.Address.Class == NAddress.AddressClass.OutdoorUnit && 
+            if (e.Device.Address.Class == NAddress.AddressClass.Outdoor && 
                 e.Device.Address.Channel == ServiceManager.ControlLayerService.SelectedControlUnit.Address.Channel)
             {
                 SelectedIndoor foundSelectedOutdoor = new SelectedIndoor(e.Device.Address);

@@ -445,11 +445,11 @@ namespace TalbeNia.View
             System.Windows.Forms.DialogResult result = System.Windows.Forms.MessageBox.Show(e.UserMessage,LocalText.GetInstance().GetAppText("Idiom_Information"),MessageBoxButtons.YesNo);
             if (result == System.Windows.Forms.DialogResult.Yes)
             {
-                e.UserChoice = UserChoiceInException.YES;
+                e.UserChoice = UserChoiceInException.Continue;
             }
             else
             {
-                e.UserChoice = UserChoiceInException.NO;
+                e.UserChoice = UserChoiceInException.Cancel;
             }
         }
 

@@ -120,7 +120,7 @@ namespace TalbeNia.View
             // sees the new values when it reacts.
             NAddress.MyChannel = 255;
             NAddress.MySetAddress = 0;
-            _mainFrame.SetNetworkPositionLayer(NetworkLayer.SL);
+            _mainFrame.SetNetworkPositionLayer(NetworkLayer.SetLayer);
 
             Close();
         }
@@ -129,7 +129,7 @@ namespace TalbeNia.View
         {
             NAddress.MyChannel = 254;
             NAddress.MySetAddress = 255;
-            _mainFrame.SetNetworkPositionLayer(NetworkLayer.CL);
+            _mainFrame.SetNetworkPositionLayer(NetworkLayer.ControlLayer);
 
             Close();
         }

@@ -190,7 +190,7 @@ namespace TalbeNia.View
         /// </summary>
         private void AdjustRowModule()
         {
-            if (TalbeNia.Service.ServiceManager.DeviceUnitService.FindDeviceUnits(Shared.NASA.NAddress.AddressClass.INDOOR).Count < 2)
+            if (TalbeNia.Service.ServiceManager.DeviceUnitService.FindDeviceUnits(Shared.NASA.NAddress.AddressClass.Indoor).Count < 2)
             {
                 foreach (Infragistics.Win.UltraWinGrid.UltraGridRow row in this._ultraGrid.DisplayLayout.Rows)
                 {

@@ -456,7 +456,7 @@ namespace TalbeNia.View
         {
             switch (e.ChangeType)
             {
-                case ChangeType.Add:
+                case ChangeType.Added:
 
                     string newKey = e.ChangedItem.FullName;
 
@@ -474,7 +474,7 @@ namespace TalbeNia.View
 
                     break;
 
-                case ChangeType.Remove:
+                case ChangeType.Removed:
                     this.UnregisterFactor(e.ChangedItem);
                     break;
 
@@ -491,13 +491,13 @@ namespace TalbeNia.View
         {
             switch (e.ChangeType)
             {
-                case ChangeType.Add:
+                case ChangeType.Added:
                     string newKey = e.ChangedItem.ToString();
                     Debug.Assert((_uiChart.Series.GetIndex(newKey)) < 0, "동일한 이름(key)를 가진 그래프 진입 불가");
                     this.AddNewSeries(newKey);
                     break;
 
-                case ChangeType.Remove:
+                case ChangeType.Removed:
                     break;
 
                 default:

@@ -34,7 +34,7 @@ namespace TalbeNia.View
             _uiMessageLabel.Text = e.SystemMessage;
             _uiProgressBar.Value = e.Progress;
 
-            if (e.Context == SystemFeedbackContext.Aborted)
+            if (e.Context == SystemFeedbackContext.Failed)
             {
                 _uiCloseButton.Enabled = true;
                 _uiStartButton.Enabled = true;

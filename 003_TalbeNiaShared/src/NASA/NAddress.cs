@@ -115,6 +115,8 @@ namespace TalbeNia.Shared.NASA
             BoradcastCS = BroadcastControlAndSetLayer,  // Max CS
             BoradcastCSM = (BroadcastControlLayer | BroadcastSetLayer | BroadcastModuleLayer),  // Max CS (Control,Set,Module)
             BroadcastCSML = (BroadcastControlLayer | BroadcastSetLayer | BroadcastModuleLayer | BroadcastLocalLayer),  // Max CS
+            CascadeIndoor,
+            OIC,
         }
         #endregion       
         private byte[] addressBytes = new byte[3];
