@@ -34,7 +34,7 @@ namespace TalbeNia.View
         private readonly List<DeviceUnit> _indoorUnits = ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.Indoor);
 
         /// <summary>
-        /// A general user may change only the installation and additional codes.
+        /// A general user may write only the installation and additional codes.
         /// </summary>
         public IndoorOptionWritingView(UserInfo userPermission)
         {
@@ -178,8 +178,8 @@ namespace TalbeNia.View
         }
 
         /// <summary>
-        /// Queues one EEPROM task per filled-in code and checked unit; the unit is reset after its
-        /// last code.
+        /// Queues one EEPROM task per filled-in code the user may write and per checked unit; the
+        /// unit is reset after its last code.
         /// </summary>
         private void _uiWriteButton_Click(object sender, EventArgs e)
         {
@@ -188,8 +188,8 @@ namespace TalbeNia.View
                 Warn("DlgIndoorOption_MsgSelectIndoorUnit");
                 return;
             }
-            List<int> codes = Enumerable.Range(0, Types.Length).Where(i => _uiCodeBoxes[i].Text.Trim() != "").ToList();
-            foreach (int i in codes.Count == 0 ? new List<int> { 0 } : codes)
+            List<int> codes = Enumerable.Range(0, Types.Length).Where(i => !_uiCodeBoxes[i].ReadOnly && _uiCodeBoxes[i].Text.Trim() != "").ToList();
+            foreach (int i in codes.Count == 0 ? new List<int> { Array.FindIndex(_uiCodeBoxes, box => !box.ReadOnly) } : codes)
             {
                 if (ToCodeData(Types[i], _uiCodeBoxes[i].Text) == null)
                 {

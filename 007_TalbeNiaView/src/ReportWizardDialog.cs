@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
+using System.Data;
 using System.Drawing;
 using System.Linq;
 using System.Windows.Forms;
@@ -156,7 +157,7 @@ namespace TalbeNia.View
         }
 
         /// <summary>
-        /// Puts a picture of each step in the report; the report asks where to save the PDF.
+        /// Puts the tables of the steps in the report; the report asks where to save the PDF.
         /// </summary>
         private void _uiCreateButton_Click(object sender, EventArgs e)
         {
@@ -166,15 +167,52 @@ namespace TalbeNia.View
                 IsReportCreationFinished = true;
                 Close();
             };
-            for (int i = 0; i < StepKeys.Length - 1; i++)
+            ReportDataSet data = ServiceManager.ReportDataService.ReportDataSet;
+            DataTable installCode = new DataTable();
+            installCode.Columns.Add(T("DlgIndoorOption_Installation"));
+            installCode.Rows.Add(_uiInstallCodeBox.Text);
+            AddTable(report, StepKeys[0], data.SiteInfoTable, "ItemStringKey", "Value");
+            AddTable(report, StepKeys[0], installCode);
+            AddTable(report, StepKeys[1], data.OutdoorInfoTable);
+            AddTable(report, StepKeys[1], data.IndoorInfoTable);
+            if (_uiBackupGrid.DataSource is DataTable)
             {
-                ShowStep(i);
-                Bitmap picture = new Bitmap(_uiStepPanels[i].Width, _uiStepPanels[i].Height);
-                _uiStepPanels[i].DrawToBitmap(picture, new Rectangle(Point.Empty, picture.Size));
-                report.AddBitmapPanel(picture, false, T(StepKeys[i]));
+                AddTable(report, StepKeys[2], (DataTable)_uiBackupGrid.DataSource);
             }
-            ShowStep(StepKeys.Length - 1);
+            AddTable(report, StepKeys[3], ServiceManager.ReportDataService.TestRunResultDataSet.TestRunResultTable, "InspectFactor", "200", "201", "202", "203");
             report.Run();
+        }
+
+        /// <summary>
+        /// Draws the table (all its columns when none are named) as grids of at most eight columns.
+        /// </summary>
+        private static void AddTable(InstallReport report, string titleKey, DataTable table, params string[] columns)
+        {
+            const int width = 120, height = 20;
+            if (columns.Length == 0)
+            {
+                columns = table.Columns.Cast<DataColumn>().Select(column => column.ColumnName).ToArray();
+            }
+            for (int first = 0; first < columns.Length; first += 8)
+            {
+                string[] part = columns.Skip(first).Take(8).ToArray();
+                Bitmap grid = new Bitmap(part.Length * width + 1, (table.Rows.Count + 1) * height + 1);
+                using (Graphics graphics = Graphics.FromImage(grid))
+                using (Font font = new Font(FontFamily.GenericSansSerif, 8F))
+                {
+                    graphics.Clear(Color.White);
+                    for (int row = -1; row < table.Rows.Count; row++)
+                    {
+                        for (int column = 0; column < part.Length; column++)
+                        {
+                            Rectangle cell = new Rectangle(column * width, (row + 1) * height, width, height);
+                            graphics.DrawRectangle(Pens.Gray, cell);
+                            graphics.DrawString(row < 0 ? part[column] : Convert.ToString(table.Rows[row][part[column]]), font, Brushes.Black, cell);
+                        }
+                    }
+                }
+                report.AddBitmapPanel(grid, false, T(titleKey));
+            }
         }
 
         private void ReportWizardDialog_VisibleChanged(object sender, EventArgs e)
