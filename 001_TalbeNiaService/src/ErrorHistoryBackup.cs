@@ -5814,7 +5814,7 @@ namespace TalbeNia.Service
                         
                     }
                     // Integer division truncates, so 41 and 42 average to 41, not 41.5.
-                    calcAvgData[addr + i] = (byte)(calc / (_eepromData.Count-calcSkip));
+                    calcAvgData[addr + i] = (byte)(calcSkip == _eepromData.Count ? 0xFF : calc / (_eepromData.Count-calcSkip));
                 }
 
                 for (int i = 0; i < _eepromData.Count; i++)
@@ -5828,7 +5828,7 @@ namespace TalbeNia.Service
                     else { protectNumber++; }
                 }
                 
-                calcTemp = totalSuctionTemp1 / (_eepromData.Count-protectNumber);
+                calcTemp = protectNumber == _eepromData.Count ? 0xFFFF : totalSuctionTemp1 / (_eepromData.Count-protectNumber);
                 
                 // The averaged 16-bit value is split back into little-endian bytes. For example,
                 // 300 is stored as 0x2C, 0x01.
@@ -5843,7 +5843,7 @@ namespace TalbeNia.Service
                     }
                     else { protectNumber2++; }
                 }
-                calcTemp = totalSuctionTemp2 / (_eepromData.Count-protectNumber2);
+                calcTemp = protectNumber2 == _eepromData.Count ? 0xFFFF : totalSuctionTemp2 / (_eepromData.Count-protectNumber2);
 
                 calcAvgData[addr + 16] = (byte)(calcTemp & 0xFF);
                 calcAvgData[addr + 17] = (byte)((calcTemp >> 8) & 0xFF);
@@ -5860,7 +5860,7 @@ namespace TalbeNia.Service
                             calc += _eepromData[j][addr + i];
                         }else {calcSkip++;}
                     }
-                    calcAvgData[addr + i] = (byte)(calc / (_eepromData.Count-calcSkip));
+                    calcAvgData[addr + i] = (byte)(calcSkip == _eepromData.Count ? 0xFF : calc / (_eepromData.Count-calcSkip));
                 }
 
                 //No AVG
@@ -5876,7 +5876,7 @@ namespace TalbeNia.Service
                     }else {protectNumber3++;}
                 }
                 // Byte 43 is averaged the same way as the bytes above, skipping 0xFF.
-                calcAvgData[addr + 43] = (byte)(totalDelay / (_eepromData.Count-protectNumber3));
+                calcAvgData[addr + 43] = (byte)(protectNumber3 == _eepromData.Count ? 0xFF : totalDelay / (_eepromData.Count-protectNumber3));
                 addr+=44;
             }
 

@@ -296,7 +296,7 @@ namespace TalbeNia.Communicator.NASA
 			if (thisMessage.Structure[infoDigits[4]] < 16) //Add *
 			{
 				string temp = thisMessage.Structure[infoDigits[4]].ToString("X2");
-				temp = "*" + Convert.ToInt32(temp);
+				temp = "*" + Convert.ToInt32(temp, 16);
 
 				ver.Append(temp);
 			}
@@ -342,7 +342,7 @@ namespace TalbeNia.Communicator.NASA
 			if (thisMessage.Structure[infoDigits[4]] < 16) //Add *
 			{
 				string temp = thisMessage.Structure[infoDigits[4]].ToString("X2");
-				temp = "*" + Convert.ToInt32(temp);
+				temp = "*" + Convert.ToInt32(temp, 16);
 
 				ver.Append(temp);
 			}
