@@ -1,0 +1,137 @@
+using System;
+using System.Diagnostics;
+using System.IO;
+using System.Linq;
+using System.Text;
+using System.Threading;
+using System.Windows.Forms;
+using TalbeNia.Communicator.NASA;
+using TalbeNia.Service;
+using TalbeNia.Service.EEPROM;
+using TalbeNia.Shared;
+using TalbeNia.Shared.NASA;
+using Xunit;
+
+namespace TalbeNia.Tests
+{
+    /// <summary>
+    /// Runs the device stand-in (stubs/NasaDevice) on its own port for the tests of this class.
+    /// </summary>
+    public class DeviceFixture : IDisposable
+    {
+        /// <summary>
+        /// A port of this run's own, so that runs side by side do not share the bus.
+        /// </summary>
+        public static readonly int Port = 10 + Process.GetCurrentProcess().Id % 80;
+        private readonly Process _device;
+
+        public DeviceFixture()
+        {
+            string exe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "stubs", "NasaDevice", "bin", "Debug", "NasaDevice.exe");
+            _device = Process.Start(new ProcessStartInfo("mono", "\"" + exe + "\" " + Port + " 3 1000") { UseShellExecute = false });
+            for (int i = 0; i < 100 && !File.Exists("/dev/ttyS" + Port); i++)
+            {
+                Thread.Sleep(100);
+            }
+        }
+
+        public void Dispose()
+        {
+            // A plain kill lets the stand-in remove its port link.
+            Process.Start("kill", _device.Id.ToString()).WaitForExit();
+            _device.WaitForExit(5000);
+        }
+    }
+
+    public class DeviceTests : IClassFixture<DeviceFixture>
+    {
+        private static bool WaitFor(Func<bool> condition, int seconds)
+        {
+            DateTime end = DateTime.Now.AddSeconds(seconds);
+            while (DateTime.Now < end && !condition())
+            {
+                Application.DoEvents();
+                Thread.Sleep(20);
+            }
+            return condition();
+        }
+
+        /// <summary>
+        /// Connects as the program does (the first control unit found is selected, as the ribbon
+        /// does) and waits for the announced units.
+        /// </summary>
+        private static void Connect()
+        {
+            ServiceManager.Initialize();
+            ServiceManager.ControlLayerService.ControlUnitAdded += (sender, e) => ServiceManager.ControlLayerService.setSelectedControlUnit(e.ControlUnit.Address);
+            ServiceManager.CurrentProject = ServiceManager.ConfigService.GetProjectByKey("DVM S");
+            Assert.True(ServiceManager.StartProject(CommunicationType.RS485, DeviceFixture.Port));
+            Assert.True(WaitFor(() => ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.Indoor).Count == 3, 30));
+        }
+
+        private static DataEntity Value(string address, string id)
+        {
+            DeviceUnit unit = ServiceManager.DeviceUnitService.GetDeviceUnit(NAddress.Parse(address));
+            DataEntity entity;
+            return unit != null && unit.DataEntities.TryGetValue(id, out entity) ? entity : null;
+        }
+
+        [Fact]
+        public void ConnectFindsTheAnnouncedUnitsAndACommandedValueComesBack()
+        {
+            Connect();
+            Assert.Single(ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.Outdoor));
+            Assert.Equal(CommunicationStatus.Connected, ServiceManager.CommunicationService.Status);
+            Assert.True(WaitFor(() => Value("10.00.00", "VAR_out_sensor_highpress") != null, 10));
+
+            NPacket request = NPacket.Create(NAddress.Parse("20.00.00"), NPacketType.Normal, NDataType.Request, 0x4201, 225);
+            Assert.Equal(CrpState.Responded, ServiceManager.CommunicationService.NSend(request).State);
+            Assert.True(WaitFor(() => Value("20.00.00", "VAR_in_temp_target_f") != null && Value("20.00.00", "VAR_in_temp_target_f").NumericValue == 22.5, 10));
+            ServiceManager.EndProject();
+        }
+
+        [Fact]
+        public void EepromWriteRunsAllItsStepsAndTheUnitKeepsTheOption()
+        {
+            Connect();
+            SystemFeedbackArgs result = null;
+            ServiceManager.EEPROMWriteService.SystemFeedbackReceived += (sender, e) => { if (e != null && e.Context == SystemFeedbackContext.Finished) result = e; };
+            byte[] option = { 0x02, 0x01, 0x13, 0, 0, 0x01, 0xE3, 0x60, 0x10, 0x40 };
+            EEPROMWriteTask task = new EEPROMWriteTask(NAddress.Parse("20.00.02"), EepromContentType.BasicOption, option);
+            ServiceManager.EEPROMWriteService.PushTask(task);
+
+            Assert.True(WaitFor(() => result != null, 60));
+            Assert.Equal("Download Success", result.SystemMessage);
+            CrpResult back = ServiceManager.CommunicationService.NSend(NPacket.Create(NAddress.Parse("20.00.02"), NPacketType.Normal, NDataType.Read, 0x600, new byte[10]));
+            Assert.Equal(option, back.ResponsePacket.MessageSetList[0].Structure);
+            ServiceManager.EndProject();
+        }
+
+        [Fact]
+        public void FirmwareUpdateSendsEverySegmentAndTheUnitConfirmsIt()
+        {
+            Connect();
+            string hex = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() + ".hex");
+            StringBuilder records = new StringBuilder();
+            for (int address = 0; address < 16384 + 2500; address += 32)
+            {
+                byte[] record = new byte[36];
+                record[0] = 32;
+                record[1] = (byte)(address >> 8);
+                record[2] = (byte)address;
+                for (int i = 0; i < 32; i++) record[4 + i] = (byte)(address + i * 7);
+                records.Append(':').Append(BitConverter.ToString(record).Replace("-", "")).Append(((byte)-record.Sum(b => b)).ToString("X2")).Append("\r\n");
+            }
+            File.WriteAllText(hex, records + ":00000001FF\r\n");
+            DeviceUpdateItemInfo target = new DeviceUpdateItemInfo { Address = NAddress.Parse("20.00.01"), Status = DeviceUpdateItemInfo.DownloadStatus.Processing };
+            bool ended = false;
+            ServiceManager.DeviceUpdateService.ProgressChanged += (sender, e) => ended |= e.ProgressPercentage == 100 || e.ProgressPercentage == -2;
+
+            ServiceManager.DeviceUpdateService.Update(new[] { target }, hex, 16);
+            Assert.True(WaitFor(() => ended, 180));
+            Assert.Equal(DeviceUpdateItemInfo.DownloadStatus.Processing, target.Status);
+            Assert.Equal("Dlg_Update_SuccessDownload", target.Message);
+            ServiceManager.EndProject();
+        }
+    }
+}
