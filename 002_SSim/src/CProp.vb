@@ -128,7 +128,7 @@ Public Class CProp
     ''' Saturation pressure in Pa from temperature. R22 ignores State; for water it selects the
     ''' liquid or vapor coefficient set.
     ''' </summary>
-    Public Overridable Sub STP(ByRef T As Double, ByRef PSAT As Double, ByVal State As RefState)
+    Public Overridable Sub STP(ByRef T As Double, ByRef PSAT As Double, Optional ByVal State As RefState = RefState.Liquid)
         If RefName = "R22" Then
             Dim theta As Double = T * 1.8
             Dim invtheta As Double = 1.0 / theta

@@ -86,7 +86,7 @@ Public Class CXNode
 
             Case enmItemType.TypeEvap
 
-            Case enmItemType.TypeCom
+            Case enmItemType.TypeComp
                 '냉매량 계산
                 Dim RefOil, RefTotal As Double
                 Dim voilf As Single
@@ -120,7 +120,7 @@ Public Class CXNode
                 rho = 1 / Vg_o
                 RefTotal = volume * rho / 1000 + RefOil
                 Return RefTotal
-            Case enmItemType.TypeHX
+            Case enmItemType.TypeHXSim
                 Return hxsim.RefCharge
             Case enmItemType.TypeCap
                 ' Fixed factor on volume with no property lookup; Prin and Trin are still

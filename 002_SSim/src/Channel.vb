@@ -13,7 +13,7 @@ Public Class Channel
         If Me.type = enmVariableType.OnOff Then value = -1
     End Sub
 
-    Public Sub New(ByVal type As enmVariableType, ByVal source() As String)
+    Public Sub New(ByVal type As enmVariableType, ByVal ParamArray source() As String)
         Me.type = type
         If Me.type = enmVariableType.OnOff Then value = -1
         ' The array is stored as given, so later changes to it show here.

@@ -35,6 +35,8 @@ Public Enum AirflowDirection As Integer
 
     Left_to_Right = 0
     Right_to_Left = 1
+    UpToDown = 0
+    DownToUp = 1
 
 End Enum
 
@@ -88,6 +90,15 @@ Public Enum enmItemType As Integer
     TypeAccum = 8
     <System.ComponentModel.Description("Plate Heatexchanger")>
     TypePlateHx = 9
+    TypeLoop
+    TypeCond220
+    TypeApp
+    TypeCap
+    Tank
+    TypeLine
+    TypeLine_SC
+    TypeDryer
+    TypeHXSim
 End Enum
 
 ''' <summary>
@@ -139,6 +150,7 @@ Public Enum enmVariableType As Integer
     Digital5
     Digital6
     Digital7
+    OptionList
 End Enum
 
 ''' <summary>

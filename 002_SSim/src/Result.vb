@@ -11,6 +11,15 @@ Public Class Result
 
     Dim language As Globalization.CultureInfo
 
+    Private Property opt As clsOption
+        Get
+            Return DalriNor.opt
+        End Get
+        Set(value As clsOption)
+            DalriNor.opt = value
+        End Set
+    End Property
+
     Public Sub Display(ByVal dvm As CDVMData, ByVal issc As enmJudgeSC, ByVal isdoe As enmJudgeDOE, ByVal issim As enmJudgeDOE)
         IsJudgeSC = issc
         IsJudgeDOE = isdoe
@@ -34,7 +43,7 @@ Public Class Result
             ' stays as an earlier call left it.
             lblJudgement.Text = IIf(language.ToString = "ko", "적정", "Normal")
             Select Case IsJudgeSim
-                Case enmJudgeDOE.Insufficent
+                Case enmJudgeDOE.Insufficient
                     lblJudgement.Text = IIf(language.ToString = "ko", "부족", "Insufficient")
                     ' The colours come from the hidden sample labels.
                     lblJudgement.BackColor = lblNGColor.BackColor

@@ -85,6 +85,9 @@ Public Module CI
         부족
         적정
         과다
+        Insufficient = 부족
+        Normal = 적정
+        Excessive = 과다
     End Enum
 
     Public Enum enmJudgeSC

@@ -205,7 +205,7 @@ Public Class frmRef
         Else
             Dim historyService As OutdoorEepromHistoryService = New OutdoorEepromHistoryService
             AddHandler historyService.ProgressChanged, AddressOf ServiceGetFeedback
-            historyService.RequestOutdoorBackupData(EepromHistoryOperation.GetCheckRef)
+            historyService.RequestOutdoorBackupData(EepromHistoryOperation.RefrigerantCycle)
         End If
         Me.btnEEPData.Enabled = False
     End Sub
@@ -767,10 +767,10 @@ Public Class frmRef
 
             If Not mainDu Is Nothing Then
 
-                Dim packet = NASA.NPacket.Create(mainDu.Address, NASA.NPacketType.Read, NASA.NDataType.Data, 32910, 0)
+                Dim packet = NASA.NPacket.Create(mainDu.Address, NASA.NPacketType.Normal, NASA.NDataType.Read, 32910, 0)
                 ServiceManager.CommunicationService.NSendAsync(packet)
 
-                Dim packet2 = NASA.NPacket.Create(mainDu.Address, NASA.NPacketType.Read, NASA.NDataType.Data, 32924, 0)
+                Dim packet2 = NASA.NPacket.Create(mainDu.Address, NASA.NPacketType.Normal, NASA.NDataType.Read, 32924, 0)
                 ServiceManager.CommunicationService.NSendAsync(packet2)
                 System.Threading.Thread.Sleep(1000)
 
