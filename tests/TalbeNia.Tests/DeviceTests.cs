@@ -62,6 +62,9 @@ namespace TalbeNia.Tests
         /// </summary>
         private static void Connect()
         {
+            // The services hand their events to the thread that starts them, as to the program's
+            // window thread; this test thread pumps them.
+            SynchronizationContext.SetSynchronizationContext(new WindowsFormsSynchronizationContext());
             ServiceManager.Initialize();
             ServiceManager.ControlLayerService.ControlUnitAdded += (sender, e) => ServiceManager.ControlLayerService.setSelectedControlUnit(e.ControlUnit.Address);
             ServiceManager.CurrentProject = ServiceManager.ConfigService.GetProjectByKey("DVM S");

@@ -52,6 +52,9 @@ namespace TalbeNia.Tests
         /// </summary>
         private static void ReplayRecord()
         {
+            // The services hand their events to the thread that starts them, as to the program's
+            // window thread; this test thread pumps them.
+            SynchronizationContext.SetSynchronizationContext(new WindowsFormsSynchronizationContext());
             ServiceManager.Initialize();
             BackupInfo info = new BackupInfo();
             info.BackupDirectory = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName());
