@@ -102,7 +102,7 @@ namespace TalbeNia.Service
                 // Only the first selection while communication is Ready opens directly. Every
                 // other different value goes through ChangeProject. Assigning the same project
                 // again skips both branches but still raises ProjectSelected.
-                if (CurrentProject == null && CommunicationService.Status == CommunicationStatus.Disconnected)
+                if (CurrentProject == null && value != null && CommunicationService.Status == CommunicationStatus.Disconnected)
                 {
                     _currentProject = value;
                     OpenProject();

@@ -116,6 +116,8 @@ namespace TalbeNia.Controller
 		public static void SaveLayout(TalbeNia.View.MainFrame mainFrame, TrendController trendController)
 		{
 			Debug.Assert(ServiceManager.CurrentProject != null);
+			// Panes already removed (a disconnect) leave nothing to save; the saved layout is kept.
+			if (mainFrame._ultraDockManager.ControlPanes.Count == 0) return;
 
 			string trendFullpath = null;
 			string userFullpath = null;

@@ -19,7 +19,6 @@ using TalbeNia.Shared;
 using TalbeNia.Shared.Gadget;
 using TalbeNia.Shared.IO;
 using TalbeNia.Shared.NASA;
-using TalbeNia.Shared.ExcelData;
 using TalbeNia.Service;
 using TalbeNia.Controller.Properties;
 
@@ -145,7 +144,7 @@ namespace TalbeNia.Controller
         public void Start(CommunicationType commType)
         {
             // case for replay
-            if (ServiceManager.CommunicationService.Status == CommunicationStatus.Replaying)
+            if (ServiceManager.CommunicationService.Status == CommunicationStatus.OnReplay)
             {
                 return;
             }
@@ -196,7 +195,7 @@ namespace TalbeNia.Controller
             //COM Port
             _mainFrame.DisplayCOMPortAtStatusBar(String.Format("COM {0:D}", ServiceManager.ConfigService.SelectedPort));
 
-            if (_replayFilePathByArgument != null && ServiceManager.ConfigService.UserPermission == UserInfo.Root)
+            if (_replayFilePathByArgument != null && ServiceManager.ConfigService.UserPermission == UserInfo.Advanced)
             {
             }
             else
@@ -230,20 +229,20 @@ namespace TalbeNia.Controller
         {
             // Every received packet turns the lamp blue; the 250 ms timer then restores green or
             // gray, which produces the flashing effect.
-            _mainFrame.ShowStatusCommunication(CommunicationStatusColor.Blue);
+            _mainFrame.ShowStatusCommunication(CommunicationStatusColor.Mark_Blue);
         }
 
         void OutdoorEepromHistoryService_StateChanged(object sender, DeviceErrorHistoryStateEventArgs e)
         {
             switch (e.State)
             {
-                case DeviceErrorHistoryServiceState.NoDevice:
+                case DeviceErrorHistoryServiceState.RequestTimeout:
                     DeviceErrorHistoryDoRequestTimeout();
                     break;
-                case DeviceErrorHistoryServiceState.Started:
+                case DeviceErrorHistoryServiceState.DeviceResponded:
                     OperateErrorHistory(true);
                     break;
-                case DeviceErrorHistoryServiceState.Stopped:
+                case DeviceErrorHistoryServiceState.DownloadFinished:
                     OperateErrorHistory(false);
                     break;
                 default:
@@ -604,7 +603,7 @@ namespace TalbeNia.Controller
             //Before Connect, if replaying, Close file first.
             if (ServiceManager.CommunicationService.Status == CommunicationStatus.ReplayFinished
                 ||
-                ServiceManager.CommunicationService.Status == CommunicationStatus.Replaying)
+                ServiceManager.CommunicationService.Status == CommunicationStatus.OnReplay)
             {
                 // When leaving a replay, the display and trends are cleared before the replay file
                 // is closed. This also moves the status away from the replay states so the
@@ -644,6 +643,7 @@ namespace TalbeNia.Controller
                 }
 
                 _ribbonController.IsButtonConnectOnConnecting = true;
+                _ribbonController.FeedBackConnected();
                 _ribbonController._thisToolbarManager.Tools["Select Port"].SharedProps.Enabled = false;
                 _ribbonController._thisToolbarManager.Tools["Open Record File"].SharedProps.Enabled = true;
                 _ribbonController._thisToolbarManager.Tools["Recently Used List"].SharedProps.Enabled = false;
@@ -973,7 +973,7 @@ namespace TalbeNia.Controller
 
                 // The request is made before the modal dialog opens. If the service reports 100
                 // synchronously, Close runs on a window that has not been shown yet.
-                OutdoorHistory.RequestOutdoorBackupData(EepromHistoryOperation.Backup);
+                OutdoorHistory.RequestOutdoorBackupData(EepromHistoryOperation.ErrorCycle);
 
                 progressView.ShowDialog();
 
@@ -1033,7 +1033,7 @@ namespace TalbeNia.Controller
                 // Every outdoor unit needs the installed-capacity entity, and every indoor unit
                 // needs model information and absolute capacity, before the legacy check can run.
                 // An empty unit list passes both checks.
-                List<DeviceUnit> outdoorMainList = ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.OUTDOOR);
+                List<DeviceUnit> outdoorMainList = ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.Outdoor);
                 foreach (DeviceUnit outdoor in outdoorMainList)
                 {
                     if (!outdoor.DataEntities.ContainsKey("VAR_out_install_capa"))
@@ -1044,7 +1044,7 @@ namespace TalbeNia.Controller
 
                 if (reachedNeccessaryItems)
                 {
-                    List<DeviceUnit> indoors = ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.INDOOR);
+                    List<DeviceUnit> indoors = ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.Indoor);
                     foreach (DeviceUnit indoor in indoors)
                     {
                         if (!indoor.DataEntities.ContainsKey("VAR_in_model_information") || !indoor.DataEntities.ContainsKey("VAR_in_capacity_absolute"))
@@ -1100,7 +1100,7 @@ namespace TalbeNia.Controller
         {
             if (ServiceManager.CurrentProject.IsRefrigerantCheckSupport)
             {
-                List<DeviceUnit> outdoors = ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.OUTDOOR);
+                List<DeviceUnit> outdoors = ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.Outdoor);
 
                 // With no outdoor units yet, the user is asked to retry. When the new check
                 // reports that it is not supported, it falls back to the legacy detection above.
@@ -1262,7 +1262,7 @@ namespace TalbeNia.Controller
         private bool ConnectSerialPort(int portNum)
         {
             // Starts the project over the serial link; a false result means it did not start.
-            return ServiceManager.StartProject(CommunicationType.SerialPort, portNum);
+            return ServiceManager.StartProject(CommunicationType.RS485, portNum);
         }
 
         /// <summary>
@@ -1301,10 +1301,10 @@ namespace TalbeNia.Controller
 
             switch (e.State)
             {
-                case ServiceState.Initiating:
+                case ServiceState.Initial:
                     _ribbonController.SelectedProject = null;
                     break;
-                case ServiceState.Initiated:
+                case ServiceState.ProjectChanging:
                     if (ServiceManager.CurrentProject != null)
                     {
                         // Before the frame is reinitialized for the new project, the current
@@ -1314,12 +1314,12 @@ namespace TalbeNia.Controller
                         _mainFrame.DisplayMainTitle(ServiceManager.CurrentProject.RegionalName);
                     }
                     break;
-                case ServiceState.Starting:
+                case ServiceState.ProjectSelected:
                     if (ServiceManager.CurrentProject != null) //happens when reconnecting after record
 						_mainFrame.DisplayMainTitle(ServiceManager.CurrentProject.RegionalName);
                     break;
-                case ServiceState.Started:
-                    // Started is acted on only for a live connection. A Started while connected
+                case ServiceState.Ready:
+                    // Ready is acted on only for a live connection. A Ready while connected
                     // but with no project is treated as an invalid project, and the UI returns to
                     // disconnected.
                     if (ServiceManager.CommunicationService.Status == CommunicationStatus.Connected)
@@ -1395,14 +1395,14 @@ namespace TalbeNia.Controller
             {
                 case CommunicationStatus.Connected:
                 case CommunicationStatus.ReplayFinished:
-                case CommunicationStatus.Replaying:
-                    _mainFrame.ShowStatusCommunication(CommunicationStatusColor.Green);
+                case CommunicationStatus.OnReplay:
+                    _mainFrame.ShowStatusCommunication(CommunicationStatusColor.Mark_Green);
                     break;
                 case CommunicationStatus.Disconnected:
-                    _mainFrame.ShowStatusCommunication(CommunicationStatusColor.Gray);
+                    _mainFrame.ShowStatusCommunication(CommunicationStatusColor.Mark_Gray);
                     break;
                 default:
-                    _mainFrame.ShowStatusCommunication(CommunicationStatusColor.Gray);
+                    _mainFrame.ShowStatusCommunication(CommunicationStatusColor.Mark_Gray);
                     break;
             }
         }

@@ -4,8 +4,9 @@ using System.Windows.Forms;
 using Infragistics.Win;
 using TalbeNia.Shared;
 using TalbeNia.View;
-using TalbeNia.Navigate;
 using Microsoft.VisualBasic.ApplicationServices;
+
+[assembly: System.Runtime.CompilerServices.InternalsVisibleTo("TalbeNia.Tests")]
 
 namespace TalbeNia.Controller
 {
@@ -54,6 +55,8 @@ namespace TalbeNia.Controller
             // The language is chosen before the main window is built.
             LocalText.SetLanguageByCurrentOption();
             LocalText.GetInstance();
+            View.SplashScreen.ShowSplashScreen();
+            View.SplashScreen.UdpateStatusText("Loading...");
             MainFrame = new MainFrame();
             this.MainForm = MainFrame;
             // Main assigns argstemp before Run, so it is never null here, only empty when no file
@@ -74,7 +77,7 @@ namespace TalbeNia.Controller
                     mainController = new MainController(MainFrame);
                 }
             }
-
+            View.SplashScreen.CloseSplashScreen();
         }
         
 		public static string[] argstemp=null;

@@ -77,12 +77,12 @@ namespace TalbeNia.Controller
         {
             if (_uiRecordPlayer.IsPlayOn)
             {
-                if (ServiceManager.CommunicationService.Status != CommunicationStatus.CONNECTED)
+                if (ServiceManager.CommunicationService.Status != CommunicationStatus.OnReplay)
                     ServiceManager.ReplayService.Start();
             }
             else
             {
-                if (ServiceManager.CommunicationService.Status == CommunicationStatus.CONNECTED)
+                if (ServiceManager.CommunicationService.Status == CommunicationStatus.OnReplay)
                     ServiceManager.ReplayService.Pause();
             }
         }
@@ -114,7 +114,7 @@ namespace TalbeNia.Controller
 
         private void CommunicationService_ReplayEndReached(object sender, EventArgs e)
         {
-            if( ServiceManager.CommunicationService.Status == CommunicationStatus.CONNECTED )
+            if( ServiceManager.CommunicationService.Status == CommunicationStatus.OnReplay )
                 ServiceManager.ReplayService.Pause();
             // Play state is cleared whether or not a pause was sent, so the player always shows
             // stopped at the end.
@@ -128,6 +128,7 @@ namespace TalbeNia.Controller
         {
             _uiRecordPlayer.Initialize();
             _uiRecordPlayer.IsPlayOn = true;
+            ServiceManager.ReplayService.Start();
             _uiRecordPlayer.StartTime = ServiceManager.ReplayService.StartTime;
             _uiRecordPlayer.EndTime = ServiceManager.ReplayService.EndTime;
             ReplaySpeed = 1;

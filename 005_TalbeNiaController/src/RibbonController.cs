@@ -241,7 +241,7 @@ namespace TalbeNia.Controller
                 switch ((EHSEvents)e.Type)
                 {
                     // 서버 Export
-                    case EHSEvents.EHSUploadServerTList:
+                    case EHSEvents.ExportAllLtFsv:
                         EHSSelectorDialog selectorDialog = new EHSSelectorDialog((EHSEvents)e.Type);
                         selectorDialog.ShowDialog();
                         //  변수 IsSuccess를 이용하여 기능을 여기서 종료
@@ -252,7 +252,7 @@ namespace TalbeNia.Controller
                         break;
 
                     // 파일 Export
-                    case EHSEvents.EHSFileTList:
+                    case EHSEvents.ExportAllHtFsv:
                         EHSSelectorDialog selectorTDialog = new EHSSelectorDialog((EHSEvents)e.Type);
                         selectorTDialog.ShowDialog();
                         //  변수 IsSuccess를 이용하여 기능을 여기서 종료
@@ -263,7 +263,7 @@ namespace TalbeNia.Controller
                         break;
 
                     // 서버 Export
-                    case EHSEvents.EHSUploadServerKList:
+                    case EHSEvents.ExportAllMonoFsv:
                         EHSSelectorDialog selectorDialogServerK = new EHSSelectorDialog((EHSEvents)e.Type);
                         selectorDialogServerK.ShowDialog();
                         //  변수 IsSuccess를 이용하여 기능을 여기서 종료
@@ -274,7 +274,7 @@ namespace TalbeNia.Controller
                         break;
 
                     // 파일 Export
-                    case EHSEvents.EHSFileKList:
+                    case EHSEvents.ExportAllTdmFsv:
                         EHSSelectorDialog selectorFileKDialog = new EHSSelectorDialog((EHSEvents)e.Type);
                         selectorFileKDialog.ShowDialog();
                         //  변수 IsSuccess를 이용하여 기능을 여기서 종료
@@ -285,7 +285,7 @@ namespace TalbeNia.Controller
                         break;
 
                     // 서버 Import
-                    case EHSEvents.EHSServerTList:
+                    case EHSEvents.ImportAllLtFsv:
                         EHSUploadDialog uploadDialog = new EHSUploadDialog((EHSEvents)e.Type);
                         uploadDialog.ShowDialog();
                         //  변수 IsSuccess를 이용하여 기능을 여기서 종료
@@ -296,7 +296,7 @@ namespace TalbeNia.Controller
                         break;
 
                     // 파일 Import
-                    case EHSEvents.EHSFileSelectorTList:
+                    case EHSEvents.ImportAllHtFsv:
                         EHSUploadDialog uploadFileTDialog = new EHSUploadDialog((EHSEvents)e.Type);
                         uploadFileTDialog.ShowDialog();
                         //  변수 IsSuccess를 이용하여 기능을 여기서 종료
@@ -307,7 +307,7 @@ namespace TalbeNia.Controller
                         break;
 
                     // 서버 Import
-                    case EHSEvents.EHSServerKList:
+                    case EHSEvents.ImportAllMonoFsv:
                         EHSUploadDialog uploadDialogServerK = new EHSUploadDialog((EHSEvents)e.Type);
                         uploadDialogServerK.ShowDialog();
                         //  변수 IsSuccess를 이용하여 기능을 여기서 종료
@@ -318,7 +318,7 @@ namespace TalbeNia.Controller
                         break;
 
                     // 파일 Import
-                    case EHSEvents.EHSFileSelectorKList:
+                    case EHSEvents.ImportAllTdmFsv:
                         EHSUploadDialog uploadDialogFileK = new EHSUploadDialog((EHSEvents)e.Type);
                         uploadDialogFileK.ShowDialog();
                         //  변수 IsSuccess를 이용하여 기능을 여기서 종료
@@ -327,11 +327,11 @@ namespace TalbeNia.Controller
                             System.Windows.Forms.MessageBox.Show(LocalText.GetInstance().GetDomainText("EHSSuccessfullyImported"), LocalText.GetInstance().GetDomainText("EHSImportDialogText"), MessageBoxButtons.OK, MessageBoxIcon.Information);
                         }
                         break;
-                    case EHSEvents.EHSAddressSearch:
+                    case EHSEvents.UpdateSDcardFsv:
                         EHSFsvSdcardDialog searchEHSAddressDialog = new EHSFsvSdcardDialog();
                         searchEHSAddressDialog.ShowDialog();
                         break;
-                    case EHSEvents.ServerTestFailDlg:
+                    case EHSEvents.UpdateSDcardTDMFsv:
                         EHSFsvSdcardDialog serverTestFailDialog = new EHSFsvSdcardDialog("EhsTDM");
                         serverTestFailDialog.ShowDialog();
                         break;
@@ -386,9 +386,9 @@ namespace TalbeNia.Controller
         {
             TalbeNia.Service.CommunicationService communicationService = (TalbeNia.Service.CommunicationService)sender;
             TalbeNia.Service.ServiceManager.CommunicationService.IsStateInstallNetwork = true;
-            // The second condition is implied by the first. Only a Running status leads to the
+            // The second condition is implied by the first. Only a Connected status leads to the
             // downgrade and the prompt.
-            if (communicationService.Status == CommunicationStatus.Running && communicationService.Status != CommunicationStatus.Abnormal)
+            if (communicationService.Status == CommunicationStatus.Connected && communicationService.Status != CommunicationStatus.AbnormalInstallStatus)
             {
                 // DB가 종료 되어 패킷 수신이 되지 않는경우에 Running -> Connected로 명칭 변경
                 communicationService.Status = CommunicationStatus.Connected;
@@ -449,9 +449,9 @@ namespace TalbeNia.Controller
 
         internal void FeedBackDisconnected()
         {
-            // The connect caption is reset only when the status is None. For any other status the
+            // The connect caption is reset only when the status is Disconnected. For any other status the
             // button keeps showing "Disconnect".
-            if (ServiceManager.CommunicationService.Status == CommunicationStatus.None)
+            if (ServiceManager.CommunicationService.Status == CommunicationStatus.Disconnected)
                 this.IsButtonConnectOnConnecting = false;
             
             // This re-applies the current recording state so the button image and caption are
@@ -964,7 +964,7 @@ namespace TalbeNia.Controller
                 
                 // A project cannot change during replay or pause unless the user agrees to close
                 // the replay first.
-                if (TalbeNia.Service.ServiceManager.CommunicationService.Status == CommunicationStatus.Replay || TalbeNia.Service.ServiceManager.CommunicationService.Status == CommunicationStatus.Paused)
+                if (TalbeNia.Service.ServiceManager.CommunicationService.Status == CommunicationStatus.OnReplay || TalbeNia.Service.ServiceManager.CommunicationService.Status == CommunicationStatus.ReplayPaused)
                 {
                     if (System.Windows.Forms.MessageBox.Show(LocalText.GetInstance().GetAppText("MSGReplayClose"),
                                                              LocalText.GetInstance().GetAppText("MainMenu_RecentlyUsed"),
@@ -1135,10 +1135,9 @@ namespace TalbeNia.Controller
                    
                     case "Connect":
                     case "MenuHome_SerialPort_Connect":
-                        // The status is tested against Disconnected. Any status other than
-                        // Disconnected requests a connect. Only Disconnected requests a disconnect
-                        // and unlocks the port and recent-file tools.
-                        if (ServiceManager.CommunicationService.Status != CommunicationStatus.Disconnected)
+                        // Any status but Connected (idle or replaying) requests a connect. Only Connected
+                        // requests a disconnect and unlocks the port and recent-file tools.
+                        if (ServiceManager.CommunicationService.Status != CommunicationStatus.Connected)
                         {                            
                             UIStateChanged(this, new UserInteractionEventArgs(UserInterationState.SerialConnectRequesting, null));
                         }

@@ -224,7 +224,7 @@ namespace TalbeNia.Controller
             galleryItem.Tag = thisEntity;
             // The colour is picked from the current item count, so the n-th gallery entry gets
             // colour n; for example the third value added uses index 2.
-            galleryItem.Settings.Appearance.BackColor = ColorContainer.GetColor(_uiSelectedItemsGallery.Items.Count);
+            galleryItem.Settings.Appearance.BackColor = ColorContainer.GetColor(_uiSelectedItemsGallery.Items.Count, false);
             galleryItem.Settings.Appearance.BackColor2 = ColorContainer.GetColor(_uiSelectedItemsGallery.Items.Count, true);
 
             // Items are keyed by full name, so a duplicate name is not added, even though a colour
@@ -241,7 +241,7 @@ namespace TalbeNia.Controller
             // The "NotGenerated" string tag marks a placeholder; the delete handler's cast to
             // GadgetEntity gives null for these items.
             galleryItem.Tag = "NotGenerated";
-            galleryItem.Settings.Appearance.BackColor = ColorContainer.GetColor(_uiSelectedItemsGallery.Items.Count);
+            galleryItem.Settings.Appearance.BackColor = ColorContainer.GetColor(_uiSelectedItemsGallery.Items.Count, false);
             galleryItem.Settings.Appearance.BackColor2 = ColorContainer.GetColor(_uiSelectedItemsGallery.Items.Count,true);
 
             if (!this._uiSelectedItemsGallery.Items.Exists(galleryItem.Key))
@@ -365,10 +365,10 @@ namespace TalbeNia.Controller
 
             switch (e.ChangeType)
             {
-                case ChangeType.ItemAdded:
+                case ChangeType.Added:
                     this.MakeGalleryItem(e.ChangedItem);
                     break;
-                case ChangeType.ItemUpdated:
+                case ChangeType.Replaced:
                     break;
                 default:
                     break;

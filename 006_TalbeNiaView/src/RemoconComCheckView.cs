@@ -62,7 +62,7 @@ namespace TalbeNia.View
         private void __btnCheckPower_Click(object sender, EventArgs e)
         {
             // Broadcast to all units; only the first message of the reply is read.
-            NPacket packet = NPacket.Create(Shared.NASA.NAddress.AllBroadCast, NPacketType.Get, NDataType.Status, (ushort)0x4000, 0);
+            NPacket packet = NPacket.Create(Shared.NASA.NAddress.AllBroadCast, NPacketType.Normal, NDataType.Read, (ushort)0x4000, 0);
             CrpResult result = ServiceManager.CommunicationService.NSend(packet);
 
 
@@ -79,7 +79,7 @@ namespace TalbeNia.View
 
         private void _btnCheckTemp_Click(object sender, EventArgs e)
         {
-            NPacket packet = NPacket.Create(Shared.NASA.NAddress.AllBroadCast, NPacketType.Get, NDataType.Status, (ushort)0x4201, 0);
+            NPacket packet = NPacket.Create(Shared.NASA.NAddress.AllBroadCast, NPacketType.Normal, NDataType.Read, (ushort)0x4201, 0);
             CrpResult result = ServiceManager.CommunicationService.NSend(packet);
 
             if (result.State == CrpState.Timeout)

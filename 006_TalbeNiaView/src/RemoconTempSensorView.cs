@@ -199,7 +199,7 @@ namespace TalbeNia.View
 			{
 				// "0" selects the indoor unit sensor; the wired remote controller button sends
 				// "1".
-				_remoconController.ExecuteRemocon(_seletectDevice, TalbeNia.Action.TemperatureSensor, "0", true);
+				_remoconController.ExecuteRemocon(_seletectDevice, TalbeNia.View.Action.TemperatureSensor, "0", true);
 			}
 		}
 
@@ -211,7 +211,7 @@ namespace TalbeNia.View
 			}
 			else
 			{
-				_remoconController.ExecuteRemocon(_seletectDevice, TalbeNia.Action.TemperatureSensor, "1", true);
+				_remoconController.ExecuteRemocon(_seletectDevice, TalbeNia.View.Action.TemperatureSensor, "1", true);
 			}
 		}
 	}

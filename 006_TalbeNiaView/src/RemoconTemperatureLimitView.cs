@@ -4,7 +4,6 @@ using System.Windows.Forms;
 using TalbeNia.Shared;
 using TalbeNia.Shared.NASA;
 using TalbeNia.Remocon.Properties;
-using TalbeNia.Data;
 using TalbeNia.Service;
 using TalbeNia.Controller;
 

@@ -556,9 +556,9 @@ namespace TalbeNia.View
                 // The temperature is sent to every selected unit after the display has been
                 // stepped. In Fahrenheit mode it is converted to Celsius first; for example, 75 °F
                 // becomes about 23.9 °C.
-                if (ServiceManager.ConfigService.CurrentMetric.Temperature == MeasureType.FAHRENHEIT)
+                if (ServiceManager.ConfigService.CurrentMetric.Temperature == MeasureType.Fahrenheit)
                 {
-                    double temperature = Metric.Convert(MeasureType.FAHRENHEIT, MeasureType.CELSIUS, SetTemp);
+                    double temperature = Metric.Convert(MeasureType.Fahrenheit, MeasureType.Celsius, SetTemp);
                     _remoconController.ExecuteRemocon(_seletectDevice, Action.ACTemp, temperature.ToString(), _setIndivisual);
                 }
                 else
@@ -684,9 +684,9 @@ namespace TalbeNia.View
                 // The displayed value is in the user's configured unit, and this branch converts
                 // Fahrenheit to Celsius before sending. For example, 86 °F becomes 30 °C.
                 // double.ToString uses the current culture, so the decimal separator may vary.
-                if (ServiceManager.ConfigService.CurrentMetric.Temperature == MeasureType.FAHRENHEIT)
+                if (ServiceManager.ConfigService.CurrentMetric.Temperature == MeasureType.Fahrenheit)
                 {
-                    double temperature = Metric.Convert(MeasureType.FAHRENHEIT, MeasureType.CELSIUS, CoolLowerLimitTemp);
+                    double temperature = Metric.Convert(MeasureType.Fahrenheit, MeasureType.Celsius, CoolLowerLimitTemp);
                     _remoconController.ExecuteRemocon(COOLLOWERLIMITChangeList, Action.CoolLowerLimit, temperature.ToString(), _setIndivisual);
                 }
                 else
@@ -734,9 +734,9 @@ namespace TalbeNia.View
 						this._uiCoolUpperLimitDown.Enabled = true;
 					}
                 }
-                if (ServiceManager.ConfigService.CurrentMetric.Temperature == MeasureType.FAHRENHEIT)
+                if (ServiceManager.ConfigService.CurrentMetric.Temperature == MeasureType.Fahrenheit)
                 {
-                    double temperature = Metric.Convert(MeasureType.FAHRENHEIT, MeasureType.CELSIUS, CoolUpperLimitTemp);
+                    double temperature = Metric.Convert(MeasureType.Fahrenheit, MeasureType.Celsius, CoolUpperLimitTemp);
                     _remoconController.ExecuteRemocon(COOLUPPERLIMITChangeList, Action.CoolUpperLimit, temperature.ToString(), _setIndivisual);
                 }
                 else
@@ -786,9 +786,9 @@ namespace TalbeNia.View
 						this._uiHeatLowerLimitDown.Enabled = true;
 					}
                 }
-                if (ServiceManager.ConfigService.CurrentMetric.Temperature == MeasureType.FAHRENHEIT)
+                if (ServiceManager.ConfigService.CurrentMetric.Temperature == MeasureType.Fahrenheit)
                 {
-                    double temperature = Metric.Convert(MeasureType.FAHRENHEIT, MeasureType.CELSIUS, HeatLowerLimitTemp);
+                    double temperature = Metric.Convert(MeasureType.Fahrenheit, MeasureType.Celsius, HeatLowerLimitTemp);
                     _remoconController.ExecuteRemocon(HEATLOWERLIMITChangeList, Action.HeatLowerLimit, temperature.ToString(), _setIndivisual);
                 }
                 else
@@ -835,9 +835,9 @@ namespace TalbeNia.View
 						this._uiHeatUpperLimitDown.Enabled = true;
 					}
                 }
-                if (ServiceManager.ConfigService.CurrentMetric.Temperature == MeasureType.FAHRENHEIT)
+                if (ServiceManager.ConfigService.CurrentMetric.Temperature == MeasureType.Fahrenheit)
                 {
-                    double temperature = Metric.Convert(MeasureType.FAHRENHEIT, MeasureType.CELSIUS, HeatUpperLimitTemp);
+                    double temperature = Metric.Convert(MeasureType.Fahrenheit, MeasureType.Celsius, HeatUpperLimitTemp);
                     _remoconController.ExecuteRemocon(HEATUPPERLIMITChangeList, Action.HeatUpperLimit, temperature.ToString(), _setIndivisual);
                 }
                 else
@@ -1009,7 +1009,7 @@ namespace TalbeNia.View
                 }
                 else
                 {
-                    if (ServiceManager.ConfigService.CurrentMetric.Temperature == MeasureType.FAHRENHEIT)
+                    if (ServiceManager.ConfigService.CurrentMetric.Temperature == MeasureType.Fahrenheit)
                     {
                         SetTemp = 75;
                     }
@@ -1031,7 +1031,7 @@ namespace TalbeNia.View
                 }
                 else
                 {//기존에 없었다면
-                    if (ServiceManager.ConfigService.CurrentMetric.Temperature == MeasureType.FAHRENHEIT)
+                    if (ServiceManager.ConfigService.CurrentMetric.Temperature == MeasureType.Fahrenheit)
                     {
                         CoolUpperLimitTemp = 75;
                     }
@@ -1051,7 +1051,7 @@ namespace TalbeNia.View
                 }
                 else
                 {//기존에 없었다면
-                    if (ServiceManager.ConfigService.CurrentMetric.Temperature == MeasureType.FAHRENHEIT)
+                    if (ServiceManager.ConfigService.CurrentMetric.Temperature == MeasureType.Fahrenheit)
                     {
                         CoolLowerLimitTemp = 75;
                     }
@@ -1071,7 +1071,7 @@ namespace TalbeNia.View
                 }
                 else
                 {//기존에 없었다면
-                    if (ServiceManager.ConfigService.CurrentMetric.Temperature == MeasureType.FAHRENHEIT)
+                    if (ServiceManager.ConfigService.CurrentMetric.Temperature == MeasureType.Fahrenheit)
                     {
                         HeatUpperLimitTemp = 75;
                     }
@@ -1091,7 +1091,7 @@ namespace TalbeNia.View
                 }
                 else
                 {//기존에 없었다면
-                    if (ServiceManager.ConfigService.CurrentMetric.Temperature == MeasureType.FAHRENHEIT)
+                    if (ServiceManager.ConfigService.CurrentMetric.Temperature == MeasureType.Fahrenheit)
                     {
                         HeatLowerLimitTemp = 75;
                     }
@@ -1207,7 +1207,7 @@ namespace TalbeNia.View
             this._uiWaterOnButton.Appearance.Reset();
             this._uiWaterOffButton.Appearance.Reset();
 
-            if (ServiceManager.ConfigService.CurrentMetric.Temperature == MeasureType.FAHRENHEIT)
+            if (ServiceManager.ConfigService.CurrentMetric.Temperature == MeasureType.Fahrenheit)
             {
                 SetTemp = 75;
                 HeatLowerLimitTemp = 75;

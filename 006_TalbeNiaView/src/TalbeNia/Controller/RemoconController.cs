@@ -6,6 +6,7 @@ using TalbeNia.Shared;
 using TalbeNia.Communicator.NASA;
 using TalbeNia.Service;
 using TalbeNia.View;
+using Action = TalbeNia.View.Action;
 
 using TalbeNia.Shared.NASA;
 
@@ -167,9 +168,9 @@ namespace TalbeNia.Controller
             _uiUnitList = _remoconView._uiUnitList;
             _uiUnitList.Items.Clear();
 
-            // The SI setting selects the Celsius limits in the SetTemp methods. Every other metric
+            // The Celsius setting selects the Celsius limits in the SetTemp methods. Every other metric
             // uses the Fahrenheit limits.
-            if (ServiceManager.ConfigService.CurrentMetric.Temperature == MeasureType.SI)
+            if (ServiceManager.ConfigService.CurrentMetric.Temperature == MeasureType.Celsius)
             {
                 _isTempUnit = true;
             }
@@ -419,7 +420,7 @@ namespace TalbeNia.Controller
                 GadgetEntity gadget = new GadgetEntity(new DisplayKEY(addressFound.Key, columnNames[i]), ServiceManager.ConfigService.CurrentMetric, false);
 
                 gadget.Name = _uiUnitList.Columns[2].Text;
-                if (i == 2) gadget.Type = GagetEntityStyle.List;
+                if (i == 2) gadget.Type = GagetEntityStyle.Text;
                 else if (i == 3) gadget.FlagValueShowMax = 1;
             }
         }
@@ -471,11 +472,11 @@ namespace TalbeNia.Controller
                     //IDU Power
                     if (value == "on")
                     {
-                        commandPacket = NPacket.Create(address, NPacketType.Command, NDataType.ProportionTempSet, NP.Define.ADR_READ_WRITE.ACTIVE_POWER_INDOOR, 1); //Power ON
+                        commandPacket = NPacket.Create(address, NPacketType.Normal, NDataType.Write, NP.Define.ADR_READ_WRITE.ACTIVE_POWER_INDOOR, 1); //Power ON
                     }
                     else
                     {
-                        commandPacket = NPacket.Create(address, NPacketType.Command, NDataType.ProportionTempSet, NP.Define.ADR_READ_WRITE.ACTIVE_POWER_INDOOR, 0);
+                        commandPacket = NPacket.Create(address, NPacketType.Normal, NDataType.Write, NP.Define.ADR_READ_WRITE.ACTIVE_POWER_INDOOR, 0);
                     }
                     break;
 
@@ -486,19 +487,19 @@ namespace TalbeNia.Controller
                     switch (value)
                     {
                         case "auto":
-                            commandPacket = NPacket.Create(address, NPacketType.Command, NDataType.ProportionTempSet, NP.Define.ADR_READ_WRITE.OPERATION_MODE, 0); //auto heat
+                            commandPacket = NPacket.Create(address, NPacketType.Normal, NDataType.Write, NP.Define.ADR_READ_WRITE.OPERATION_MODE, 0); //auto heat
                             break;
                         case "cool":
-                            commandPacket = NPacket.Create(address, NPacketType.Command, NDataType.ProportionTempSet, NP.Define.ADR_READ_WRITE.OPERATION_MODE, 1); //Cool
+                            commandPacket = NPacket.Create(address, NPacketType.Normal, NDataType.Write, NP.Define.ADR_READ_WRITE.OPERATION_MODE, 1); //Cool
                             break;
                         case "dry":
-                            commandPacket = NPacket.Create(address, NPacketType.Command, NDataType.ProportionTempSet, NP.Define.ADR_READ_WRITE.OPERATION_MODE, 2); //Dry
+                            commandPacket = NPacket.Create(address, NPacketType.Normal, NDataType.Write, NP.Define.ADR_READ_WRITE.OPERATION_MODE, 2); //Dry
                             break;
                         case "fan":
-                            commandPacket = NPacket.Create(address, NPacketType.Command, NDataType.ProportionTempSet, NP.Define.ADR_READ_WRITE.OPERATION_MODE, 3); //Fan
+                            commandPacket = NPacket.Create(address, NPacketType.Normal, NDataType.Write, NP.Define.ADR_READ_WRITE.OPERATION_MODE, 3); //Fan
                             break;
                         case "heat":
-                            commandPacket = NPacket.Create(address, NPacketType.Command, NDataType.ProportionTempSet, NP.Define.ADR_READ_WRITE.OPERATION_MODE, 4); //Heat
+                            commandPacket = NPacket.Create(address, NPacketType.Normal, NDataType.Write, NP.Define.ADR_READ_WRITE.OPERATION_MODE, 4); //Heat
                             break;
                     }
                     break;
@@ -507,19 +508,17 @@ namespace TalbeNia.Controller
                     switch (value)
                     {
                         case "auto":
-                            commandPacket = NPacket.Create(address, NPacketType.Command, NDataType.ProportionTempSet, NP.Define.ADR_READ_WRITE.DI_FAN_OUTPUT, 0); //FAN_AUTO
+                            commandPacket = NPacket.Create(address, NPacketType.Normal, NDataType.Write, NP.Define.ADR_READ_WRITE.DI_FAN_OUTPUT, 0); //FAN_AUTO
                             break;
                         case "high":
-                            commandPacket = NPacket.Create(address, NPacketType.Command, NDataType.ProportionTempSet, NP.Define.ADR_READ_WRITE.DI_FAN_OUTPUT, 3); //FAN_HIGH
+                            commandPacket = NPacket.Create(address, NPacketType.Normal, NDataType.Write, NP.Define.ADR_READ_WRITE.DI_FAN_OUTPUT, 3); //FAN_HIGH
                             break;
-                        // This is the only fan case sent as NDataType.String. The other speeds use
-                        // ProportionTempSet.
                         case "mid":
                             // 2017-07-24, 윗단 수정으로 string 타입으로 변경됨
-                            commandPacket = NPacket.Create(address, NPacketType.Command, NDataType.String, NP.Define.ADR_READ_WRITE.DI_FAN_OUTPUT, 2); //FAN_MID(MEDIUM)
+                            commandPacket = NPacket.Create(address, NPacketType.Normal, NDataType.Write, NP.Define.ADR_READ_WRITE.DI_FAN_OUTPUT, 2); //FAN_MID(MEDIUM)
                             break;
                         case "low":
-                            commandPacket = NPacket.Create(address, NPacketType.Command, NDataType.ProportionTempSet, NP.Define.ADR_READ_WRITE.DI_FAN_OUTPUT, 1); //FAN_LOW
+                            commandPacket = NPacket.Create(address, NPacketType.Normal, NDataType.Write, NP.Define.ADR_READ_WRITE.DI_FAN_OUTPUT, 1); //FAN_LOW
                             break;
                     }
                     break;
@@ -529,12 +528,12 @@ namespace TalbeNia.Controller
                     // The set temperature is sent in tenths of a degree, so 24.5 becomes 245. The
                     // cast truncates toward zero, and Double.Parse uses the current culture's
                     // decimal separator.
-                    commandPacket = NPacket.Create(address, NPacketType.Command, NDataType.ProportionTempSet, NP.Define.ADR_READ_WRITE.GLB_SETTEMP_ADJUST, ((int)(idufahrenheit * 10)));
+                    commandPacket = NPacket.Create(address, NPacketType.Normal, NDataType.Write, NP.Define.ADR_READ_WRITE.GLB_SETTEMP_ADJUST, ((int)(idufahrenheit * 10)));
                     break;
 
                 case Action.Level:  //IDU Level Change
                     int level = int.Parse(value);
-                    commandPacket = NPacket.Create(address, NPacketType.Command, NDataType.ProportionTempSet, 16410, level);
+                    commandPacket = NPacket.Create(address, NPacketType.Normal, NDataType.Write, 16410, level);
                     break;
 
                 case Action.CoolLowerLimit: // 냉방 하한 온도 설정
@@ -547,62 +546,62 @@ namespace TalbeNia.Controller
                     // below send only the top two bytes.
                     data = Convert.ToInt32(CoolLowerTemp) << 16;//윗자리 2바이트는 설정값 ex)18.0 * 10, 아래 2바이트는 세팅 후 기존 온도 32도로 아무값이나 넣어도 작동됨.
                     data = data + (data2 << 8);
-                    commandPacket = NPacket.Create(address, NPacketType.Command, NDataType.ProportionTempSet, NP.Define.ADR_COOLHEATCHANGEMODE.ADR_CONTROL_COOLLOW, data);
+                    commandPacket = NPacket.Create(address, NPacketType.Normal, NDataType.Write, NP.Define.ADR_COOLHEATCHANGEMODE.ADR_CONTROL_COOLLOW, data);
                     break;
 
                 case Action.CoolUpperLimit: // 냉방 상한 온도 설정 
                     double CoolUpperTemp = Math.Truncate(Double.Parse(value) * 10);
                     data = Convert.ToInt32(CoolUpperTemp) << 16;
                     data = data + (data2 << 8);
-                    commandPacket = NPacket.Create(address, NPacketType.Command, NDataType.ProportionTempSet, NP.Define.ADR_COOLHEATCHANGEMODE.ADR_CONTROL_COOLHIGH, data);
+                    commandPacket = NPacket.Create(address, NPacketType.Normal, NDataType.Write, NP.Define.ADR_COOLHEATCHANGEMODE.ADR_CONTROL_COOLHIGH, data);
                     break;
 
                 case Action.HeatLowerLimit: // 난방 하한 온도 설정
                     double HeatLowerTemp = Math.Truncate(Double.Parse(value) * 10);
                     data = Convert.ToInt32(HeatLowerTemp) << 16;
                     data = data + (data2 << 8);
-                    commandPacket = NPacket.Create(address, NPacketType.Command, NDataType.ProportionTempSet, NP.Define.ADR_COOLHEATCHANGEMODE.ADR_CONTROL_HEATLOW, data);
+                    commandPacket = NPacket.Create(address, NPacketType.Normal, NDataType.Write, NP.Define.ADR_COOLHEATCHANGEMODE.ADR_CONTROL_HEATLOW, data);
                     break;
 
                 case Action.HeatUpperLimit: // 난방 상한 온도 설정
                     double HeatUpperTemp = Math.Truncate(Double.Parse(value) * 10);
                     data = Convert.ToInt32(HeatUpperTemp) << 16;
                     data = data + (data2 << 8);
-                    commandPacket = NPacket.Create(address, NPacketType.Command, NDataType.ProportionTempSet, NP.Define.ADR_COOLHEATCHANGEMODE.ADR_CONTROL_HEATHIGH, data);
+                    commandPacket = NPacket.Create(address, NPacketType.Normal, NDataType.Write, NP.Define.ADR_COOLHEATCHANGEMODE.ADR_CONTROL_HEATHIGH, data);
                     break;
 
                 case Action.CoolLowerLimitClear: // 냉방 하한 온도 설정 해제
                     double CoolLowerTempCancelMode = Math.Truncate(Double.Parse(value) * 10);
                     data = Convert.ToInt32(CoolLowerTempCancelMode) << 16;
-                    commandPacket = NPacket.Create(address, NPacketType.Command, NDataType.ProportionTempSet, NP.Define.ADR_COOLHEATCHANGEMODE.ADR_CONTROL_COOLLOW, data);
+                    commandPacket = NPacket.Create(address, NPacketType.Normal, NDataType.Write, NP.Define.ADR_COOLHEATCHANGEMODE.ADR_CONTROL_COOLLOW, data);
                     break;
 
                 case Action.CoolUpperLimitClear: // 냉방 상한 온도 설정 해제
                     double CoolUpperTempCancelMode = Math.Truncate(Double.Parse(value) * 10);
                     data = Convert.ToInt32(CoolUpperTempCancelMode) << 16;
-                    commandPacket = NPacket.Create(address, NPacketType.Command, NDataType.ProportionTempSet, NP.Define.ADR_COOLHEATCHANGEMODE.ADR_CONTROL_COOLHIGH, data);
+                    commandPacket = NPacket.Create(address, NPacketType.Normal, NDataType.Write, NP.Define.ADR_COOLHEATCHANGEMODE.ADR_CONTROL_COOLHIGH, data);
                     break;
 
                 case Action.HeatLowerLimitClear: // 난방 하한 온도 설정 해제
                     double HeatLowerTempCancelMode = Math.Truncate(Double.Parse(value) * 10);
                     data = Convert.ToInt32(HeatLowerTempCancelMode) << 16;
-                    commandPacket = NPacket.Create(address, NPacketType.Command, NDataType.ProportionTempSet, NP.Define.ADR_COOLHEATCHANGEMODE.ADR_CONTROL_HEATLOW, data);
+                    commandPacket = NPacket.Create(address, NPacketType.Normal, NDataType.Write, NP.Define.ADR_COOLHEATCHANGEMODE.ADR_CONTROL_HEATLOW, data);
                     break;
 
                 case Action.HeatUpperLimitClear: // 난방 상한 온도 설정 해제
                     double HeatUpperTempCancelMode = Math.Truncate(Double.Parse(value) * 10);
                     data = Convert.ToInt32(HeatUpperTempCancelMode) << 16;
-                    commandPacket = NPacket.Create(address, NPacketType.Command, NDataType.ProportionTempSet, NP.Define.ADR_COOLHEATCHANGEMODE.ADR_CONTROL_HEATHIGH, data);
+                    commandPacket = NPacket.Create(address, NPacketType.Normal, NDataType.Write, NP.Define.ADR_COOLHEATCHANGEMODE.ADR_CONTROL_HEATHIGH, data);
                     break;
 
                 case Action.ModeLimitClear: // 냉방, 난방 상한하한 설정 해제
                     int runModeCancelMode = Int32.Parse(value);
-                    commandPacket = NPacket.Create(address, NPacketType.Command, NDataType.ProportionTempSet, NP.Define.ADR_COOLHEATCHANGEMODE.ADR_CONTROL_MODESETTING, runModeCancelMode);
+                    commandPacket = NPacket.Create(address, NPacketType.Normal, NDataType.Write, NP.Define.ADR_COOLHEATCHANGEMODE.ADR_CONTROL_MODESETTING, runModeCancelMode);
                     break;
 
                 case Action.TemperatureSensor: // 운전가능온도 (자동, 냉방, 난방, 제습) 설정
                     int temperatureSensor = Int32.Parse(value);
-                    commandPacket = NPacket.Create(address, NPacketType.Command, NDataType.ProportionTempSet, NP.Define.ADR_READ_WRITE.MD_TEMP_SENSOR_SEL, temperatureSensor);
+                    commandPacket = NPacket.Create(address, NPacketType.Normal, NDataType.Write, NP.Define.ADR_READ_WRITE.MD_TEMP_SENSOR_SEL, temperatureSensor);
                     break;
             }
             return commandPacket;
@@ -665,7 +664,7 @@ namespace TalbeNia.Controller
                 // A selection of none or of two or more units sends one packet to set address 0x20
                 // on the selected channel. The address masks that follow say which units the
                 // command applies to.
-                address.Class = NAddress.AddressClass.Convert;
+                address.Class = NAddress.AddressClass.BroadcastSetLayer;
                 address.Channel = ServiceManager.ControlLayerService.SelectedControlUnit.Address.Channel;
                 address.SetAddress = 0x20;
 
@@ -716,22 +715,22 @@ namespace TalbeNia.Controller
         {
             // Sends a reset once to three fixed broadcast addresses in turn. IsTryOnce is set so
             // that each send is tried only once.
-            NPacket packet = NPacket.Create(NAddress.Parse("b1.ff.ff"), NPacketType.Command, NDataType.Int, NP.Define.ADR_HPMCONTROL.ADR_MC_RESET, 1); 
+            NPacket packet = NPacket.Create(NAddress.Parse("b1.ff.ff"), NPacketType.Normal, NDataType.Write, NP.Define.ADR_HPMCONTROL.ADR_MC_RESET, 1); 
             packet.Command.IsTryOnce = true;
             ServiceManager.CommunicationService.NSend(packet);
 
-            packet = NPacket.Create(NAddress.Parse("b2.ff.ff"), NPacketType.Command, NDataType.Int, NP.Define.ADR_HPMCONTROL.ADR_MC_RESET, 1); 
+            packet = NPacket.Create(NAddress.Parse("b2.ff.ff"), NPacketType.Normal, NDataType.Write, NP.Define.ADR_HPMCONTROL.ADR_MC_RESET, 1); 
             packet.Command.IsTryOnce = true;
             ServiceManager.CommunicationService.NSend(packet);
 
-            packet = NPacket.Create(NAddress.Parse("b4.ff.ff"), NPacketType.Command, NDataType.Int, NP.Define.ADR_HPMCONTROL.ADR_MC_RESET, 1); 
+            packet = NPacket.Create(NAddress.Parse("b4.ff.ff"), NPacketType.Normal, NDataType.Write, NP.Define.ADR_HPMCONTROL.ADR_MC_RESET, 1); 
             packet.Command.IsTryOnce = true;
             ServiceManager.CommunicationService.NSend(packet);
         }
 
         internal void RefreshSensorType()
         {
-            NPacket packet = NPacket.Create(NAddress.SelfBroadCast, NPacketType.Command, NDataType.Enum, NP.Define.ADR_READ_WRITE.MD_TEMP_SENSOR_SEL, 0); 
+            NPacket packet = NPacket.Create(NAddress.SelfBroadCast, NPacketType.Normal, NDataType.Write, NP.Define.ADR_READ_WRITE.MD_TEMP_SENSOR_SEL, 0); 
             packet.Command.IsTryOnce = true;
             ServiceManager.CommunicationService.NSend(packet);
         }
