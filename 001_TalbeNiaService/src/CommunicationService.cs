@@ -120,13 +120,15 @@ namespace TalbeNia.Service
             _communicator.NasaPacketReceived -= Communicator_NasaPacketReceived;
             _communicator.Close();
             _communicator = null;
-            _status = CommunicationStatus.Disconnected;
             _isStateInstallNetwork = false;
 
+            // Raised while the status still tells what was closed: ControlLayerService drops the
+            // units of a live bus only when the Ready that follows comes while Connected.
             if (Closed != null)
             {
                 Closed(this, EventArgs.Empty);
             }
+            _status = CommunicationStatus.Disconnected;
         }
 
         /// <summary>

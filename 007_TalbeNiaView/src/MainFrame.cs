@@ -23,6 +23,8 @@ namespace TalbeNia.View
         /// </summary>
         public event CancelEventHandler ApplicationMenuDropping;
 
+        private readonly System.Collections.Generic.List<DockableControlPane> _dynamicPanes = new System.Collections.Generic.List<DockableControlPane>();
+
         public MainFrame()
         {
             InitializeComponent();
@@ -36,21 +38,36 @@ namespace TalbeNia.View
         public void Initialize()
         {
             _ultraDockManager.ControlPanes.Clear();
+            _dynamicPanes.Clear();
         }
 
         /// <summary>
-        /// Removes the gadget-frame panes and keeps the trend panes.
+        /// Removes the panes that frames raised while data came in (a frame that shows once a unit
+        /// reports a value); the panes the project laid out, and the trend panes, stay.
         /// </summary>
         public void RemoveDynamicPanel()
         {
-            foreach (DockableControlPane pane in _ultraDockManager.ControlPanes.Where(p => !"TrendPane".Equals(p.Tag)).ToList())
+            foreach (DockableControlPane pane in _dynamicPanes)
             {
                 _ultraDockManager.ControlPanes.Remove(pane);
             }
+            _dynamicPanes.Clear();
         }
 
+        /// <summary>
+        /// Docks a frame's pane; a pane already docked under the frame's key (the project opened
+        /// again) gives way to the new one.
+        /// </summary>
         public void AddPanel(DockableControlPane pane, DockedLocation location)
         {
+            if (_ultraDockManager.ControlPanes.Exists(pane.Key) && _ultraDockManager.ControlPanes[pane.Key] != pane)
+            {
+                _ultraDockManager.ControlPanes.Remove(pane.Key);
+            }
+            if (ServiceManager.CommunicationService.Status != CommunicationStatus.Disconnected)
+            {
+                _dynamicPanes.Add(pane);
+            }
             _ultraDockManager.DockControlPane(pane, location);
         }
 

@@ -94,6 +94,18 @@ namespace TalbeNia.Tests
         }
 
         [Fact]
+        public void AReinitializedBusIsDiscoveredAgain()
+        {
+            Connect();
+            int added = 0;
+            ServiceManager.ControlLayerService.ControlUnitAdded += (sender, e) => added++;
+
+            ServiceManager.ReInitialize();
+            Assert.True(WaitFor(() => added == 1 && ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.Indoor).Count == 3, 30));
+            ServiceManager.EndProject();
+        }
+
+        [Fact]
         public void EepromWriteRunsAllItsStepsAndTheUnitKeepsTheOption()
         {
             Connect();
