@@ -132,7 +132,7 @@ namespace TalbeNia.Service
             // Menu clicks are wired only when the status is neither Connected nor DisConnected; in
             // those two states the menu bar is disabled and no click handler is attached.
             if (ServiceManager.CommunicationService.Status == CommunicationStatus.Connected ||
-                ServiceManager.CommunicationService.Status == CommunicationStatus.Disconnected)
+                ServiceManager.CommunicationService.Status == CommunicationStatus.DisConnected)
             {
                 if (e.Content.Menu != null)
                     e.Content.Menu.DisableMenuBar();

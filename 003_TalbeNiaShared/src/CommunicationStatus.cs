@@ -16,6 +16,11 @@ namespace TalbeNia.Shared
         Started,
         Stopped,
         ReplayFinished,
-        Disablize
+        Disablize,
+        /// <summary>
+        /// A state of its own that no service sets: DisplayService disables the frame menus of
+        /// frames raised while Connected or in this state.
+        /// </summary>
+        DisConnected
     }
 }

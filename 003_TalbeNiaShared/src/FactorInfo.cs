@@ -21,6 +21,12 @@ namespace TalbeNia.Shared
         public event PropertyChangedEventHandler PropertyChanged;
 
         /// <summary>
+        /// The same change under the name Mono's data binding listens for (it does not follow
+        /// PropertyChanged).
+        /// </summary>
+        public event EventHandler TextValueChanged;
+
+        /// <summary>
         /// Defaults: type "string", no protocol, position 0,0, address 0 and no value entity.
         /// </summary>
         public FactorInfo(string name)
@@ -105,6 +111,8 @@ namespace TalbeNia.Shared
         {
             if (PropertyChanged != null)
                 PropertyChanged(this, new PropertyChangedEventArgs("TextValue"));
+            if (TextValueChanged != null)
+                TextValueChanged(this, EventArgs.Empty);
         }
     }
 }
