@@ -1,7 +1,7 @@
 using System;
+using System.Collections.Generic;
 using System.ComponentModel;
 using System.Drawing;
-using System.Linq;
 using System.Windows.Forms;
 
 using Infragistics.Win.UltraWinDock;
@@ -23,7 +23,7 @@ namespace TalbeNia.View
         /// </summary>
         public event CancelEventHandler ApplicationMenuDropping;
 
-        private readonly System.Collections.Generic.List<DockableControlPane> _dynamicPanes = new System.Collections.Generic.List<DockableControlPane>();
+        private readonly List<DockableControlPane> _dynamicPanes = new List<DockableControlPane>();
 
         public MainFrame()
         {
@@ -64,7 +64,7 @@ namespace TalbeNia.View
             {
                 _ultraDockManager.ControlPanes.Remove(pane.Key);
             }
-            if (ServiceManager.CommunicationService.Status != CommunicationStatus.Disconnected)
+            if (ServiceManager.CommunicationService.Status != CommunicationStatus.Disconnected && !"TrendPane".Equals(pane.Tag))
             {
                 _dynamicPanes.Add(pane);
             }
