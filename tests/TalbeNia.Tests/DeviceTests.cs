@@ -68,7 +68,9 @@ namespace TalbeNia.Tests
             ServiceManager.Initialize();
             ServiceManager.ControlLayerService.ControlUnitAdded += (sender, e) => ServiceManager.ControlLayerService.setSelectedControlUnit(e.ControlUnit.Address);
             ServiceManager.CurrentProject = ServiceManager.ConfigService.GetProjectByKey("DVM S");
-            Assert.True(ServiceManager.StartProject(CommunicationType.RS485, DeviceFixture.Port));
+            // The port is chosen as "Select Port" does, so a reinitialized link opens it again.
+            ServiceManager.ConfigService.SelectedPort = DeviceFixture.Port;
+            Assert.True(ServiceManager.StartProject(CommunicationType.RS485, ServiceManager.ConfigService.SelectedPort));
             Assert.True(WaitFor(() => ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.Indoor).Count == 3, 30));
         }
 
