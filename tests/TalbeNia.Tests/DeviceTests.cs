@@ -96,6 +96,20 @@ namespace TalbeNia.Tests
         }
 
         [Fact]
+        public void TenantAddressDialogListsTheWiFiKitWithItsMacAndTenant()
+        {
+            Connect();
+            using (TalbeNia.View.TenantAddressControlDialog dialog = new TalbeNia.View.TenantAddressControlDialog())
+            {
+                ListView list = (ListView)dialog.Controls.Find("_uiDeviceListView", true)[0];
+                Assert.True(WaitFor(() => list.Items.Count == 1 && list.Items[0].SubItems[2].Text == "3", 10));
+                Assert.Equal("62.00.00", list.Items[0].Text);
+                Assert.Equal("02:16:3E:5A:01:23", list.Items[0].SubItems[1].Text);
+            }
+            ServiceManager.EndProject();
+        }
+
+        [Fact]
         public void AReinitializedBusIsDiscoveredAgain()
         {
             Connect();
