@@ -171,6 +171,8 @@ namespace TalbeNia.View
                 ui.AutoSize = true;
                 ui.BackColor = Color.White;
                 ui.ForeColor = Color.Blue;
+                // Mono never shows again a label that was empty (zero-sized) when it was stacked.
+                ui.MinimumSize = new Size(1, 1);
 
                 ui.Location = new System.Drawing.Point(fi.LocationX, fi.LocationY);
                 ui.Name = fi.Name;
