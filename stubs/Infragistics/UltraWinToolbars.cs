@@ -894,6 +894,8 @@ namespace Infragistics.Win.UltraWinToolbars
             Page.Text = key;
             Page.Tag = this;
             Page.Controls.Add(Strip);
+            // Mono keeps stale bounds for an item laid out while the page was hidden.
+            Page.VisibleChanged += (s, e) => Strip.PerformLayout();
             Groups = new RibbonGroupsCollection(this);
         }
 
