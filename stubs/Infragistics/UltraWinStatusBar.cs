@@ -64,14 +64,11 @@ namespace Infragistics.Win.UltraWinStatusBar
             set
             {
                 _sizingMode = value;
+                // A button sizes to its caption either way; only a label springs.
                 ToolStripStatusLabel label = Item as ToolStripStatusLabel;
                 if (label != null)
                 {
                     label.Spring = value == PanelSizingMode.Spring;
-                }
-                else
-                {
-                    Item.AutoSize = value != PanelSizingMode.Spring;
                 }
             }
         }
