@@ -74,6 +74,24 @@ namespace TalbeNia.Tests
             Assert.True(WaitFor(() => ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.Indoor).Count == 3, 30));
         }
 
+        /// <summary>A firmware image past the boot loader (16 KB), as Intel hex records.</summary>
+        private static string HexFile()
+        {
+            string hex = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() + ".hex");
+            StringBuilder records = new StringBuilder();
+            for (int address = 0; address < 16384 + 2500; address += 32)
+            {
+                byte[] record = new byte[36];
+                record[0] = 32;
+                record[1] = (byte)(address >> 8);
+                record[2] = (byte)address;
+                for (int i = 0; i < 32; i++) record[4 + i] = (byte)(address + i * 7);
+                records.Append(':').Append(BitConverter.ToString(record).Replace("-", "")).Append(((byte)-record.Sum(b => b)).ToString("X2")).Append("\r\n");
+            }
+            File.WriteAllText(hex, records + ":00000001FF\r\n");
+            return hex;
+        }
+
         private static DataEntity Value(string address, string id)
         {
             DeviceUnit unit = ServiceManager.DeviceUnitService.GetDeviceUnit(NAddress.Parse(address));
@@ -110,6 +128,41 @@ namespace TalbeNia.Tests
         }
 
         [Fact]
+        public void AbnormalDataBackupGathersEveryHistoryPageIntoItsFile()
+        {
+            Connect();
+            DateTime start = DateTime.Now.AddSeconds(-1);
+            OutdoorEepromHistoryService history = new OutdoorEepromHistoryService();
+            int progress = 0;
+            history.ProgressChanged += (sender, e) => progress = e.ProgressPercentage;
+
+            history.RequestOutdoorBackupData(EepromHistoryOperation.ErrorCycle);
+            Assert.True(WaitFor(() => progress == 100, 60));
+            FileInfo file = new DirectoryInfo(ServiceManager.ConfigService.GetRecordFolderPath()).GetFiles("*-EEPROM.xls", SearchOption.AllDirectories)
+                .Single(f => f.LastWriteTime >= start);
+            Assert.True(file.Length > 0);
+            ServiceManager.EndProject();
+        }
+
+        [Fact]
+        public void UartUpdateWithoutTheBusLoadsTheImageIntoTheBoard()
+        {
+            SynchronizationContext.SetSynchronizationContext(new WindowsFormsSynchronizationContext());
+            ServiceManager.Initialize();
+            ServiceManager.ConfigService.SelectedPort = DeviceFixture.Port;
+            UARTUpdateService uart = new UARTUpdateService();
+            SystemFeedbackArgs last = null;
+            uart.SystemFeedbackReceived += (sender, e) => last = e;
+
+            uart.Update(HexFile(), 115200, 16);
+            Assert.True(WaitFor(() => last != null && last.Context == SystemFeedbackContext.Failed, 180));
+            Assert.Equal("Dlg_Update_SuccessDownload", last.SystemMessage);
+            Assert.Equal(100, last.Progress);
+            // As the view does on closing: the port goes back to the bus.
+            uart.Reset();
+        }
+
+        [Fact]
         public void AReinitializedBusIsDiscoveredAgain()
         {
             Connect();
@@ -142,18 +195,7 @@ namespace TalbeNia.Tests
         public void FirmwareUpdateSendsEverySegmentAndTheUnitConfirmsIt()
         {
             Connect();
-            string hex = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() + ".hex");
-            StringBuilder records = new StringBuilder();
-            for (int address = 0; address < 16384 + 2500; address += 32)
-            {
-                byte[] record = new byte[36];
-                record[0] = 32;
-                record[1] = (byte)(address >> 8);
-                record[2] = (byte)address;
-                for (int i = 0; i < 32; i++) record[4 + i] = (byte)(address + i * 7);
-                records.Append(':').Append(BitConverter.ToString(record).Replace("-", "")).Append(((byte)-record.Sum(b => b)).ToString("X2")).Append("\r\n");
-            }
-            File.WriteAllText(hex, records + ":00000001FF\r\n");
+            string hex = HexFile();
             DeviceUpdateItemInfo target = new DeviceUpdateItemInfo { Address = NAddress.Parse("20.00.01"), Status = DeviceUpdateItemInfo.DownloadStatus.Processing };
             bool ended = false;
             ServiceManager.DeviceUpdateService.ProgressChanged += (sender, e) => ended |= e.ProgressPercentage == 100 || e.ProgressPercentage == -2;
