@@ -106,6 +106,7 @@ namespace Infragistics.Win.UltraWinStatusBar
         {
             base.InsertItem(index, item);
             item.Item.Tag = item;
+            item.Item.Click += (s, e) => _owner.OnPanelClick(item);
             _owner.Items.Insert(index, item.Item);
         }
 
@@ -151,11 +152,10 @@ namespace Infragistics.Win.UltraWinStatusBar
             public int Right { get => _bar.Padding.Right; set => _bar.Padding = new Padding(Left, Top, value, Bottom); }
         }
 
-        protected override void OnItemClicked(ToolStripItemClickedEventArgs e)
+        /// <summary>From the panel's own Click, which a mouse click and PerformClick both raise.</summary>
+        internal void OnPanelClick(UltraStatusPanel panel)
         {
-            base.OnItemClicked(e);
-            UltraStatusPanel panel = e.ClickedItem.Tag as UltraStatusPanel;
-            if (panel != null && panel.Style == PanelStyle.Button)
+            if (panel.Style == PanelStyle.Button)
             {
                 ButtonClick?.Invoke(this, new PanelEventArgs(panel));
             }

@@ -9,6 +9,7 @@ using TalbeNia.Communicator.NASA;
 using TalbeNia.Service;
 using TalbeNia.Service.EEPROM;
 using TalbeNia.Shared;
+using TalbeNia.Shared.Gadget;
 using TalbeNia.Shared.NASA;
 using Xunit;
 
@@ -25,10 +26,15 @@ namespace TalbeNia.Tests
         public static readonly int Port = 10 + Process.GetCurrentProcess().Id % 80;
         private readonly Process _device;
 
-        public DeviceFixture()
+        public DeviceFixture() : this("3 1000")
+        {
+        }
+
+        /// <summary>The stand-in's arguments after the port: indoor units, notification period, product.</summary>
+        protected DeviceFixture(string units)
         {
             string exe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "stubs", "NasaDevice", "bin", "Debug", "NasaDevice.exe");
-            _device = Process.Start(new ProcessStartInfo("mono", "\"" + exe + "\" " + Port + " 3 1000") { UseShellExecute = false });
+            _device = Process.Start(new ProcessStartInfo("mono", "\"" + exe + "\" " + Port + " " + units) { UseShellExecute = false });
             for (int i = 0; i < 100 && !File.Exists("/dev/ttyS" + Port); i++)
             {
                 Thread.Sleep(100);
@@ -45,7 +51,7 @@ namespace TalbeNia.Tests
 
     public class DeviceTests : IClassFixture<DeviceFixture>
     {
-        private static bool WaitFor(Func<bool> condition, int seconds)
+        internal static bool WaitFor(Func<bool> condition, int seconds)
         {
             DateTime end = DateTime.Now.AddSeconds(seconds);
             while (DateTime.Now < end && !condition())
@@ -60,18 +66,18 @@ namespace TalbeNia.Tests
         /// Connects as the program does (the first control unit found is selected, as the ribbon
         /// does) and waits for the announced units.
         /// </summary>
-        private static void Connect()
+        internal static void Connect(string projectKey = "DVM S", int indoors = 3)
         {
             // The services hand their events to the thread that starts them, as to the program's
             // window thread; this test thread pumps them.
             SynchronizationContext.SetSynchronizationContext(new WindowsFormsSynchronizationContext());
             ServiceManager.Initialize();
             ServiceManager.ControlLayerService.ControlUnitAdded += (sender, e) => ServiceManager.ControlLayerService.setSelectedControlUnit(e.ControlUnit.Address);
-            ServiceManager.CurrentProject = ServiceManager.ConfigService.GetProjectByKey("DVM S");
+            ServiceManager.CurrentProject = ServiceManager.ConfigService.GetProjectByKey(projectKey);
             // The port is chosen as "Select Port" does, so a reinitialized link opens it again.
             ServiceManager.ConfigService.SelectedPort = DeviceFixture.Port;
             Assert.True(ServiceManager.StartProject(CommunicationType.RS485, ServiceManager.ConfigService.SelectedPort));
-            Assert.True(WaitFor(() => ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.Indoor).Count == 3, 30));
+            Assert.True(WaitFor(() => ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.Indoor).Count == indoors, 30));
         }
 
         /// <summary>A firmware image past the boot loader (16 KB), as Intel hex records.</summary>
@@ -204,6 +210,30 @@ namespace TalbeNia.Tests
             Assert.True(WaitFor(() => ended, 180));
             Assert.Equal(DeviceUpdateItemInfo.DownloadStatus.Processing, target.Status);
             Assert.Equal("Dlg_Update_SuccessDownload", target.Message);
+            ServiceManager.EndProject();
+        }
+    }
+
+    /// <summary>The stand-in as an EHS outdoor unit with one EHS Mono hydro unit.</summary>
+    public class EhsDeviceFixture : DeviceFixture
+    {
+        public EhsDeviceFixture() : base("1 1000 \"EHS MONO\"")
+        {
+        }
+    }
+
+    public class EhsDeviceTests : IClassFixture<EhsDeviceFixture>
+    {
+        [Fact]
+        public void ReadFsvFromTheFrameMenuFetchesTheHydroUnitsFieldSettings()
+        {
+            DeviceTests.Connect("EHS Mono Split", 1);
+            DeviceUnit hydro = ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.Indoor, "EhsMono").Single();
+            Assert.False(hydro.DataEntities.ContainsKey("VAR_IN_FSV_MSG_424A"));
+            GadgetFrame fsv = ServiceManager.DisplayService.Frames.OfType<GadgetFrame>().Single(f => f.ID == "ID_EHS_Mono_Split_FSV");
+
+            fsv.Menu.MenuBar.Items.Cast<ToolStripItem>().Single(i => i.Text == "Read FSV").PerformClick();
+            Assert.True(DeviceTests.WaitFor(() => hydro.DataEntities.ContainsKey("VAR_IN_FSV_MSG_424A"), 10));
             ServiceManager.EndProject();
         }
     }
