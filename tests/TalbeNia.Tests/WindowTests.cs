@@ -1,9 +1,9 @@
 using System;
 using System.Collections.Generic;
 using System.Linq;
-using Infragistics.Win.UltraWinToolbars;
 using TalbeNia.Communicator;
 using TalbeNia.Communicator.NASA;
+using TalbeNia.Controller;
 using TalbeNia.Service;
 using TalbeNia.Shared;
 using TalbeNia.Shared.NASA;
@@ -14,18 +14,6 @@ namespace TalbeNia.Tests
 {
     public class WindowTests
     {
-        /// <summary>
-        /// Applies one ToolEnableCondition to the ribbon the way RibbonController does: every tool
-        /// whose int mask holds the condition is switched on (Enable, EnableWhen*) or off.
-        /// </summary>
-        private static void Apply(MainFrame frame, int condition)
-        {
-            foreach (ToolBase tool in frame._uiRibbonManager.Tools.Cast<ToolBase>().Where(t => t.SharedProps.Tag is int && ((int)t.SharedProps.Tag & condition) == condition))
-            {
-                tool.SharedProps.Enabled = condition == 0 || condition == 2 || condition == 4;
-            }
-        }
-
         private static string[] Enabled(MainFrame frame, params string[] keys)
         {
             return keys.Where(key => frame._uiRibbonManager.Tools[key].SharedProps.Enabled).ToArray();
@@ -34,20 +22,17 @@ namespace TalbeNia.Tests
         [Fact]
         public void RibbonOffersTheBusToolsOnlyWhileConnectedAndThePortToolsOnlyWithoutTheLink()
         {
+            ServiceManager.Initialize();
             MainFrame frame = new MainFrame();
+            RibbonController ribbon = new RibbonController(frame._uiRibbonManager, frame);
             string[] bus = { "Start Backup", "Controller", "Report Wizard", "RawdataViewer", "EEPROM Writer", "IndoorOptionWriter", "Control Unoccupied Room", "HWTest", "UART_Update", "Auto Start Up Result", "Open Project" };
 
-            Apply(frame, 1);
-            Apply(frame, 64);
             Assert.Equal(new[] { "HWTest", "UART_Update", "Open Project" }, Enabled(frame, bus));
-            Apply(frame, 4);
-            Apply(frame, 32);
+            ribbon.FeedBackConnected();
             Assert.Equal(bus.Take(7).Concat(new[] { "Auto Start Up Result" }), Enabled(frame, bus));
-            Apply(frame, 0);
-            Apply(frame, 8);
+            ribbon.FeedBackDisconnected();
             Assert.Equal(new[] { "HWTest", "UART_Update", "Open Project" }, Enabled(frame, bus));
-            Apply(frame, 2);
-            Apply(frame, 16);
+            ribbon.FeedBackReplayStarted("record.ndvr");
             Assert.Equal(new[] { "HWTest", "UART_Update", "Auto Start Up Result", "Open Project" }, Enabled(frame, bus));
             Assert.IsType<RecordPlayer>(frame._uiRibbonManager.Tools["ReplayControlContainer"].Control);
             frame.Dispose();
