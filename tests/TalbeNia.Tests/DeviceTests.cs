@@ -222,6 +222,33 @@ namespace TalbeNia.Tests
         }
     }
 
+    /// <summary>The stand-in with two outdoor units, each on a channel of its own with three indoor units.</summary>
+    public class TwoChannelDeviceFixture : DeviceFixture
+    {
+        public TwoChannelDeviceFixture() : base("3 1000 \"DVM S\" 2")
+        {
+        }
+    }
+
+    public class ControlUnitTests : IClassFixture<TwoChannelDeviceFixture>
+    {
+        [Fact]
+        public void ChoosingAControlUnitGivesThatChannelsUnits()
+        {
+            DeviceTests.Connect();
+            Assert.True(DeviceTests.WaitFor(() => ServiceManager.ControlLayerService.ControlUnits.Count == 2
+                && ServiceManager.ControlLayerService.ControlUnits.Values.All(c => c.DeviceUnits.Values.Count(u => u.Address.Class == NAddress.AddressClass.Indoor) == 3), 30));
+            foreach (byte channel in new byte[] { 0, 1 })
+            {
+                ServiceManager.ControlLayerService.setSelectedControlUnit(NAddress.Parse("10.0" + channel + ".00"));
+                Assert.Equal(new[] { 0, 1, 2 }, ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.Indoor)
+                    .Where(u => u.Address.Channel == channel).Select(u => (int)u.Address.SetAddress));
+                Assert.Equal(3, ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.Indoor).Count);
+            }
+            ServiceManager.EndProject();
+        }
+    }
+
     public class EhsDeviceTests : IClassFixture<EhsDeviceFixture>
     {
         [Fact]
