@@ -3,6 +3,7 @@ using System.Collections.Generic;
 using System.ComponentModel;
 using System.Drawing;
 using System.IO;
+using System.Linq;
 using System.Text;
 using System.Windows.Forms;
 using C1.C1Excel;
@@ -50,6 +51,8 @@ namespace TalbeNia.View
         public DeviceUpdateView()
         {
             InitializeComponent();
+            // The box frames the controls drawn over it; Mono stacks it above them, so they are raised once shown.
+            Shown += (sender, e) => Controls.Cast<Control>().Where(c => c != groupBox1 && c.Bounds.IntersectsWith(groupBox1.Bounds)).ToList().ForEach(c => c.BringToFront());
 
             Text = LocalText.GetInstance().GetDomainText("DeviceUpdateFirmware");
             _uiFixedUpdateLabel.Text = LocalText.GetInstance().GetDomainText("DeviceUpdateFirmware");
