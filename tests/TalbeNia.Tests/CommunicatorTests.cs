@@ -69,6 +69,23 @@ namespace TalbeNia.Tests
             }
         }
 
+        /// <summary>
+        /// Reads a byte stream through a tokenizer and the parser with the shipped rules, joined
+        /// as the program joins them; gives the last reading of each ID.
+        /// </summary>
+        internal static Dictionary<string, DataEntity> Parse(byte[] stream)
+        {
+            UnitTestAdapter adapter = new UnitTestAdapter();
+            NPacketTokenizer tokenizer = new NPacketTokenizer();
+            tokenizer.Adapter = adapter;
+            NPacketParser parser = new NPacketParser();
+            parser.PacketTokenizer = tokenizer;
+            Dictionary<string, DataEntity> readings = new Dictionary<string, DataEntity>();
+            parser.EntityReceived += (sender, e) => readings[e.DataEntity.ID] = e.DataEntity;
+            adapter.Open(stream);
+            return readings;
+        }
+
         private static NPacket Frame(string sender, ushort message, int value)
         {
             NPacket packet = NPacket.Create(NAddress.GetMyAddress(), NPacketType.Normal, NDataType.Notifiaction, message, value);
@@ -186,14 +203,6 @@ namespace TalbeNia.Tests
         [Fact]
         public void ParserTurnsPacketsIntoReadingsByTheShippedRules()
         {
-            UnitTestAdapter adapter = new UnitTestAdapter();
-            NPacketTokenizer tokenizer = new NPacketTokenizer();
-            tokenizer.Adapter = adapter;
-            NPacketParser parser = new NPacketParser();
-            parser.PacketTokenizer = tokenizer;
-            Dictionary<string, DataEntity> readings = new Dictionary<string, DataEntity>();
-            parser.EntityReceived += (sender, e) => readings[e.DataEntity.ID] = e.DataEntity;
-
             NPacket values = Frame("20.00.00", 0x4000, 1);
             values.MessageSetList.Add(new NMessageSet(0x4201, 235));
             NPacket structure = NPacket.Create(NAddress.GetMyAddress(), NPacketType.Normal, NDataType.Notifiaction, 0x0604, Encoding.ASCII.GetBytes("AC123\0"));
@@ -201,7 +210,7 @@ namespace TalbeNia.Tests
             structure.SkipPreamble = true;
             List<byte> stream = new List<byte>(values.Encode());
             stream.AddRange(structure.Encode());
-            adapter.Open(stream.ToArray());
+            Dictionary<string, DataEntity> readings = Parse(stream.ToArray());
 
             Assert.Equal(1, readings["ENUM_in_operation_power"].NumericValue);
             Assert.Equal("On", readings["ENUM_in_operation_power"].TextValue);

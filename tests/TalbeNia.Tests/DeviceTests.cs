@@ -30,7 +30,7 @@ namespace TalbeNia.Tests
         {
         }
 
-        /// <summary>The stand-in's arguments after the port: indoor units, notification period, product.</summary>
+        /// <summary>The stand-in's arguments after the port: indoor units, notification period, product, outdoor units.</summary>
         protected DeviceFixture(string units)
         {
             string exe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "stubs", "NasaDevice", "bin", "Debug", "NasaDevice.exe");
@@ -241,9 +241,8 @@ namespace TalbeNia.Tests
             foreach (byte channel in new byte[] { 0, 1 })
             {
                 ServiceManager.ControlLayerService.setSelectedControlUnit(NAddress.Parse("10.0" + channel + ".00"));
-                Assert.Equal(new[] { 0, 1, 2 }, ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.Indoor)
-                    .Where(u => u.Address.Channel == channel).Select(u => (int)u.Address.SetAddress));
-                Assert.Equal(3, ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.Indoor).Count);
+                Assert.Equal(new[] { 0, 1, 2 }.Select(i => "20.0" + channel + ".0" + i),
+                    ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.Indoor).Select(u => u.Address.ToString()));
             }
             ServiceManager.EndProject();
         }

@@ -74,13 +74,6 @@ namespace TalbeNia.Tests
             NPacket occupied = dialog.CreateControlPacket(NAddress.Parse("20.00.01"));
             dialog.Dispose();
 
-            UnitTestAdapter adapter = new UnitTestAdapter();
-            NPacketTokenizer tokenizer = new NPacketTokenizer();
-            tokenizer.Adapter = adapter;
-            NPacketParser parser = new NPacketParser();
-            parser.PacketTokenizer = tokenizer;
-            Dictionary<string, DataEntity> readings = new Dictionary<string, DataEntity>();
-            parser.EntityReceived += (sender, e) => readings[e.DataEntity.ID] = e.DataEntity;
             List<byte> stream = new List<byte>();
             foreach (NPacket packet in new[] { unoccupied, occupied })
             {
@@ -88,7 +81,7 @@ namespace TalbeNia.Tests
                 packet.SkipPreamble = true;
                 stream.AddRange(packet.Encode());
             }
-            adapter.Open(stream.ToArray());
+            Dictionary<string, DataEntity> readings = CommunicatorTests.Parse(stream.ToArray());
 
             Assert.Equal(0x441D, unoccupied.MessageSetList[0].MessageNumber);
             foreach (string room in new[] { "Empty", "Enter" })
