@@ -299,6 +299,8 @@ namespace Infragistics.Win.UltraWinDock
                 return;
             }
             tabs.TabPages.Remove(pane.Page);
+            // Mono keeps the index when the selected page goes, so the page that takes its place stays hidden.
+            tabs.SelectedTab?.Show();
             if (ActivePane == pane)
             {
                 ActivePane = ControlPanes.FirstOrDefault(p => p != pane && p.Page.Parent != null);
