@@ -956,8 +956,9 @@ namespace TalbeNia.Controller
             // is swallowed, and the flag resets.
             if (boolChange == true)
             {
-                // Clicking the project that is already selected does nothing.
-                if (SelectedProject != null && SelectedProject.Key == (sender as StateButtonTool).Key)
+                // Clicking the project that is already selected and open does nothing; one the
+                // ribbon still holds while no project is open opens again.
+                if (SelectedProject != null && SelectedProject.Key == (sender as StateButtonTool).Key && ServiceManager.CurrentProject == SelectedProject)
                 {
                     return;
                 }
