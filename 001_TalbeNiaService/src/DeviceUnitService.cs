@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.IO;
+using System.Linq;
 
 using TalbeNia.Shared;
 using TalbeNia.Shared.NASA;
@@ -13,6 +14,9 @@ namespace TalbeNia.Service
     {
         #region Private Fields
         private BackgroundWorker _installInfoWorkThread;
+        // When the discovery last found a unit, and how many it found.
+        private DateTime _lastFound;
+        private int _found;
         #endregion
 
 
@@ -41,8 +45,34 @@ namespace TalbeNia.Service
         #endregion
 
         #region Public Methods
+        /// <summary>
+        /// Runs the discovery of a live bus: InstallTreeProgressChanged reports 0 while units are
+        /// found and -1 once none has come for a few seconds (or none came at all).
+        /// </summary>
         public void Initialize()
         {
+            _lastFound = DateTime.Now;
+            _found = 0;
+            if (ServiceManager.CommunicationService.Status != CommunicationStatus.Connected || (_installInfoWorkThread != null && _installInfoWorkThread.IsBusy))
+            {
+                return;
+            }
+            _installInfoWorkThread = new BackgroundWorker { WorkerReportsProgress = true };
+            _installInfoWorkThread.DoWork += (sender, e) =>
+            {
+                DateTime start = DateTime.Now;
+                while (DateTime.Now - _lastFound < TimeSpan.FromSeconds(3) || (_found == 0 && DateTime.Now - start < TimeSpan.FromSeconds(15)))
+                {
+                    _installInfoWorkThread.ReportProgress(0);
+                    System.Threading.Thread.Sleep(500);
+                }
+            };
+            _installInfoWorkThread.ProgressChanged += (sender, e) =>
+            {
+                if (InstallTreeProgressChanged != null) InstallTreeProgressChanged(this, new ProgressChangedEventArgs(0, ServiceManager.ControlLayerService.ControlUnits.Values.Sum(c => c.DeviceUnits.Count) + " units found"));
+            };
+            _installInfoWorkThread.RunWorkerCompleted += (sender, e) => { if (InstallTreeProgressChanged != null) InstallTreeProgressChanged(this, new ProgressChangedEventArgs(-1, null)); };
+            _installInfoWorkThread.RunWorkerAsync();
         }
 
         /// <summary>
@@ -599,6 +629,8 @@ namespace TalbeNia.Service
             lock (DevicesLock)
             {
                 _deviceUnit = new DeviceUnit(dataEntity.NSenderAddress);
+                _lastFound = DateTime.Now;
+                _found++;
                 // Display content and gadget entities are attached only when the unit belongs to
                 // the selected control unit on the same channel. Units on other control units are
                 // stored without display content.
