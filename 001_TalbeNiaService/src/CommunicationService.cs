@@ -123,7 +123,7 @@ namespace TalbeNia.Service
             _isStateInstallNetwork = false;
 
             // Raised while the status still tells what was closed: ControlLayerService drops the
-            // units of a live bus only when the Ready that follows comes while Connected.
+            // units of a live bus or a replay only when the Ready that follows comes while one is open.
             if (Closed != null)
             {
                 Closed(this, EventArgs.Empty);

@@ -98,12 +98,12 @@ namespace TalbeNia.Service
 		#region Event Handlers
 
 		/// <summary>
-		/// When the service is ready while connected, all cached device data, devices and units are
-		/// dropped, so the next received entities rebuild them from scratch.
+		/// When the service is ready while connected or replaying, all cached device data, devices
+		/// and units are dropped, so the next received entities rebuild them from scratch.
 		/// </summary>
 		private void ServiceManager_ServiceStateChanged(object sender, ServiceStateEventArgs e)
 		{
-			if (e.State == ServiceState.Ready && ServiceManager.CommunicationService.Status == CommunicationStatus.Connected)
+			if (e.State == ServiceState.Ready && ServiceManager.CommunicationService.Status != CommunicationStatus.Disconnected)
 			{
 				// clear
 				foreach (KeyValuePair<byte, ControlUnit> item in _controlUnits)
