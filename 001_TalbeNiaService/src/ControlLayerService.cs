@@ -64,14 +64,15 @@ namespace TalbeNia.Service
 						SelectedControlUnit = setUnits.Value;
 
 						// The project changes only when a previous selection existed and its model
-						// name differs. The first selection keeps the current project.
+						// name differs. The first selection keeps the current project. Any switch
+						// fills the system frame again, which the ribbon cleared.
 						if (preControl != null)
 						{
 							if (preControl.ModelName != setUnits.Value.ModelName)
 							{
 								ServiceManager.CurrentProject = GetProject(setUnits.Value.ModelName);
-								isChanged = true;
 							}
+							isChanged = true;
 						}
 
 						if (ControlUnitChanged != null)

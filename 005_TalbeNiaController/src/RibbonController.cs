@@ -348,6 +348,12 @@ namespace TalbeNia.Controller
         void ControlLayerService_ControlUnitAdded(object sender, ControlUnitAddedEventArgs e)
         {
             ComboBoxTool _controlUnitComboBox = this._thisToolbarManager.Tools["Control unit"] as ComboBoxTool;
+            // The service's first unit (after it dropped its units, e.g. when a project opened on
+            // the live bus) starts the list again.
+            if (ServiceManager.ControlLayerService.ControlUnits.Count == 1)
+            {
+                _controlUnitComboBox.ValueList.ValueListItems.Clear();
+            }
 
             ValueListItem cunit = new ValueListItem(e.ControlUnit.Address);
             string addrclass = ((int)e.ControlUnit.Address.Class).ToString("X");

@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.Drawing;
+using System.Linq;
 using System.Windows.Forms;
 
 using Infragistics.Win.UltraWinDock;
@@ -64,7 +65,9 @@ namespace TalbeNia.View
             {
                 _ultraDockManager.ControlPanes.Remove(pane.Key);
             }
-            if (ServiceManager.CommunicationService.Status != CommunicationStatus.Disconnected && !"TrendPane".Equals(pane.Tag))
+            // Only a frame that a unit's value raised holds its visible flag set (a frame without a
+            // condition never sets it), so the project's own panes and the trend panes stay.
+            if (ServiceManager.DisplayService.Frames.Any(f => f.ID == pane.Key && f.IsVisible))
             {
                 _dynamicPanes.Add(pane);
             }

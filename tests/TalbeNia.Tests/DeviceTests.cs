@@ -248,6 +248,35 @@ namespace TalbeNia.Tests
         }
     }
 
+    /// <summary>The program over the stand-in with two outdoor channels, in a process of its own.</summary>
+    public class ControlUnitChoiceTests : IClassFixture<TwoChannelDeviceFixture>
+    {
+        [Fact]
+        public void ChoosingAControlUnitAfterAConnectWithoutProjectShowsThatChannelsUnitsOnceInThePanes()
+        {
+            ProgramTests.AsProgram(() =>
+            {
+                SynchronizationContext.SetSynchronizationContext(new WindowsFormsSynchronizationContext());
+                TalbeNia.View.MainFrame frame = new TalbeNia.View.MainFrame();
+                new TalbeNia.Controller.MainController(frame);
+                // As a reconnect after a disconnect: no project is open, the units announce it.
+                Assert.True(ServiceManager.StartProject(CommunicationType.RS485, DeviceFixture.Port));
+                Assert.True(DeviceTests.WaitFor(() => ServiceManager.CurrentProject != null && ServiceManager.ControlLayerService.ControlUnits.Count == 2
+                    && ServiceManager.ControlLayerService.ControlUnits.Values.All(c => c.ModelName != string.Empty && c.DeviceUnits.Values.Count(u => u.Address.Class == NAddress.AddressClass.Indoor) == 3), 30));
+                Infragistics.Win.UltraWinToolbars.ComboBoxTool combo = (Infragistics.Win.UltraWinToolbars.ComboBoxTool)frame._uiRibbonManager.Tools["Control unit"];
+                Assert.Equal(new[] { "10.00.00", "10.01.00" }, combo.ValueList.ValueListItems.Select(i => i.DisplayText));
+
+                combo.SelectedIndex = 1;
+                Func<string, System.Data.DataTable> table = id => ((TableGadgetBase)ServiceManager.DisplayService.Frames.OfType<GadgetFrame>().Single(f => f.ID == id).ChildGadgets[0]).DataSource;
+                Assert.Equal(4, frame._ultraDockManager.ControlPanes.Count);
+                Assert.Equal(new[] { 0, 1, 2 }.Select(i => NAddress.Parse("20.01.0" + i).Key), table("ID_DVMS_INDOOR").Rows.Cast<System.Data.DataRow>().Select(r => ((GadgetEntity)r[1]).Address));
+                Assert.Equal(2, table("ID_7D82808A-DEFF-483C-90BB-A1E1CEEEA9C9").Rows.Count);
+                ServiceManager.EndProject();
+                frame.Dispose();
+            });
+        }
+    }
+
     public class EhsDeviceTests : IClassFixture<EhsDeviceFixture>
     {
         [Fact]

@@ -24,7 +24,7 @@ namespace TalbeNia.Tests
         /// Runs the body as the program starts it (from its folder, in its language), then drops the controller's
         /// hold on ServiceManager's static events so that later tests start clean.
         /// </summary>
-        private static void AsProgram(System.Action body)
+        internal static void AsProgram(System.Action body)
         {
             Environment.CurrentDirectory = Application.StartupPath;
             LocalText.SetLanguageByCurrentOption();
