@@ -35,7 +35,9 @@ namespace TalbeNia.View
         public void ShowSplashScreen()
         {
             Show();
-            Refresh();
+            // Mono paints the labels (windows of their own) only from the message loop, which the
+            // loading that follows holds up.
+            Application.DoEvents();
         }
 
         public void CloseSplashScreen()
