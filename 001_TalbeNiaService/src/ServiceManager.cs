@@ -318,9 +318,9 @@ namespace TalbeNia.Service
 
         static public void EndProject()
         {
-            // Backup and Excel recording are stopped only in the Ready or install-network states.
-            // Close runs in every state.
-            if (CommunicationService.Status == CommunicationStatus.Disconnected || CommunicationService.IsStateInstallNetwork)
+            // Backup and Excel recording are stopped only while the link is live (Connected) or in
+            // the install-network state. Close runs in every state.
+            if (CommunicationService.Status == CommunicationStatus.Connected || CommunicationService.IsStateInstallNetwork)
             {
                 CommunicationService.StopBackupData();
                 ExcelRecordService.Stop();

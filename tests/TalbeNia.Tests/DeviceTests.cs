@@ -120,6 +120,18 @@ namespace TalbeNia.Tests
         }
 
         [Fact]
+        public void DisconnectingFinishesTheTrendRecording()
+        {
+            Connect();
+            BackupInfo info = new BackupInfo { BackupDirectory = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName()), ModelName = "DVM S NASA" };
+            ServiceManager.ExcelRecordService.Start(info);
+
+            // As Disconnect does: the project is ended while the link is still live.
+            ServiceManager.EndProject();
+            Assert.Single(Directory.GetFiles(info.BackupDirectory, "*.xls", SearchOption.AllDirectories));
+        }
+
+        [Fact]
         public void TenantAddressDialogListsTheWiFiKitWithItsMacAndTenant()
         {
             Connect();
