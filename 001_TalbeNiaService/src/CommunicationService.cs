@@ -347,13 +347,17 @@ namespace TalbeNia.Service
             }
         }
 
+        /// <summary>
+        /// The listeners see the replay still playing (ReplayController pauses it) before the
+        /// status tells it finished.
+        /// </summary>
         private void Replay_EndReached(object sender, EventArgs e)
         {
-            _status = CommunicationStatus.ReplayFinished;
             if (ReplayEndReached != null)
             {
                 ReplayEndReached(this, EventArgs.Empty);
             }
+            _status = CommunicationStatus.ReplayFinished;
         }
     }
 }
