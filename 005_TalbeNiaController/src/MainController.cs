@@ -1347,11 +1347,11 @@ namespace TalbeNia.Controller
             // Recording is stopped and the layout saved before the services close, so log files
             // are finished and the layout still has a project to save against.
             DoRecordStop();
-            _trendController.ClearTrendViews();
             if (ServiceManager.CurrentProject != null)
             {
                 InfragisticsLayoutManager.SaveLayout(_mainFrame, _trendController);
             }
+            _trendController.ClearTrendViews();
             ServiceManager.CloseService();
         }
 

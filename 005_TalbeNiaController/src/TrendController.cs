@@ -165,11 +165,15 @@ namespace TalbeNia.Controller
                         DisplayKEY displayKey = new DisplayKEY(kInfo.Address, kInfo.ProtocolID);
                         GadgetEntity entity = TalbeNia.Service.ServiceManager.DisplayService.GetGadgetEntity(displayKey);
 
-                        // A saved key with no live entity is skipped silently, and the chart is
-                        // restored without that value.
+                        // A saved key with no live entity yet (its unit not received) waits on the
+                        // chart until DisplayService_GagetValueEntityAdded adds its entity.
                         if (entity != null)
                         {
                             this.SelectedTrendView.GadgetEntities.Add(entity);
+                        }
+                        else
+                        {
+                            this.SelectedTrendView.KeysOfNotGeneratedGadgetEntity.Add(displayKey);
                         }
 
                         // Runs once per key, so the gallery is rebuilt repeatedly; only the last
@@ -690,11 +694,11 @@ namespace TalbeNia.Controller
                     if (key.Equals(lookUpKey))
                     {
                         Debug.WriteLine("BINGO !! " + key.ToString());
+                        // The waiting key gives way to its entity, on the chart that held it.
+                        view.KeysOfNotGeneratedGadgetEntity.Remove(key);
                         view.GadgetEntities.Add(e.Value);
-                        // The entity is also added to the chart selected now, which may be a
-                        // different chart from the one that held the key.
-                        this.SelectedTrendView.GadgetEntities.Add(e.Value);
                         this.MakeGalleryItem(e.Value);
+                        break;
                     }
                 }
             }

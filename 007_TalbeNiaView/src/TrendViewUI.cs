@@ -484,8 +484,8 @@ namespace TalbeNia.View
         }
 
         /// <summary>
-        /// This only reserves an empty series under the key's text. Removal leaves the series in
-        /// place.
+        /// This only reserves an empty series under the key's text until the key is removed (its
+        /// entity has come).
         /// </summary>
         private void _keysOfNotGeneratedGadgetEntity_ItemChanged(object sender, NotificationCollectionItemChangedEventArgs<DisplayKEY> e)
         {
@@ -498,6 +498,10 @@ namespace TalbeNia.View
                     break;
 
                 case ChangeType.Removed:
+                    // The others take the colours of their new positions, as AddNewSeries gave them.
+                    _uiChart.Series.RemoveAt(_uiChart.Series.GetIndex(e.ChangedItem.ToString()));
+                    for (int i = 0; i < _uiChart.Series.Count; i++)
+                        _uiChart.Series[i].Color = ColorContainer.GetColor(i, false);
                     break;
 
                 default:
