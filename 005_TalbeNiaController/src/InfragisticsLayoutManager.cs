@@ -219,6 +219,16 @@ namespace TalbeNia.Controller
 				{
 					mainFrame.Initialize();
 					ServiceManager.DisplayService.Start(ServiceManager.CurrentProject.DisplayRulePath);
+					// The units already known are shown again in the new panes, as the first model
+					// report of a control unit shows them.
+					if (ServiceManager.ControlLayerService.SelectedControlUnit != null)
+					{
+						foreach (ControlUnit unit in ServiceManager.ControlLayerService.ControlUnits.Values)
+							ServiceManager.DisplayService.AddContent(new DeviceUnit(unit.Address), true);
+						ServiceManager.DeviceUnitService.ParseDeviceUnits(ServiceManager.ControlLayerService.SelectedControlUnit.Address);
+						ServiceManager.ReservedWordService.UpdateTotalIndoors();
+						ServiceManager.ReservedWordService.updateSummaryTable();
+					}
 				}
 			}
 		}
