@@ -51,6 +51,8 @@ namespace TalbeNia.View
             foreach (DockableControlPane pane in _dynamicPanes)
             {
                 _ultraDockManager.ControlPanes.Remove(pane);
+                // Off the form, the pane's controls would be finalised after Mono's X driver has shut down.
+                pane.Control.Dispose();
             }
             _dynamicPanes.Clear();
         }

@@ -1096,5 +1096,21 @@ namespace Infragistics.Win.UltraWinToolbars
         {
             BeforeApplicationMenuDropDown?.Invoke(this, new CancelEventArgs());
         }
+
+        /// <summary>
+        /// Disposes the pages of hidden tabs (the form disposes the others): they are off the form, and Mono would
+        /// finalise them after its X driver has shut down.
+        /// </summary>
+        protected override void Dispose(bool disposing)
+        {
+            if (disposing)
+            {
+                foreach (RibbonTab tab in Ribbon.Tabs.Where(t => t.Page.Parent == null))
+                {
+                    tab.Page.Dispose();
+                }
+            }
+            base.Dispose(disposing);
+        }
     }
 }
