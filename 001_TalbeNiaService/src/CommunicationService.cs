@@ -303,6 +303,9 @@ namespace TalbeNia.Service
 
         private void Communicator_EntityReceived(object sender, DataEntityEventArgs e)
         {
+            // A received value takes the units chosen in the options here, once; the readings the
+            // program makes (FlowEntityStream) are built from converted ones.
+            ServiceManager.ConfigService.CurrentMetric.UpdateValueByMetric(e.DataEntity);
             ServiceManager.ReservedWordService.UpdateSumOfEntity(e.DataEntity);
             ServiceManager.ReservedWordService.UpdateAndOperationOfEntity(e.DataEntity);
             ServiceManager.ReservedWordService.UpdateCombinationOperationOfEntity(e.DataEntity);

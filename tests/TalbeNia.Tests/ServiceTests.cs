@@ -97,6 +97,25 @@ namespace TalbeNia.Tests
         }
 
         [Fact]
+        public void ReceivedValuesTakeTheUnitsChosenInTheOptions()
+        {
+            ServiceManager.Initialize();
+            ServiceManager.ConfigService.CurrentMetric = new Metric { Temperature = MeasureType.Fahrenheit, Pressure = MeasureType.kPa };
+            try
+            {
+                ReplayRecord();
+                DataEntity pressure = ServiceManager.DisplayService.GetGadgetEntity(new DisplayKEY(0x100000, "VAR_out_sensor_highpress")).HoldingDataEntity;
+                Assert.Equal(MeasureType.kPa, pressure.Unit);
+                Assert.Equal(25.4 * 98.066, pressure.NumericValue, 6);
+            }
+            finally
+            {
+                ServiceManager.ConfigService.CurrentMetric = new Metric();
+                ServiceManager.EndProject();
+            }
+        }
+
+        [Fact]
         public void TrendRecordingWritesAWorkbookOfTheUnitsValues()
         {
             ReplayRecord();
