@@ -156,10 +156,10 @@ namespace TalbeNia.Service
             }
             else if (_currentOperation != EepromHistoryOperation.Initial)
             {
-                // This is the paged path. If the list is not already the 60-page test-run layout,
-                // it is rebuilt as 30 pages of 0xFF. Pages that are never received keep their 0xFF
-                // filler.
-                if (loopCnt == 0 && _eepromData.Count != 60)
+                // This is the paged path. If the list is not already the 60-page test-run layout
+                // or the 6-page refrigerant layout, it is rebuilt as 30 pages of 0xFF. Pages that
+                // are never received keep their 0xFF filler.
+                if (loopCnt == 0 && _eepromData.Count != 60 && _currentOperation != EepromHistoryOperation.RefrigerantCycle)
                 {
                     _eepromData.Clear();
                     for (int i = 0; i < 30; i++)

@@ -1107,7 +1107,8 @@ namespace TalbeNia.Controller
                 if (outdoors.Count != 0)
                 {
                     NewRefCheckView check = new NewRefCheckView();
-                    check.ShowDialog();
+                    // A unit without the new check closes the view in its constructor.
+                    if (check.isSupportNewRefCheck) check.ShowDialog();
 
                     if (!check.isSupportNewRefCheck)
                     {

@@ -144,7 +144,8 @@ namespace TalbeNia.View
                     {
                         reqPacket = NPacket.Create(outdoor.Address, NPacketType.Normal, NDataType.Read, 0x8613, new byte[5]);
                         crpResult = ServiceManager.CommunicationService.NSend(reqPacket);
-                        if (crpResult.State == CrpState.Fail || crpResult.ResponsePacket.MessageSetList[0].MessageNumber != 0x8613)
+                        if (crpResult.State == CrpState.Fail || (crpResult.ResponsePacket.MessageSetList != null && crpResult.ResponsePacket.MessageSetList.Count != 0
+                            && crpResult.ResponsePacket.MessageSetList[0].MessageNumber != 0x8613))
                         {
                             ++operationCnt;
 

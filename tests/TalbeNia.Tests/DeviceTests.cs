@@ -6,6 +6,7 @@ using System.Text;
 using System.Threading;
 using System.Windows.Forms;
 using TalbeNia.Communicator.NASA;
+using TalbeNia.Controller;
 using TalbeNia.Service;
 using TalbeNia.Service.EEPROM;
 using TalbeNia.Shared;
@@ -239,6 +240,40 @@ namespace TalbeNia.Tests
     {
         public TwoChannelDeviceFixture() : base("3 1000 \"DVM S\" 2")
         {
+        }
+    }
+
+    /// <summary>The stand-in's outdoor unit without the new refrigerant check, its liquid pipe at 36 C.</summary>
+    public class OldRefrigerantCheckDeviceFixture : DeviceFixture
+    {
+        public OldRefrigerantCheckDeviceFixture() : base("3 1000 \"DVM S\" 1 36")
+        {
+        }
+    }
+
+    public class RefrigerantCheckTests : IClassFixture<OldRefrigerantCheckDeviceFixture>
+    {
+        [Fact]
+        public void AUnitWithoutTheNewCheckGetsTheSimulatorsVerdictIntoTheReport()
+        {
+            DeviceTests.Connect();
+            Assert.True(DeviceTests.WaitFor(() => ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.Indoor).All(u => u.DataEntities.ContainsKey("VAR_in_capacity_absolute")), 10));
+            // The simulator's window is modal: a timer on this thread starts its Data Import and closes it at the verdict.
+            bool imported = false;
+            DateTime end = DateTime.Now.AddSeconds(120);
+            System.Windows.Forms.Timer user = new System.Windows.Forms.Timer { Interval = 200, Enabled = true };
+            user.Tick += (sender, e) =>
+            {
+                SSim.frmRef view = Application.OpenForms.OfType<SSim.frmRef>().FirstOrDefault();
+                Control import = view == null ? null : view.Controls.Find("btnEEPData", true)[0];
+                if (view != null && (imported && view.Result != SSim.enmResult.NotCalculated || DateTime.Now > end)) view.Close();
+                else if (import != null && import.Enabled && !imported) { imported = true; ((Button)import).PerformClick(); }
+            };
+            MainController controller = (MainController)System.Runtime.Serialization.FormatterServices.GetUninitializedObject(typeof(MainController));
+            typeof(MainController).GetMethod("DoNewRefrigentDetectOpen", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(controller, null);
+            user.Dispose();
+            Assert.Equal(LocalText.GetInstance().GetAppText("RefResult_Normal"), ServiceManager.ReportDataService.getRefrigerantResult());
+            ServiceManager.EndProject();
         }
     }
 
