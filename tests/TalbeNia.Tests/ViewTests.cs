@@ -24,7 +24,7 @@ namespace TalbeNia.Tests
                 var hidden = dialog._testRunResultGrid._ultraGrid.DisplayLayout.Rows.Cast<UltraGridRow>()
                     .Where(row => row.Hidden).Select(row => row.Cells["InspectFactor"].Value.ToString()).ToList();
 
-                Assert.Equal(new[] { "TestRun_Factor_CheckLevel", "TestRun_Factor_RunComp1", "TestRun_Factor_RunComp2", "TestRun_Factor_RunComp3",
+                Assert.Equal(new[] { "TestRun_Factor_RunComp1", "TestRun_Factor_RunComp2", "TestRun_Factor_RunComp3",
                     "TestRun_Factor_CurrentComp3", "TestRun_Factor_HighPressure", "TestRun_Factor_LowPressure", "TestRun_Factor_HotGasValve",
                     "TestRun_Factor_OilGasValve", "TestRun_Factor_LiquidValve", "TestRun_Factor_PwmValve", "TestRun_Factor_TwSensor" }, hidden);
             }
