@@ -488,8 +488,8 @@ namespace TalbeNia.View
 
         /// <summary>
         /// Progress -1 is reported when the run halts. The inputs are unlocked only when the halt
-        /// message is one of the two failure texts and not the success text. Progress -2 only hides
-        /// the bar.
+        /// message is one of the two failure texts and not the success text. Progress -2 (the run
+        /// aborted) hides the bar and unlocks the inputs.
         /// </summary>
         private void DeviceUpdateService_ProgressChanged(object sender, ProgressChangedEventArgs e)
         {
@@ -516,6 +516,7 @@ namespace TalbeNia.View
             else if (e.ProgressPercentage == -2)
             {
                 _uiProgressBar.Visible = false;
+                refreshView(true);
                 return;
             }
 
