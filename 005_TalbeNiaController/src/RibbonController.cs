@@ -329,11 +329,12 @@ namespace TalbeNia.Controller
                         break;
                     case EHSEvents.UpdateSDcardFsv:
                         EHSFsvSdcardDialog searchEHSAddressDialog = new EHSFsvSdcardDialog();
-                        searchEHSAddressDialog.ShowDialog();
+                        // Without a hydro unit the dialog warns and closes itself in its constructor.
+                        if (!searchEHSAddressDialog.IsDisposed) searchEHSAddressDialog.ShowDialog();
                         break;
                     case EHSEvents.UpdateSDcardTDMFsv:
                         EHSFsvSdcardDialog serverTestFailDialog = new EHSFsvSdcardDialog("EhsTDM");
-                        serverTestFailDialog.ShowDialog();
+                        if (!serverTestFailDialog.IsDisposed) serverTestFailDialog.ShowDialog();
                         break;
                 }
           

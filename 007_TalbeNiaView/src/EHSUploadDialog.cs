@@ -290,7 +290,7 @@ namespace TalbeNia.View
             fs.Close();
             fs.Dispose();
 
-            if (! result)
+            if (result)
             {
                 IsSuccess = true;
             }
