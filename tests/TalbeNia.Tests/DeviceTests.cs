@@ -31,7 +31,7 @@ namespace TalbeNia.Tests
         {
         }
 
-        /// <summary>The stand-in's arguments after the port: indoor units, notification period, product, outdoor units.</summary>
+        /// <summary>The stand-in's arguments after the port: indoor units, notification period, product, outdoor units, liquid pipe temperature.</summary>
         protected DeviceFixture(string units)
         {
             string exe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "stubs", "NasaDevice", "bin", "Debug", "NasaDevice.exe");
@@ -269,6 +269,7 @@ namespace TalbeNia.Tests
                 if (view != null && (imported && view.Result != SSim.enmResult.NotCalculated || DateTime.Now > end)) view.Close();
                 else if (import != null && import.Enabled && !imported) { imported = true; ((Button)import).PerformClick(); }
             };
+            // The ribbon's "Refrigerant Detect" runs this controller method; it uses the services alone, so no frame is made.
             MainController controller = (MainController)System.Runtime.Serialization.FormatterServices.GetUninitializedObject(typeof(MainController));
             typeof(MainController).GetMethod("DoNewRefrigentDetectOpen", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(controller, null);
             user.Dispose();
