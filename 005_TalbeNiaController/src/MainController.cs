@@ -738,10 +738,11 @@ namespace TalbeNia.Controller
                         // null check here.
                         _remoteController.DisposeRemoconView();
                         _remoteController = null;
-                        _trendController.ClearTrendViews();
-                        // DisconnectSerialPort saves the layout only while a project is still
-                        // current, so it runs before any other step that could clear the project.
+                        // DisconnectSerialPort saves the layout (with its trends) only while a
+                        // project is still current, so it runs before any other step that could
+                        // clear the project or the trends.
                         DisconnectSerialPort();
+                        _trendController.ClearTrendViews();
                         _ribbonController.FeedBackDisconnected();
                     }
                     else
