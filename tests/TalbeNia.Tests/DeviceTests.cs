@@ -278,24 +278,6 @@ namespace TalbeNia.Tests
         }
     }
 
-    public class ControlUnitTests : IClassFixture<TwoChannelDeviceFixture>
-    {
-        [Fact]
-        public void ChoosingAControlUnitGivesThatChannelsUnits()
-        {
-            DeviceTests.Connect();
-            Assert.True(DeviceTests.WaitFor(() => ServiceManager.ControlLayerService.ControlUnits.Count == 2
-                && ServiceManager.ControlLayerService.ControlUnits.Values.All(c => c.DeviceUnits.Values.Count(u => u.Address.Class == NAddress.AddressClass.Indoor) == 3), 30));
-            foreach (byte channel in new byte[] { 0, 1 })
-            {
-                ServiceManager.ControlLayerService.setSelectedControlUnit(NAddress.Parse("10.0" + channel + ".00"));
-                Assert.Equal(new[] { 0, 1, 2 }.Select(i => "20.0" + channel + ".0" + i),
-                    ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.Indoor).Select(u => u.Address.ToString()));
-            }
-            ServiceManager.EndProject();
-        }
-    }
-
     /// <summary>The program over the stand-in with two outdoor channels, in a process of its own.</summary>
     public class ControlUnitChoiceTests : IClassFixture<TwoChannelDeviceFixture>
     {
