@@ -299,7 +299,8 @@ namespace TalbeNia.Tests
                 combo.SelectedIndex = 1;
                 Func<string, System.Data.DataTable> table = id => ((TableGadgetBase)ServiceManager.DisplayService.Frames.OfType<GadgetFrame>().Single(f => f.ID == id).ChildGadgets[0]).DataSource;
                 Assert.Equal(4, frame._ultraDockManager.ControlPanes.Count);
-                Assert.Equal(new[] { 0, 1, 2 }.Select(i => NAddress.Parse("20.01.0" + i).Key), table("ID_DVMS_INDOOR").Rows.Cast<System.Data.DataRow>().Select(r => ((GadgetEntity)r[1]).Address));
+                // Rows come in the order the units answer.
+                Assert.Equal(new[] { 0, 1, 2 }.Select(i => NAddress.Parse("20.01.0" + i).Key), table("ID_DVMS_INDOOR").Rows.Cast<System.Data.DataRow>().Select(r => ((GadgetEntity)r[1]).Address).OrderBy(a => a));
                 Assert.Equal(2, table("ID_7D82808A-DEFF-483C-90BB-A1E1CEEEA9C9").Rows.Count);
                 ServiceManager.EndProject();
                 frame.Dispose();
