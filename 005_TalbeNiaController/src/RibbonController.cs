@@ -353,7 +353,7 @@ namespace TalbeNia.Controller
             // the live bus) starts the list again.
             if (ServiceManager.ControlLayerService.ControlUnits.Count == 1)
             {
-                _controlUnitComboBox.ValueList.ValueListItems.Clear();
+                UpdateControlUnits();
             }
 
             ValueListItem cunit = new ValueListItem(e.ControlUnit.Address);
