@@ -64,7 +64,8 @@ namespace TalbeNia.View
                 textBox1.Text = textBox1.Text.ToString().TrimStart('0');
             }
 
-            // IsChanged means a duplicate was found. Parsing is always hex, so "1A" parses to 26.
+            // IsChanged means a duplicate was found. This parse is hex; the indoor branch reads
+            // the text again as decimal.
             if (!IsChanged && int.TryParse(textBox1.Text, System.Globalization.NumberStyles.HexNumber, null, out Number))
             {
                 if (_isRMCAddressChange)
@@ -81,10 +82,10 @@ namespace TalbeNia.View
                 }
                 else
                 {
-                    // Here the hex value is used as is, so input "63" gives 99, the upper limit.
-                    // "64" gives 100 and is rejected.
-                    int num = Int32.Parse(Number.ToString());
-                    if (num >= 0 && num <= 99)
+                    // The indoor address is decimal, 0 to 63, as the guide and the address list
+                    // show it: "64" and letters such as "1A" are rejected.
+                    int num;
+                    if (Int32.TryParse(textBox1.Text, out num) && num >= 0 && num <= 63)
                     {
                         SetAddress = textBox1.Text.ToString().ToUpper();
                         this.DialogResult = DialogResult.OK;

@@ -467,9 +467,9 @@ namespace TalbeNia.View
                 {
                     msgSent = true;         //메시지 발생했음을 표시
 					NAddress target = (NAddress)item.Tag;
-						// The new address is hex, as IndoorAddressInputDialog reads it and as
-						// unit addresses are shown.
-						AddressChangeTask addChangeTask = new AddressChangeTask(target, int.Parse(item.SubItems[1].Text, System.Globalization.NumberStyles.HexNumber));
+						// The indoor tab parses the new address as decimal, unlike the RMC tab,
+						// which parses hex.
+						AddressChangeTask addChangeTask = new AddressChangeTask(target, int.Parse(item.SubItems[1].Text));
                         addChangeTask.IsRMCAddressChangeTask = false;
 						addChangeTask.NotifyMessageSending += new EventHandler<NotifyMessageEventArgs>(task_NotifyMessageSending);
 						ServiceManager.EEPROMWriteService.PushTask(addChangeTask);
