@@ -184,7 +184,8 @@ namespace TalbeNia.View
         }
 
         /// <summary>
-        /// Draws the table (all its columns when none are named) as grids of at most eight columns.
+        /// Draws the table (all its columns when none are named) as grids of at most eight columns,
+        /// each drawn eight columns wide, so that the report's page-wide panels share one scale.
         /// </summary>
         private static void AddTable(InstallReport report, string titleKey, DataTable table, params string[] columns)
         {
@@ -196,7 +197,7 @@ namespace TalbeNia.View
             for (int first = 0; first < columns.Length; first += 8)
             {
                 string[] part = columns.Skip(first).Take(8).ToArray();
-                Bitmap grid = new Bitmap(part.Length * width + 1, (table.Rows.Count + 1) * height + 1);
+                Bitmap grid = new Bitmap(8 * width + 1, (table.Rows.Count + 1) * height + 1);
                 using (Graphics graphics = Graphics.FromImage(grid))
                 using (Font font = new Font(FontFamily.GenericSansSerif, 8F))
                 {
