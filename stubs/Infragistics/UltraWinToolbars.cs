@@ -1023,6 +1023,8 @@ namespace Infragistics.Win.UltraWinToolbars
             if (!tab.Visible)
             {
                 TabControl.TabPages.Remove(tab.Page);
+                // Mono keeps the index when the selected page goes, so the page that takes its place stays hidden.
+                TabControl.SelectedTab?.Show();
             }
             else if (!TabControl.TabPages.Contains(tab.Page))
             {
