@@ -1101,9 +1101,9 @@ namespace TalbeNia.View
                     }
                 }
 
-                if (indoor.DataEntities.ContainsKey("HotWaterOnOff"))
+                if (indoor.DataEntities.ContainsKey("ENUM_IN_WATER_HEATER_POWER"))
                 {
-                    if (indoor.DataEntities["HotWaterOnOff"].NumericValue == 1.0)
+                    if (indoor.DataEntities["ENUM_IN_WATER_HEATER_POWER"].NumericValue == 1.0)
                     {
                         this.SetHotWaterOnOffButtonAppearaceToHottracked(true, true);
                     }
@@ -1143,12 +1143,11 @@ namespace TalbeNia.View
                     SetWaterOperButtonAppearaceToHottracked(hydroOperation);
                 }
 
-                // HotWaterSetTemp is read here but not applied. WaterSetTemp keeps its previous
-                // value, which is 0 on first use.
                 if (indoor.DataEntities.ContainsKey("HotWaterSetTemp"))
                 {
                     DataEntity waterTemperature = indoor.DataEntities["HotWaterSetTemp"];
                   
+                    WaterSetTemp = Convert.ToInt32(waterTemperature.NumericValue);
                 }
             }
             else

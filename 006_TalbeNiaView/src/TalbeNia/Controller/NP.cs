@@ -12,6 +12,7 @@ namespace TalbeNia.Controller
             {
                 internal const ushort ACTIVE_POWER_INDOOR = 0x4000, OPERATION_MODE = 0x4001, DI_FAN_OUTPUT = 0x4006,
                     MD_TEMP_SENSOR_SEL = 0x4010, GLB_SETTEMP_ADJUST = 0x4201,
+                    HOT_WATER_POWER = 0x4065, HOT_WATER_MODE = 0x4066, HOT_WATER_SETTEMP = 0x4235,
                     ADDR_RANGE_CTRL1 = 0x4423, ADDR_RANGE_CTRL2 = 0x4424, ADDR_RANGE_CTRL3 = 0x4425;
             }
 

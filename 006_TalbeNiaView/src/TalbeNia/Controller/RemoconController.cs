@@ -457,7 +457,7 @@ namespace TalbeNia.Controller
 
         /// <summary>
         /// Builds the command packet for one action. The incoming commandPacket is returned
-        /// unchanged for actions with no case here, such as the Water actions.
+        /// unchanged for actions with no case here.
         /// </summary>
         private NPacket SetRemoconValue(NAddress address, Action action, string value, NPacket commandPacket)
         {
@@ -602,6 +602,39 @@ namespace TalbeNia.Controller
                 case Action.TemperatureSensor: // 운전가능온도 (자동, 냉방, 난방, 제습) 설정
                     int temperatureSensor = Int32.Parse(value);
                     commandPacket = NPacket.Create(address, NPacketType.Normal, NDataType.Write, NP.Define.ADR_READ_WRITE.MD_TEMP_SENSOR_SEL, temperatureSensor);
+                    break;
+
+                case Action.WaterPower: //Hot water On/Off
+                    if (value == "on")
+                    {
+                        commandPacket = NPacket.Create(address, NPacketType.Normal, NDataType.Write, NP.Define.ADR_READ_WRITE.HOT_WATER_POWER, 1);
+                    }
+                    else
+                    {
+                        commandPacket = NPacket.Create(address, NPacketType.Normal, NDataType.Write, NP.Define.ADR_READ_WRITE.HOT_WATER_POWER, 0);
+                    }
+                    break;
+
+                case Action.WaterMode: //Hot water mode, read back as HotWaterMode
+                    switch (value)
+                    {
+                        case "force":
+                            commandPacket = NPacket.Create(address, NPacketType.Normal, NDataType.Write, NP.Define.ADR_READ_WRITE.HOT_WATER_MODE, 0);
+                            break;
+                        case "save":
+                            commandPacket = NPacket.Create(address, NPacketType.Normal, NDataType.Write, NP.Define.ADR_READ_WRITE.HOT_WATER_MODE, 1);
+                            break;
+                        case "normal":
+                            commandPacket = NPacket.Create(address, NPacketType.Normal, NDataType.Write, NP.Define.ADR_READ_WRITE.HOT_WATER_MODE, 2);
+                            break;
+                        case "power":
+                            commandPacket = NPacket.Create(address, NPacketType.Normal, NDataType.Write, NP.Define.ADR_READ_WRITE.HOT_WATER_MODE, 3);
+                            break;
+                    }
+                    break;
+
+                case Action.WaterTemp: //Hot water set temperature, in tenths of a degree
+                    commandPacket = NPacket.Create(address, NPacketType.Normal, NDataType.Write, NP.Define.ADR_READ_WRITE.HOT_WATER_SETTEMP, ((int)(Double.Parse(value) * 10)));
                     break;
             }
             return commandPacket;
