@@ -607,8 +607,10 @@ namespace TalbeNia.Controller
             {
                 // When leaving a replay, the display and trends are cleared before the replay file
                 // is closed. This also moves the status away from the replay states so the
-                // Disconnected branch below can run.
+                // Disconnected branch below can run. The project is let go first, which saves its
+                // layout with the trends.
                 ServiceManager_DisplayReset(null, new EventArgs());
+                ServiceManager.CurrentProject = null;
                 _trendController.ClearTrendViews();
                 StopReplay();
             }
@@ -693,10 +695,6 @@ namespace TalbeNia.Controller
                 _remoteController = null;
             }
 
-            if (_trendController != null)
-            {
-                _trendController.ClearTrendViews();
-            }
             // The status is forced to Disconnected here rather than waiting for a service event,
             // so the 250 ms lamp tick turns gray immediately.
             ServiceManager.CommunicationService.Status = CommunicationStatus.Disconnected;
@@ -706,8 +704,13 @@ namespace TalbeNia.Controller
             }
             _ribbonController.FeedBackDisconnected();
             // Cleared after the ribbon feedback, so the next DoSerialConnect always copies the
-            // ribbon's selected project in again.
+            // ribbon's selected project in again. Clearing it saves the layout, so the trends
+            // are cleared after it.
             ServiceManager.CurrentProject = null;
+            if (_trendController != null)
+            {
+                _trendController.ClearTrendViews();
+            }
             _mainFrame.ResetMainTitle();
             _mainFrame.ResetNetworkPositionLayer();
         }
@@ -740,8 +743,10 @@ namespace TalbeNia.Controller
                         _remoteController = null;
                         // DisconnectSerialPort saves the layout (with its trends) only while a
                         // project is still current, so it runs before any other step that could
-                        // clear the project or the trends.
+                        // clear the project or the trends. The project is then cleared, as a
+                        // disconnect does, so the replay opens it again with its layout and trends.
                         DisconnectSerialPort();
+                        ServiceManager.CurrentProject = null;
                         _trendController.ClearTrendViews();
                         _ribbonController.FeedBackDisconnected();
                     }
