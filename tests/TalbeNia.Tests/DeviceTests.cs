@@ -227,6 +227,75 @@ namespace TalbeNia.Tests
         }
     }
 
+    /// <summary>The program over the stand-in, in a process of its own.</summary>
+    public class TrendKeepingTests : IClassFixture<DeviceFixture>
+    {
+        [Fact]
+        public void ATrendMadeOnTheBusIsKeptThroughADisconnect()
+        {
+            ProgramTests.AsProgram(() =>
+            {
+                SynchronizationContext.SetSynchronizationContext(new WindowsFormsSynchronizationContext());
+                TalbeNia.View.MainFrame frame = new TalbeNia.View.MainFrame();
+                MainController controller = new MainController(frame);
+                frame.Show();
+                Assert.True(ServiceManager.StartProject(CommunicationType.RS485, DeviceFixture.Port));
+                DisplayKEY key = new DisplayKEY(NAddress.Parse("10.00.00").Key, "VAR_out_sensor_highpress");
+                Assert.True(DeviceTests.WaitFor(() => frame._ultraDockManager.ControlPanes.Count > 0 && ServiceManager.DisplayService.GetGadgetEntity(key) != null, 30));
+
+                ProgramTests.Click(frame, "New Trend");
+                // The value "Add Value" puts on the trend.
+                TrendController trends = (TrendController)typeof(MainController).GetField("_trendController", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(controller);
+                trends.TrendListViews.Values.Single().GadgetEntities.Add(ServiceManager.DisplayService.GetGadgetEntity(key));
+                // "Connect" while connected disconnects.
+                ProgramTests.Click(frame, "Connect");
+                string saved = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "S-NET pro2", "Setting", "Projects", "DVMS", "DVMS.trd");
+                string trend = File.ReadAllText(saved);
+                // The later test classes of the run share this home and expect no trend.
+                File.Delete(saved);
+                Assert.Contains("VAR_out_sensor_highpress", trend);
+                frame.Dispose();
+            });
+        }
+    }
+
+    /// <summary>The address change moves a unit of the stand-in, so it has a stand-in of its own.</summary>
+    public class AddressChangeTests : IClassFixture<DeviceFixture>
+    {
+        [Fact]
+        public void TheIndoorAddressEnteredInDecimalIsTheOneTheUnitGets()
+        {
+            DeviceTests.Connect();
+            using (TalbeNia.View.RawDataView view = new TalbeNia.View.RawDataView())
+            {
+                view.Show();
+                ListView list = (ListView)view.Controls.Find("_uiView", true)[0];
+                Assert.True(DeviceTests.WaitFor(() => list.Items.Count == 3, 10));
+                list.Items.Cast<ListViewItem>().Single(i => ((NAddress)i.Tag).SetAddress == 1).Selected = true;
+                // The address dialog is modal: a timer on this thread types into it as a user would; a refused entry leaves it open.
+                string[] typed = { "1A", "64", "10" };
+                int entered = 0;
+                System.Windows.Forms.Timer user = new System.Windows.Forms.Timer { Interval = 200, Enabled = true };
+                user.Tick += (sender, e) =>
+                {
+                    Form dialog = Application.OpenForms.OfType<TalbeNia.View.IndoorAddressInputDialog>().FirstOrDefault();
+                    if (dialog == null || entered == typed.Length) return;
+                    dialog.Controls.Find("textBox1", true)[0].Text = typed[entered++];
+                    ((Button)dialog.Controls.Find("_uiOKButton", true)[0]).PerformClick();
+                };
+                typeof(TalbeNia.View.RawDataView).GetMethod("listView1_ItemActivate", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(view, new object[] { list, EventArgs.Empty });
+                user.Dispose();
+                Assert.Equal(3, entered);
+                Assert.Equal("10", list.SelectedItems[0].SubItems[1].Text);
+
+                ((Button)view.Controls.Find("_uiButtonOK", true)[0]).PerformClick();
+                // The bus is discovered again after the change.
+                Assert.True(DeviceTests.WaitFor(() => ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.Indoor).Any(u => u.Address.ToString() == "20.00.0A"), 30));
+            }
+            ServiceManager.EndProject();
+        }
+    }
+
     /// <summary>The stand-in as an EHS outdoor unit with one EHS Mono hydro unit.</summary>
     public class EhsDeviceFixture : DeviceFixture
     {
@@ -320,6 +389,31 @@ namespace TalbeNia.Tests
 
             fsv.Menu.MenuBar.Items.Cast<ToolStripItem>().Single(i => i.Text == "Read FSV").PerformClick();
             Assert.True(DeviceTests.WaitFor(() => hydro.DataEntities.ContainsKey("VAR_IN_FSV_MSG_424A"), 10));
+            ServiceManager.EndProject();
+        }
+
+        [Fact]
+        public void HotWaterCommandsOfTheRemoteControllerReachTheHydroUnit()
+        {
+            DeviceTests.Connect("EHS Mono Split", 1);
+            DeviceUnit hydro = ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.Indoor, "EhsMono").Single();
+            Assert.True(DeviceTests.WaitFor(() => hydro.DataEntities.ContainsKey("HotWaterSetTemp"), 10));
+            // As a connect makes it and "Controller" shows it.
+            RemoconController remocon = new RemoconController();
+            remocon.Initialize();
+            remocon.ToggleShow(true);
+            Assert.True(DeviceTests.WaitFor(() => remocon.IndoorUnitList.Items.Count == 1, 10));
+            remocon.IndoorUnitList.Items[0].Selected = true;
+            Form view = remocon.IndoorUnitList.FindForm();
+
+            foreach (string button in new[] { "_uiWaterOffButton", "_uiHydroSaveButton", "_uiWaterTempUp" })
+            {
+                ((Button)view.Controls.Find(button, true)[0]).PerformClick();
+            }
+            // The unit held heater on, normal and 48.0 C; the view steps from the set temperature it read.
+            Assert.True(DeviceTests.WaitFor(() => hydro.DataEntities["ENUM_IN_WATER_HEATER_POWER"].NumericValue == 0
+                && hydro.DataEntities["HotWaterMode"].NumericValue == 1 && hydro.DataEntities["HotWaterSetTemp"].NumericValue == 49, 10));
+            remocon.DisposeRemoconView();
             ServiceManager.EndProject();
         }
     }

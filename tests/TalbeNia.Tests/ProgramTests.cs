@@ -106,6 +106,13 @@ namespace TalbeNia.Tests
             return frame;
         }
 
+        /// <summary>Clicks a ribbon tool as the user does, on the item that shows its caption.</summary>
+        internal static void Click(MainFrame frame, string key)
+        {
+            string caption = frame._uiRibbonManager.Tools[key].SharedProps.Caption;
+            Controls(frame).OfType<ToolStrip>().SelectMany(s => Items(s.Items)).First(i => i.Text == caption && !(i is ToolStripMenuItem)).PerformClick();
+        }
+
         private static string Layout(MainFrame frame)
         {
             MemoryStream stream = new MemoryStream();
