@@ -62,7 +62,12 @@ namespace TalbeNia.Platform
         {
             _isClosed = true;
             _readThread.CancelAsync();
-            _stream?.Dispose();
+            // The port used as a file is closed by the read thread when its pending read returns: Mono frees the
+            // number at once, and a read it restarts after a signal would then read the next file opened.
+            if (!(_stream is FileStream))
+            {
+                _stream?.Dispose();
+            }
             _port.Close();
         }
 
@@ -81,12 +86,13 @@ namespace TalbeNia.Platform
         {
             base._backgroundWorker_DoWork(sender, e);
             byte[] buffer = new byte[NPacket.MAX_PACKET_SIZE];
+            Stream stream = _stream;
             while (!_readThread.CancellationPending)
             {
                 int length;
                 try
                 {
-                    length = _stream.Read(buffer, 0, buffer.Length);
+                    length = stream.Read(buffer, 0, buffer.Length);
                 }
                 catch (TimeoutException)
                 {
@@ -95,10 +101,11 @@ namespace TalbeNia.Platform
                 catch (Exception)
                 {
                     // Close ends a pending read this way.
-                    return;
+                    break;
                 }
                 OnDataReceived(new BytesReceiveEventArgs(ByteUtility.SubBytes(buffer, length), DateTime.Now));
             }
+            (stream as FileStream)?.Dispose();
         }
 
         protected override void _backgroundWorker_ProgressChanged(object sender, ProgressChangedEventArgs e)
