@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Runtime.CompilerServices;
 
 namespace TalbeNia.Shared
 {
@@ -147,6 +148,10 @@ namespace TalbeNia.Shared
         /// <summary>
         /// Returns null when the key or value is missing, or when reading fails.
         /// </summary>
+        // One thread at a time: the record folder is trimmed on a thread of its own while the window thread
+        // reads and writes the same keys, and under Mono closing one of two open keys of the same name
+        // marks the other deleted, so its write throws.
+        [MethodImpl(MethodImplOptions.Synchronized)]
         public static object GetData(string subKey, string field)
         {
             string keyName = regRootName + "\\" + subKey;
@@ -176,6 +181,7 @@ namespace TalbeNia.Shared
             }
         }
 
+        [MethodImpl(MethodImplOptions.Synchronized)]
         public static void SetData(string subKey, string field, object data)
         {
             string keyName = regRootName + "\\" + subKey;
