@@ -1023,8 +1023,10 @@ namespace Infragistics.Win.UltraWinToolbars
             if (!tab.Visible)
             {
                 TabControl.TabPages.Remove(tab.Page);
-                // Mono keeps the index when the selected page goes, so the page that takes its place stays hidden.
-                TabControl.SelectedTab?.Show();
+                // Mono keeps the index when the selected page goes, so the page that takes its place stays hidden;
+                // before the window exists Mono selects and shows the page itself.
+                if (TabControl.IsHandleCreated)
+                    TabControl.SelectedTab?.Show();
             }
             else if (!TabControl.TabPages.Contains(tab.Page))
             {
