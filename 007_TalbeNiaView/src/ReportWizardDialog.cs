@@ -197,18 +197,30 @@ namespace TalbeNia.View
             for (int first = 0; first < columns.Length; first += 8)
             {
                 string[] part = columns.Skip(first).Take(8).ToArray();
-                Bitmap grid = new Bitmap(8 * width + 1, (table.Rows.Count + 1) * height + 1);
-                using (Graphics graphics = Graphics.FromImage(grid))
+                string[][] cells = Enumerable.Range(-1, table.Rows.Count + 1)
+                    .Select(row => part.Select(name => row < 0 ? name : Convert.ToString(table.Rows[row][name])).ToArray()).ToArray();
+                Bitmap grid;
                 using (Font font = new Font(FontFamily.GenericSansSerif, 8F))
                 {
-                    graphics.Clear(Color.White);
-                    for (int row = -1; row < table.Rows.Count; row++)
+                    // Each row is as tall as the wrapped text of its tallest cell, so no cell is cut off.
+                    int[] heights;
+                    using (Bitmap probe = new Bitmap(1, 1))
+                    using (Graphics measure = Graphics.FromImage(probe))
                     {
-                        for (int column = 0; column < part.Length; column++)
+                        heights = cells.Select(texts => Math.Max(height, texts.Max(text => (int)Math.Ceiling(measure.MeasureString(text, font, width).Height) + 2))).ToArray();
+                    }
+                    grid = new Bitmap(8 * width + 1, heights.Sum() + 1);
+                    using (Graphics graphics = Graphics.FromImage(grid))
+                    {
+                        graphics.Clear(Color.White);
+                        for (int row = 0, top = 0; row < cells.Length; top += heights[row++])
                         {
-                            Rectangle cell = new Rectangle(column * width, (row + 1) * height, width, height);
-                            graphics.DrawRectangle(Pens.Gray, cell);
-                            graphics.DrawString(row < 0 ? part[column] : Convert.ToString(table.Rows[row][part[column]]), font, Brushes.Black, cell);
+                            for (int column = 0; column < part.Length; column++)
+                            {
+                                Rectangle cell = new Rectangle(column * width, top, width, heights[row]);
+                                graphics.DrawRectangle(Pens.Gray, cell);
+                                graphics.DrawString(cells[row][column], font, Brushes.Black, cell);
+                            }
                         }
                     }
                 }
