@@ -218,12 +218,22 @@ namespace TalbeNia.Service
             }
 
             info.EnumItems = NPacketParser.GetEnumItems(messageInfo);
-            using (UserCommandDialog dialog = new UserCommandDialog(info, entity.HoldingDataEntity))
+            // A received value is shown in the chosen unit (Fahrenheit for a Celsius rule), so the
+            // dialog steps within the rule's bounds in that unit and the value goes back in the rule's.
+            MeasureType ruleUnit = NPacketParser.GetUnit(messageInfo), shownUnit = entity.HoldingDataEntity.Unit;
+            UserCommandInfo shown = info;
+            if (info.EnumItems == null && shownUnit != ruleUnit)
+            {
+                shown = new UserCommandInfo { TargetID = info.TargetID, Type = info.Type, Step = info.Step, Scale = info.Scale, defaultValue = info.defaultValue,
+                    Min = Metric.Convert(ruleUnit, shownUnit, info.Min), Max = Metric.Convert(ruleUnit, shownUnit, info.Max) };
+            }
+            using (UserCommandDialog dialog = new UserCommandDialog(shown, entity.HoldingDataEntity))
             {
                 dialog.Description = entity.FullName;
                 dialog.OKClicked += delegate
                 {
-                    int value = Convert.ToInt32(dialog.CurrentValue * NPacketParser.GetScale(messageInfo));
+                    double current = shown == info ? dialog.CurrentValue : Metric.Convert(shownUnit, ruleUnit, dialog.CurrentValue);
+                    int value = Convert.ToInt32(current * NPacketParser.GetScale(messageInfo));
                     NPacket packet = NPacket.Create(entity.HoldingDataEntity.NSenderAddress, NPacketType.Normal, NDataType.Request, info.TargetID, value);
                     if (NSend(packet).State == CrpState.Responded)
                     {
