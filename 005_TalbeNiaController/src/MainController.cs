@@ -38,6 +38,10 @@ namespace TalbeNia.Controller
         RemoconController _remoteController;
         TrendController _trendController;
         RibbonController _ribbonController;
+        /// <summary>
+        /// The ribbon's project choice when the link was closed; clearing the project empties the ribbon's choice.
+        /// </summary>
+        Project _projectChosenBeforeDisconnect;
         System.Windows.Forms.Timer _packetLampTimer;
         /// <summary>
         /// Shared by the device-discovery handler, which shows and hides it on every progress
@@ -631,6 +635,8 @@ namespace TalbeNia.Controller
                 }
                 
                 //Update Current Project
+                if (_ribbonController.SelectedProject == null)
+                    _ribbonController.SelectedProject = _projectChosenBeforeDisconnect;
                 if (ServiceManager.CurrentProject != _ribbonController.SelectedProject)
                     ServiceManager.CurrentProject = _ribbonController.SelectedProject;
 
@@ -704,8 +710,10 @@ namespace TalbeNia.Controller
             }
             _ribbonController.FeedBackDisconnected();
             // Cleared after the ribbon feedback, so the next DoSerialConnect always copies the
-            // ribbon's selected project in again. Clearing it saves the layout, so the trends
-            // are cleared after it.
+            // ribbon's selected project in again (clearing it raises Initial, which empties the
+            // ribbon's choice, so the choice is kept first). Clearing it saves the layout, so the
+            // trends are cleared after it.
+            _projectChosenBeforeDisconnect = _ribbonController.SelectedProject;
             ServiceManager.CurrentProject = null;
             if (_trendController != null)
             {
