@@ -1154,8 +1154,8 @@ namespace TalbeNia.Controller
         {
             if (ServiceManager.CommunicationService.Status == CommunicationStatus.Connected)
             {
-                DeviceUpdateView deviceUpdateView = new DeviceUpdateView();
-                deviceUpdateView.ShowDialog();
+                using (DeviceUpdateView deviceUpdateView = new DeviceUpdateView())
+                    deviceUpdateView.ShowDialog();
             }
             else
             {
@@ -1167,8 +1167,8 @@ namespace TalbeNia.Controller
 
         private void DoUARTUpdateOpen()
         {
-            UARTUpdateView UARTUpdate = new UARTUpdateView();
-            UARTUpdate.ShowDialog();
+            using (UARTUpdateView UARTUpdate = new UARTUpdateView())
+                UARTUpdate.ShowDialog();
         }
         private void DoEmptyRoomControlOpen()
         {

@@ -58,6 +58,7 @@ namespace TalbeNia.View
                 _uiFilePath.Text = dlg.FileName;
                 _setBootloaderSize(dlg.FileName);
             }
+            dlg.Dispose();
         }
 
         /// <summary>
