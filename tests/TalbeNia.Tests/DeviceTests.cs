@@ -121,6 +121,63 @@ namespace TalbeNia.Tests
         }
 
         [Fact]
+        public void APaneCommandInFahrenheitReachesTheUnitInTheRulesCelsius()
+        {
+            Connect();
+            ServiceManager.ConfigService.CurrentMetric = new Metric { Temperature = MeasureType.Fahrenheit };
+            try
+            {
+                DisplayKEY key = new DisplayKEY(NAddress.Parse("20.00.00").Key, "VAR_in_temp_target_f");
+                Assert.True(WaitFor(() => ServiceManager.DisplayService.GetGadgetEntity(key)?.HoldingDataEntity?.Unit == MeasureType.Fahrenheit, 10));
+                // The value dialog is modal: a timer on this thread presses Up until the rule's bound stops it, then OK.
+                System.Windows.Forms.Timer user = new System.Windows.Forms.Timer { Interval = 200, Enabled = true };
+                user.Tick += (sender, e) =>
+                {
+                    UserCommandDialog dialog = Application.OpenForms.OfType<UserCommandDialog>().FirstOrDefault();
+                    if (dialog == null) return;
+                    for (int i = 0; i < 100; i++) ((Button)dialog.Controls.Find("_uiUpButton", true)[0]).PerformClick();
+                    ((Button)dialog.Controls.Find("_uiOKButton", true)[0]).PerformClick();
+                };
+                // As a double click on the pane's cell does.
+                ServiceManager.CommunicationService.UserRequest(ServiceManager.DisplayService.GetGadgetEntity(key));
+                user.Dispose();
+            }
+            finally
+            {
+                ServiceManager.ConfigService.CurrentMetric = new Metric();
+            }
+            // The rule's upper bound, 30 C, shown as 86 F.
+            Assert.True(WaitFor(() => Value("20.00.00", "VAR_in_temp_target_f").Unit == MeasureType.Celsius && Value("20.00.00", "VAR_in_temp_target_f").NumericValue == 30, 10));
+            ServiceManager.EndProject();
+        }
+
+        [Fact]
+        public void AfterADisconnectConnectOpensTheChosenProjectSoItsPanesKeepTheirButtons()
+        {
+            ProgramTests.AsProgram(() =>
+            {
+                SynchronizationContext.SetSynchronizationContext(new WindowsFormsSynchronizationContext());
+                TalbeNia.View.MainFrame frame = ProgramTests.OpenProject("DVM S");
+                ServiceManager.ConfigService.SelectedPort = DeviceFixture.Port;
+                // Connect asks for the layer in a modal dialog: a timer on this thread answers it.
+                System.Windows.Forms.Timer user = new System.Windows.Forms.Timer { Interval = 200, Enabled = true };
+                user.Tick += (sender, e) => Application.OpenForms.OfType<TalbeNia.View.SettingMyAddress>().FirstOrDefault()?.Controls.Find("_uiBtnSLAddress", true).Cast<Button>().Single().PerformClick();
+                for (int connect = 0; connect < 2; connect++)
+                {
+                    ProgramTests.Click(frame, "Connect");
+                    Assert.True(WaitFor(() => ServiceManager.CurrentProject?.Key == "DVM S" && ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.Indoor).Count == 3, 30));
+                    GadgetFrame indoor = ServiceManager.DisplayService.Frames.OfType<GadgetFrame>().Single(f => f.ID == "ID_DVMS_INDOOR");
+                    Assert.NotEqual(0, indoor.Menu.MenuBar.Width);
+                    indoor.Menu.MenuBar.Items.Cast<ToolStripItem>().Single(i => i.Text == "Read installation options").PerformClick();
+                    // "Connect" while connected disconnects.
+                    ProgramTests.Click(frame, "Connect");
+                }
+                user.Dispose();
+                frame.Dispose();
+            });
+        }
+
+        [Fact]
         public void DisconnectingFinishesTheTrendRecording()
         {
             Connect();

@@ -93,7 +93,7 @@ namespace TalbeNia.Tests
         /// <summary>
         /// Starts the program and picks the project from the application menu's "Open Project" list.
         /// </summary>
-        private static MainFrame OpenProject(string project)
+        internal static MainFrame OpenProject(string project)
         {
             MainFrame frame = new MainFrame();
             new MainController(frame);
