@@ -294,7 +294,7 @@ namespace TalbeNia.Service
 				}
 
 				// Updating
-				if (modelStr != string.Empty && e.DataEntity.NSenderAddress.Channel == SelectedControlUnit.Address.Channel)
+				if (modelStr != string.Empty && SelectedControlUnit != null && e.DataEntity.NSenderAddress.Channel == SelectedControlUnit.Address.Channel)
 				{
 					Project project = GetProject(modelStr);
 					// The project is switched only while the selected unit has no model name yet.
