@@ -65,7 +65,7 @@ namespace TalbeNia.Service
 
         private void UpdateProc(object sender, DoWorkEventArgs e)
         {
-            Thread.CurrentThread.Name = "F/W update Proc";
+            if (Thread.CurrentThread.Name == null) Thread.CurrentThread.Name = "F/W update Proc";
             // Setting this property raises updateAsyncSendStatus, so listeners are told at the
             // start and on every exit path.
             this.IsDeviceUpdating = true;
@@ -150,7 +150,20 @@ namespace TalbeNia.Service
             else
                 offset = APP_DATA_OFFSET;
             
-            data = GetDataBuffer(_filePath, offset);
+            try
+            {
+                data = GetDataBuffer(_filePath, offset);
+            }
+            catch (Exception)
+            {
+                ServiceManager.CommunicationService.NetworkStart(NetworkLayer.LocalLayer);
+                ServiceManager.CommunicationService.NetworkStart(NetworkLayer.ModuleLayer);
+                ServiceManager.CommunicationService.NetworkStart(NetworkLayer.SetLayer);
+                ServiceManager.CommunicationService.NetworkStart(NetworkLayer.ControlLayer);
+                _updateWorker.ReportProgress(-2, LocalText.GetInstance().GetAppText("DlgSWUpdate_FailDownload"));
+                this.IsDeviceUpdating = false;
+                return;
+            }
             // The image is cut into 1024-byte segments; a remainder adds one short final segment.
             // A 33,000-byte image gives 32 full segments plus one of 232 bytes, so totalSegment is
             // 33.
