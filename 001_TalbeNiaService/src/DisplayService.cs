@@ -277,8 +277,10 @@ namespace TalbeNia.Service
                             continue;
 
                         newGadget.ParentFrame.ChildGadgets.Add(newGadget);
-                        // Entities the gadget already held are not registered here, only those it
-                        // adds afterwards.
+                        foreach (GadgetEntity entity in newGadget.GadgetEntities)
+                            newGadget_GadgetEntityAdded(this, new GagetEntityEventArgs(entity));
+                        // Entities the gadget already held are registered by the loop above; this
+                        // subscription covers those it adds afterwards.
                         newGadget.GadgetValueEntityAdded += new EventHandler<TalbeNia.Shared.GagetEntityEventArgs>(this.newGadget_GadgetEntityAdded);
                     }
                 }
