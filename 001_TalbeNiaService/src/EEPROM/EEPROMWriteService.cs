@@ -240,10 +240,7 @@ namespace TalbeNia.Service.EEPROM
                 }
                 if (thisTask.NotifyMessage.UserChoice == UserChoiceInException.Cancel)
                 {
-                    if (AddressChangeFinished != null)
-                    {
-                        AddressChangeFinished(this, new EventArgs());
-                    }
+                    _queueWorkerThread.ReportProgress(2, thisTask);
                     return;
                 }
             }
