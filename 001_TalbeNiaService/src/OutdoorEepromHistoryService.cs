@@ -98,7 +98,7 @@ namespace TalbeNia.Service
                     // final byte; at most 40 entries are written.
                     for (j = 0; j < dtlen - 6 && j < keyModeArray.Length; j++)
                     {
-                        keyModeArray[j] = String.Format("{0:X2} ", data[dtlen - j - 1].ToString()).Replace(" ", string.Empty);
+                        keyModeArray[j] = String.Format("{0:X2} ", data[dtlen - j - 1]).Replace(" ", string.Empty);
                     }
                 }
             }
@@ -319,6 +319,8 @@ namespace TalbeNia.Service
         public void RequestOutdoorBackupData(EepromHistoryOperation operation)
         {
             _currentOperation = operation;
+            loopCnt = 0;
+            dataByteCount = 0;
             // Buffers are pre-filled with 0xFF, so parts the unit never sends look the same as
             // empty memory.
             _eepromData.Clear();
