@@ -257,9 +257,8 @@ namespace TalbeNia.Service
                     // becomes "Unit 3".
                     string address = "Unit " + (device.Address.SetAddress + 1).ToString();
                     
-                    // This reads CurrentProject.RegionalName without a null check, so a project
-                    // must be loaded before any outdoor device is listed.
-                    ReportDataSet.OutdoorInfoTableRow row = _dataSet.OutdoorInfoTable.AddOutdoorInfoTableRow(address, ServiceManager.CurrentProject.RegionalName, "", "", "", "", "");
+                    // The model is left empty when no project is loaded.
+                    ReportDataSet.OutdoorInfoTableRow row = _dataSet.OutdoorInfoTable.AddOutdoorInfoTableRow(address, ServiceManager.CurrentProject != null ? ServiceManager.CurrentProject.RegionalName : "", "", "", "", "", "");
                     row["AddressNumber"] = device.Address.ToString();
                }
             }
@@ -735,8 +734,8 @@ namespace TalbeNia.Service
                         if (!isfind)
                         {
                             
-                            // This also reads CurrentProject.RegionalName without a null check.
-                            ReportDataSet.OutdoorInfoTableRow newRow = _dataSet.OutdoorInfoTable.AddOutdoorInfoTableRow(address, ServiceManager.CurrentProject.RegionalName, "", "", "", "", "");
+                            // The model is also left empty when no project is loaded.
+                            ReportDataSet.OutdoorInfoTableRow newRow = _dataSet.OutdoorInfoTable.AddOutdoorInfoTableRow(address, ServiceManager.CurrentProject != null ? ServiceManager.CurrentProject.RegionalName : "", "", "", "", "", "");
                             newRow["AddressNumber"] = e.Device.Address.ToString();
                         }
                         break;
