@@ -34,7 +34,9 @@ namespace TalbeNia.Service
                 }
                 // Reached for Indoor against anything but Outdoor, and for any type other than
                 // Outdoor, Indoor or MCU.
-                return -1;
+                if (leftType == "Indoor" || rightType == "MCU") return -1;
+                if (rightType == "Outdoor" || rightType == "Indoor") return 1;
+                return string.Compare(leftType, rightType);
             }
         }
 
