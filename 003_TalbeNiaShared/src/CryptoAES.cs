@@ -146,19 +146,26 @@ namespace TalbeNia.Shared
             aesAlgo.Key = passwordDeriveBytes.GetBytes(32);
             aesAlgo.IV = passwordDeriveBytes.GetBytes(16);
 
-            CryptoStream cryptoStream = new CryptoStream(fsOut, aesAlgo.CreateDecryptor(), CryptoStreamMode.Write);
-
-            int bufSize = 4096;
-            byte[] buf = new byte[bufSize];
-            int readed;
-            do
+            try
             {
-                readed = fsIn.Read(buf, 0, bufSize);
-                cryptoStream.Write(buf, 0, readed);
-            } while (readed != 0);
+                CryptoStream cryptoStream = new CryptoStream(fsOut, aesAlgo.CreateDecryptor(), CryptoStreamMode.Write);
 
-            cryptoStream.Close();
-            fsIn.Close();
+                int bufSize = 4096;
+                byte[] buf = new byte[bufSize];
+                int readed;
+                do
+                {
+                    readed = fsIn.Read(buf, 0, bufSize);
+                    cryptoStream.Write(buf, 0, readed);
+                } while (readed != 0);
+
+                cryptoStream.Close();
+            }
+            finally
+            {
+                fsIn.Close();
+                fsOut.Close();
+            }
 
         }
 
