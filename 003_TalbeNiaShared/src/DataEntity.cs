@@ -106,6 +106,7 @@ namespace TalbeNia.Shared
             clone._id = _id;
             clone._timeStamp = _timeStamp;
             clone._unit = _unit;
+            clone._outOfRange = _outOfRange;
             clone._numericValue = _numericValue;
             clone._textValue = _textValue;
             // The addresses are cloned, but NCommandPacket is shared by reference, so header
