@@ -67,12 +67,12 @@ namespace TalbeNia.Shared
             return _key.GetHashCode();
         }
         /// <summary>
-        /// Equality is by hash code alone, so two distinct keys whose strings hash alike compare
-        /// equal.
+        /// Equality is by the key string alone.
         /// </summary>
         public override bool Equals(object obj)
         {
-            return (_key.GetHashCode() == obj.GetHashCode()) ;
+            DisplayKEY other = obj as DisplayKEY;
+            return (other != null && _key == other._key) ;
         }
     }
 }
