@@ -114,8 +114,8 @@ namespace TalbeNia.Shared
 
                 if (thisLine.Contains("StartDateStamp"))
                 {
-                    // Only the first StartDateStamp line is tested; with no '=' on it, write[1]
-                    // throws IndexOutOfRangeException.
+                    // Only the first StartDateStamp line is tested; with no '=' on it, the file
+                    // is not valid.
                     string[] write = thisLine.Split('=');
 
                     // Not anchored, so a date anywhere after the first '=' matches, for example
@@ -123,7 +123,7 @@ namespace TalbeNia.Shared
                     string strRegex = @"\d{4}-\d{2}-\d{2}";
                     stream.Close();
 
-                    if (Regex.IsMatch(write[1], strRegex))
+                    if (write.Length > 1 && Regex.IsMatch(write[1], strRegex))
                         return true;
                     else
                         return false;
