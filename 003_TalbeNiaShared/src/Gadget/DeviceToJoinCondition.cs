@@ -109,9 +109,9 @@ namespace TalbeNia.Shared.Gadget
                     return false;
                 }
 
-                // Only the first 11 characters are compared; a shorter text throws
-                // ArgumentOutOfRangeException.
-                _microCode = data.TextValue.Substring(0, 11);
+                // Only the first 11 characters are compared; a shorter text is compared
+                // whole.
+                _microCode = data.TextValue.Length > 11 ? data.TextValue.Substring(0, 11) : data.TextValue;
 
                 foreach (Value value in _valueToEvaluate)
                 {
