@@ -65,6 +65,8 @@ namespace TalbeNia.Shared.Gadget
 
             InitializeAppearance();
 
+            InitializeValidDeviceAddress();
+
             //Check for DeviceToJoinCondition
 
             XPathNavigator deviceJoinNav = _parser.SelectSingleNode("./ns:DeviceToJoin");
