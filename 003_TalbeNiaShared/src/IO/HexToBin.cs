@@ -169,7 +169,7 @@ namespace TalbeNia.Shared.IO
                 else if(mode == 4)
                 {
                 }
-                else
+                else if(mode == 0)
                     TempBuffer.addData(HexToBin.HexToBinData(len.Substring(9, lineLen * 2)));
             }
             sr.Close();
