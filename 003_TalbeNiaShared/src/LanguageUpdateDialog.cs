@@ -144,6 +144,7 @@ namespace TalbeNia.Shared
             if (_uiOKButton.Text == "Close")
             {
                 Close();
+                return;
             }
 
             // Showing the failure text in the box turns off masking, so a mouse click on the box
