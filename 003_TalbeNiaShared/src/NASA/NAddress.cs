@@ -440,8 +440,7 @@ namespace TalbeNia.Shared.NASA
         }
 
         /// <summary>
-        /// Equals is overridden without GetHashCode, so equal addresses can hash differently in
-        /// dictionaries.
+        /// Equals and GetHashCode both use Key, so equal addresses hash alike in dictionaries.
         /// </summary>
         public override bool Equals(object obj)
         {
@@ -453,6 +452,11 @@ namespace TalbeNia.Shared.NASA
                 return false;
 
             return true;
+        }
+
+        public override int GetHashCode()
+        {
+            return this.Key;
         }
     }
 }
