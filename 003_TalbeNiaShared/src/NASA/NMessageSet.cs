@@ -81,9 +81,12 @@ namespace TalbeNia.Shared.NASA
             _msgIndex = (ushort)(message & 0x1FF);
             _messageNumber = message;
             Structure = structData;
-            // Reads the first four bytes as an integer, so structData must hold at least four
+            // Reads the first four bytes as an integer when structData holds at least four
             // bytes.
-            MsgValue = BitConverter.ToInt32(structData, 0);
+            if (structData.Length >= 4)
+            {
+                MsgValue = BitConverter.ToInt32(structData, 0);
+            }
         }
 
         public static List<NMessageSet> Decode(byte[] packet)
