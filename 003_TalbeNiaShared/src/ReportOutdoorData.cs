@@ -124,8 +124,8 @@ namespace TalbeNia.Shared
         }
 
         /// <summary>
-        /// Returns -1 when the keyword is absent. Otherwise the number is read from the keyword's
-        /// length onward, e.g. "DipSwitch_K12" gives 12.
+        /// Returns -1 when the keyword is absent. Otherwise the number is read from the end of the
+        /// keyword onward, e.g. "DipSwitch_K12" gives 12.
         /// </summary>
         private int ExtractSwitchNumber(string protocolID)
         {
@@ -136,7 +136,7 @@ namespace TalbeNia.Shared
             if (str.Contains(keyword))
             {
                 int idx = str.IndexOf(keyword);
-                idx = keyword.Length;
+                idx += keyword.Length;
 
                 protocolID = str.Substring(idx);
 
