@@ -415,21 +415,33 @@ namespace TalbeNia.Communicator
 		private void SendQueueProc(object sender, DoWorkEventArgs e)
 		{
 			Thread.CurrentThread.Name = "SendQueueProc Thread";
+			int skippedAsync = 0;
 			while (!this._backgroundWorker.CancellationPending && this._status != CommunicationStatus.Idle)
 			{
 				if (this._crpSendQueue.Count > 0)
 				{
 					
-					// A dequeued async Crp skipped while CanSendAsyncCommad is false is not
-					// re-queued.
+					// A dequeued async Crp skipped while CanSendAsyncCommad is false is put back
+					// in the queue; the wait comes only once every queued Crp was skipped, so a
+					// sync Crp behind them is not held up.
 					responseWaitingCrp = this._crpSendQueue.Dequeue();
 
 					//	async 방식이면...
 					if ((responseWaitingCrp.IsAsync))
 					{
 						// async인데, Async send가 불가능하면 잠시 대기.... 
-						if (!(canSendAsyncCommad)) continue;
+						if (!(canSendAsyncCommad))
+						{
+							this._crpSendQueue.Enqueue(responseWaitingCrp);
+							if (++skippedAsync >= this._crpSendQueue.Count)
+							{
+								skippedAsync = 0;
+								Thread.Sleep(100);
+							}
+							continue;
+						}
 					}
+					skippedAsync = 0;
 					
 					// Each pass resends the encoded packet and waits TimeOut for the parser to set
 					// ResponseWaitHandle.
