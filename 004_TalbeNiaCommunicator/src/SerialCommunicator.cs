@@ -96,10 +96,11 @@ namespace TalbeNia.Communicator
 		}
 		public void StartBackup(BackupInfo info)
 		{
+			this.StopBackup();
 			this._saveRawData = new SaveRawData(info);
 			this._saveRawData.Initialize();
 
-			// Each StartBackup adds another pair of handlers; StopBackup removes one pair.
+			// A running backup is stopped first, so only one pair of handlers stays attached.
 			this._tokenizer.UndefinedDataReceived += new EventHandler<BytesReceiveEventArgs>(_tokenizer_UndefinedDataReceived);
 			this._tokenizer.PacketReceived += new EventHandler<BytesReceiveEventArgs>(_tokenizer_PacketReceived);
 		}
