@@ -667,8 +667,7 @@ namespace TalbeNia.Controller
                 _ribbonController.EnableDisableUARTUPdate(false);
 
                 // A new remote controller is created on every successful connect.
-                // DoSerialDisconnect disposes it and sets it to null, so DoShowRemoteController
-                // would throw if called before any connect.
+                // DoSerialDisconnect disposes it and sets it to null.
                 _remoteController = new RemoconController();
                 _remoteController.Initialize();
 
@@ -789,6 +788,11 @@ namespace TalbeNia.Controller
             {
                 if (ServiceManager.CommunicationService.Status != CommunicationStatus.Disconnected)
                 {
+                    if (_remoteController == null)
+                    {
+                        _remoteController = new RemoconController();
+                        _remoteController.Initialize();
+                    }
                     _remoteController.CreateComCheckView();
                 }
             }
