@@ -65,7 +65,7 @@ namespace TalbeNia.Controller
             {
                 mainController = new MainController(MainFrame);
             }
-            else if (argstemp.Length == 1)
+            else
             {
                 // A file that fails validation opens the viewer empty instead.
                 if (FileControl.ValidDVRFile(argstemp[0]))
