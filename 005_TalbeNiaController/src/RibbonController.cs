@@ -986,11 +986,11 @@ namespace TalbeNia.Controller
                     {
                         boolChange = false;
                         PopupMenuTool Prjmenu = this._thisToolbarManager.Tools["Open Project"] as PopupMenuTool;
-                        // This restores only top-level buttons. The cast expects StateButtonTool
-                        // entries, so a category popup here would hit a null reference.
+                        // This restores only top-level buttons. Category popups are skipped.
                         foreach(ToolBase tool in Prjmenu.Tools)
                         {
-                            if(tool.Key == SelectedProject.Key)
+                            if (!(tool is StateButtonTool)) continue;
+                            if(SelectedProject != null && tool.Key == SelectedProject.Key)
                             {
                                 (tool as StateButtonTool).Checked = true;
                             }
