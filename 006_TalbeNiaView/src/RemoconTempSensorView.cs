@@ -75,6 +75,7 @@ namespace TalbeNia.View
             if (e.Device.Address.Class == NAddress.AddressClass.Indoor && e.Device.Address.Channel == ServiceManager.ControlLayerService.SelectedControlUnit.Address.Channel && this._foundIndoorUnits.ContainsKey(e.Device.Address.Key) == false)
             {
                 this._foundIndoorUnits.Add(e.Device.Address.Key, e.Device);
+                e.Device.EntityUpdated += DeviceEntityUpdated;
                 this.UpdateListViewItem(e.Device);
             }
         }
@@ -84,15 +85,9 @@ namespace TalbeNia.View
             DeviceUnit device = sender as DeviceUnit;
             foreach (ListViewItem item in this._uiUnitList.Items)
             {
-                string address = device.Address.ToString();
-                // The list shows the last two characters after the final '.' of the address
-                // string, parsed as hex and printed as two decimal digits, e.g. "0A" becomes "10".
-                // Matching rows by this text is what ties an update to its row, so this must stay
-                // in step with UpdateListViewItem.
-                string Out = address.Substring(address.LastIndexOf(".")+1, 2);
-                string In = address.Substring(address.IndexOf(".")+1, 2);
-                address = ConvertToDecimal(Out);
-                if (item.Text == address)
+                // Rows are matched by the address key held in Tag, in step with
+                // UpdateListViewItem.
+                if ((item.Tag as NAddress).Key == device.Address.Key)
                     foreach (ListViewItem.ListViewSubItem subItem in item.SubItems)
                         if (subItem.Name == e.DataEntity.ID)
                         {
