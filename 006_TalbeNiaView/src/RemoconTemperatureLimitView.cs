@@ -177,6 +177,7 @@ namespace TalbeNia.View
                 if (!_foundIndoorUnits.ContainsKey(e.Device.Address.Key))
                 {
                     _foundIndoorUnits.Add(e.Device.Address.Key, e.Device);
+                    e.Device.EntityUpdated += new EventHandler<DataEntityEventArgs>(DeviceEntityUpdated);
                     UpdateListViewItem(e.Device, "", 0);
                 }
             }
@@ -188,19 +189,9 @@ namespace TalbeNia.View
 
             foreach (ListViewItem item in _uiTempLimitUnitList.Items)
             {
-                string addrText = unit.Address.ToString();
-                // The text after the last "." is taken as two hex digits and shown in decimal, so
-                // "1A" becomes "26" and "0A" becomes "10". Substring throws if fewer than two
-                // characters follow the dot.
-                string addrLow = addrText.Substring(addrText.LastIndexOf(".") + 1, 2);
-                string addrHigh = addrText.Substring(addrText.IndexOf(".") + 1, 2);
-                                
-
-                addrText = ConvertToDecimal(addrLow);
-
-                // Rows are matched on the decimal low part of the address alone, the same text
-                // UpdateListViewItem writes into item.Text.
-                if (item.Text == addrText)
+                // Rows are matched on the NAddress key held in Tag, the same key
+                // UpdateListViewItem uses to find a row.
+                if ((item.Tag as NAddress).Key == unit.Address.Key)
                 {
                     foreach (ListViewItem.ListViewSubItem subItem in item.SubItems)
                     {
@@ -234,9 +225,8 @@ namespace TalbeNia.View
                 item = new ListViewItem();
 
                 string addrText = ((NAddress)device.Address).ToString();
-                // Same address-to-label rule as in DeviceEntityUpdated: two hex digits after the
-                // last "." in two-digit decimal. Both places must stay in step or updates will not
-                // find their row.
+                // The text after the last "." is taken as two hex digits and shown in decimal, so
+                // "1A" becomes "26" and "0A" becomes "10".
                 string addrLow = addrText.Substring(addrText.LastIndexOf(".") + 1, 2);
                 string addrHigh = addrText.Substring(addrText.IndexOf(".") + 1, 2);
                 
