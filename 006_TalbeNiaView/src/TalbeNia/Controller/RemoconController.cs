@@ -482,8 +482,8 @@ namespace TalbeNia.Controller
 
                 case Action.ACMode: //IDU Mode Change
                     // A mode or fan value not listed here leaves commandPacket unchanged, which is
-                    // null when the call comes from ExecuteRemocon. The bulk path then fails when
-                    // it adds its range messages.
+                    // null when the call comes from ExecuteRemocon. The bulk path then sends
+                    // nothing and returns false.
                     switch (value)
                     {
                         case "auto":
@@ -727,6 +727,11 @@ namespace TalbeNia.Controller
                 }
 
                 packetToSend = SetRemoconValue(address, action, value, packetToSend);
+
+                if (packetToSend == null)
+                {
+                    return false;
+                }
 
                 // The three range messages go in front of the command message. They are inserted
                 // in reverse, so the final order is CTRL1, CTRL2, CTRL3, then the command. An
