@@ -276,13 +276,14 @@ namespace TalbeNia.View
             refreshView(false);
             // Moves outdoor units whose SetAddress is 0 to the end of the list, so they are passed
             // to the update service after the other outdoor units.
-            for(int i=0;i<targetAddressList.Count;i++){
+            for(int i=0, n=targetAddressList.Count;i<n;i++){
                 if( (targetAddressList[i].Address.Class == NAddress.AddressClass.Outdoor) &&
                     (targetAddressList[i].Address.SetAddress == 0)) {
                         DeviceUpdateItemInfo tmpDUII = targetAddressList[i];
                         targetAddressList.RemoveAt(i);
                         targetAddressList.Add(tmpDUII);
-                        
+                        i--;
+                        n--;
                 }
             }
 
@@ -292,7 +293,9 @@ namespace TalbeNia.View
             // has a row when results arrive.
             CreateDeviceListExcel();
             // Hands the reordered list to the update service together with the bootloader size
-            // read when the hex file was chosen. That size is 16 unless a 32 marker was found.
+            // read from the hex file just before the start. That size is 16 unless a 32 marker
+            // was found.
+            _setFileBootloaderSize(_uiFilePath.Text);
             ServiceManager.DeviceUpdateService.Update(targetAddressList.ToArray(), _uiFilePath.Text, _fileBootloaderSize);
         }
 
@@ -336,6 +339,9 @@ namespace TalbeNia.View
 
                         break;
                     }
+                    unit = ServiceManager.DeviceUnitService.GetDeviceUnit(address);
+                    if (unit == null || unit.DataEntities.ContainsKey("STR_ad_dbcode_micom_main") == false)
+                        return false;
                     curModelNum = unit.DataEntities["STR_ad_dbcode_micom_main"].TextValue;
                     curModelNum = curModelNum.Substring(0, 11);
                 }
@@ -741,6 +747,8 @@ namespace TalbeNia.View
                 if (myBook.Sheets[0].GetCell(i, 1).Value != null)
                 {
                     NAddress address = NAddress.Parse(myBook.Sheets[0].GetCell(i, 1).Text, false);
+                    if (address == null)
+                        continue;
                     if ((_uiDeviceTypeCombo.SelectedIndex == 0 && address.Class != NAddress.AddressClass.Indoor) ||
                         (_uiDeviceTypeCombo.SelectedIndex == 1 && address.Class != NAddress.AddressClass.Outdoor) ||
                         (_uiDeviceTypeCombo.SelectedIndex == 2 && address.Class != NAddress.AddressClass.MCU) ||
@@ -815,6 +823,11 @@ namespace TalbeNia.View
 
         protected override void Dispose(bool disposing)
         {
+            if (disposing)
+            {
+                ServiceManager.DeviceUpdateService.ProgressChanged -= DeviceUpdateService_ProgressChanged;
+                ServiceManager.DeviceUnitService.DeviceAdded -= DeviceUnitService_DeviceAdded;
+            }
             if (disposing && (components != null))
             {
                 components.Dispose();
