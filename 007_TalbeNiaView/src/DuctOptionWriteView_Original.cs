@@ -23,6 +23,8 @@ namespace TalbeNia.View
 
         private bool _isDirectComm;
 
+        private bool _settingAllRows;
+
         private List<byte> _optionData = new List<byte>();   
 
         /// <summary>
@@ -265,8 +267,9 @@ namespace TalbeNia.View
         #region EventHandler
         private void _checkBox_SelectAll_CheckedChanged(object sender, EventArgs e)
         {
-            // Setting each row's Checked raises ItemChecked, which updates the Select All box
-            // again through CheckedState.
+            // Setting each row's Checked raises ItemChecked. CheckedState ignores it while the
+            // rows are being set here.
+            _settingAllRows = true;
             if (_checkBox_SelectAll.Checked)
             {
                 foreach (var item in _uiDeviceListView.Items)
@@ -283,10 +286,15 @@ namespace TalbeNia.View
                     temp.Checked = false;
                 }                
             }
+            _settingAllRows = false;
         }
 
         private void CheckedState(object sender, ItemCheckedEventArgs e)
         {
+            if (_settingAllRows)
+            {
+                return;
+            }
             bool chek = true;
 
             // Unchecking any row clears Select All. The loop below sets it again only when every
