@@ -144,7 +144,9 @@ namespace TalbeNia.View
 
                 cmbbx_EHSDeviceUnits.Items.Add(item);   
             }
-            cmbbx_EHSDeviceUnits.SelectedIndex = 0;
+            if (cmbbx_EHSDeviceUnits.Items.Count > 0)
+                cmbbx_EHSDeviceUnits.SelectedIndex = 0;
+            btn_EHSSelectionOk.Enabled = cmbbx_EHSDeviceUnits.Items.Count > 0;
         }
 
         protected override void Dispose(bool disposing)
