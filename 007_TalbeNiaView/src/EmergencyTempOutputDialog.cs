@@ -48,6 +48,7 @@ namespace TalbeNia.View
             }
 
             ServiceManager.DeviceUnitService.DeviceAdded += new EventHandler<DeviceAddedEventArgs>(DeviceUnitService_DeviceAdded);
+            this.FormClosed += new FormClosedEventHandler(DetachDeviceHandlers);
 
             // When the metric is Celsius this is true, which selects the 16–30 range. Otherwise
             // the 60–86 Fahrenheit range and the conversion before sending are used.
@@ -285,6 +286,15 @@ namespace TalbeNia.View
             }
 
             this._uiDeviceListView_Heat.Refresh();
+        }
+
+        private void DetachDeviceHandlers(object sender, FormClosedEventArgs e)
+        {
+            ServiceManager.DeviceUnitService.DeviceAdded -= new EventHandler<DeviceAddedEventArgs>(DeviceUnitService_DeviceAdded);
+            foreach (DeviceUnit indoorUnit in _foundIndoorUnits.Values)
+            {
+                indoorUnit.EntityUpdated -= new EventHandler<DataEntityEventArgs>(DeviceEntityUpdated);
+            }
         }
 
         string ConvertToDecimal(string addr)
