@@ -106,8 +106,15 @@ namespace TalbeNia.View
                     this.Location = new Point(this._gadget.LocationX, this._gadget.LocationY);
                     this.Size = new Size(this._gadget.Width, this._gadget.Height);
 
-                    // Labels from an earlier gadget are not removed here, so a second gadget's
-                    // labels are added on top of the existing ones.
+                    // Labels from an earlier gadget are removed here before the new gadget's
+                    // labels are added.
+                    foreach (Label old in this._uiFactors.Values)
+                    {
+                        this.Controls.Remove(old);
+                        old.Dispose();
+                    }
+
+                    this._uiFactors.Clear();
                     this.SetLables();
                 }
             }
