@@ -37,7 +37,7 @@ namespace TalbeNia.View
             {
                 foreach (ListViewItem item in _uiAddressList.Items)
                 {
-                    if (item.SubItems[1].Text.ToString().TrimStart('0') == textBox1.Text.ToString().TrimStart('0'))
+                    if (string.Equals(item.SubItems[1].Text.ToString().TrimStart('0'), textBox1.Text.ToString().TrimStart('0'), StringComparison.OrdinalIgnoreCase))
                     {
                         textBox1.Text = String.Empty;
                         MessageBox.Show("Please Set Another Address For Indoor.", "Duplicate Address Error", MessageBoxButtons.OK);
