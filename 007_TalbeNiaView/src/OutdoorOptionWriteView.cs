@@ -43,6 +43,8 @@ namespace TalbeNia.View
         /// _foundOutdoorUnits but not shown until direct mode is turned off.
         /// </summary>
         private bool _deviceUnitUpdateWhenAdd = true;
+
+        private bool _syncingSelectAll = false;
         
         public OutdoorOptionWriteView()
         {
@@ -56,7 +58,7 @@ namespace TalbeNia.View
 
             List<DeviceUnit> foundOutdoorNASADeviceUnits = ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.Outdoor);
 
-            // These subscriptions outlive the form unless removed. Only DeviceAdded is removed on
+            // These subscriptions outlive the form unless removed. Both are removed on
             // close.
             ServiceManager.EEPROMWriteService.SystemFeedbackReceived += new EventHandler<SystemFeedbackArgs>(EEPROMWriteService_SystemFeedbackReceived);
             ServiceManager.DeviceUnitService.DeviceAdded += new EventHandler<DeviceAddedEventArgs>(DeviceUnitService_DeviceAdded);
@@ -146,8 +148,8 @@ namespace TalbeNia.View
             item.SubItems[2].Text = progress.ToString() + "%";
 
             _uiDeviceListView.Refresh();
-            // This adds the handler again on every call, so CheckedState runs once per earlier
-            // call for each check change.
+            // The handler is removed before it is added, so CheckedState is attached only once.
+            _uiDeviceListView.ItemChecked -= CheckedState;
             _uiDeviceListView.ItemChecked += CheckedState;
         }
 
@@ -259,6 +261,7 @@ namespace TalbeNia.View
          private void EepromWriterView_FormClosed(object sender, FormClosedEventArgs e)
         {
             ServiceManager.DeviceUnitService.DeviceAdded -= DeviceUnitService_DeviceAdded;
+            ServiceManager.EEPROMWriteService.SystemFeedbackReceived -= EEPROMWriteService_SystemFeedbackReceived;
             this.Close();
         }
 
@@ -299,6 +302,7 @@ namespace TalbeNia.View
          private void _uiCloseButton_Click(object sender, EventArgs e)
          {
              ServiceManager.DeviceUnitService.DeviceAdded -= DeviceUnitService_DeviceAdded;
+             ServiceManager.EEPROMWriteService.SystemFeedbackReceived -= EEPROMWriteService_SystemFeedbackReceived;
              Close();
          }
 
@@ -358,6 +362,8 @@ namespace TalbeNia.View
 
         private void _checkBox_SelectAll_CheckedChanged(object sender, EventArgs e)
         {
+            if (_syncingSelectAll)
+                return;
 
             if (_checkBox_SelectAll.Checked)
             {
@@ -384,11 +390,12 @@ namespace TalbeNia.View
         {
 
             bool check = true;
+            _syncingSelectAll = true;
 
             if (e.Item.Checked == false)
             {
-                // Setting SelectAll fires its CheckedChanged handler, which checks or unchecks
-                // every row and so calls this handler again.
+                // Setting SelectAll fires its CheckedChanged handler, which returns at once
+                // while this handler is running.
                 _checkBox_SelectAll.Checked = false;
             }
 
@@ -411,6 +418,7 @@ namespace TalbeNia.View
             {
                 _checkBox_SelectAll.Checked = false;
             }
+            _syncingSelectAll = false;
         }
     }
 }
