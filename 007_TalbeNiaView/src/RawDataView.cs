@@ -409,6 +409,7 @@ namespace TalbeNia.View
         /// </summary>
         private void EEPROMWriteService_AddressChangeFinished(object sender, System.EventArgs e)
         {
+            ServiceManager.EEPROMWriteService.AddressChangeFinished -= EEPROMWriteService_AddressChangeFinished;
             List<DeviceUnit> foundOutdoors = ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.Outdoor);
 
             foreach (DeviceUnit device in foundOutdoors)
@@ -460,6 +461,7 @@ namespace TalbeNia.View
 		/// </summary>
 		private void _uiButtonOK_Click(object sender, EventArgs e)
 		{
+			ServiceManager.EEPROMWriteService.AddressChangeFinished -= EEPROMWriteService_AddressChangeFinished;
 			ServiceManager.EEPROMWriteService.AddressChangeFinished += EEPROMWriteService_AddressChangeFinished;
 			foreach (ListViewItem item in _uiView.Items)
 			{
@@ -480,6 +482,7 @@ namespace TalbeNia.View
 			ServiceManager.DeviceUnitService.DeviceAdded -= DeviceUnitService_DeviceAdded;
             if (!msgSent)
             {
+                ServiceManager.EEPROMWriteService.AddressChangeFinished -= EEPROMWriteService_AddressChangeFinished;
                 this.Close();
             }
 		}
@@ -492,10 +495,11 @@ namespace TalbeNia.View
 
         private void _uiButtonRMCOK_Click(object sender, EventArgs e)
         {
+            ServiceManager.EEPROMWriteService.AddressChangeFinished -= EEPROMWriteService_AddressChangeFinished;
             ServiceManager.EEPROMWriteService.AddressChangeFinished += EEPROMWriteService_AddressChangeFinished;
             foreach (ListViewItem item in _uiRMCListView.Items)
             {
-                if (item.SubItems[2].Tag != null)
+                if (item.SubItems[2].Tag != null && item.SubItems[2].Text != "-")
                 {
                     msgSent = true;     //메시지 발생했음            
                     NAddress target = (NAddress)item.Tag;
@@ -516,6 +520,7 @@ namespace TalbeNia.View
 
             if (!msgSent)
             {
+                ServiceManager.EEPROMWriteService.AddressChangeFinished -= EEPROMWriteService_AddressChangeFinished;
                 this.Close();
             }
         }
@@ -530,6 +535,7 @@ namespace TalbeNia.View
         private void _uiButtonMCUOK_Click(object sender, EventArgs e)
         {
             char[] chAry = new char[] { '/' };
+            ServiceManager.EEPROMWriteService.AddressChangeFinished -= EEPROMWriteService_AddressChangeFinished;
             ServiceManager.EEPROMWriteService.AddressChangeFinished += EEPROMWriteService_AddressChangeFinished;
             foreach (ListViewItem item in _uiMCUListView.Items)
             {
@@ -562,6 +568,7 @@ namespace TalbeNia.View
 
             if (!msgSent)
             {
+                ServiceManager.EEPROMWriteService.AddressChangeFinished -= EEPROMWriteService_AddressChangeFinished;
                 this.Close();
             }
         }
