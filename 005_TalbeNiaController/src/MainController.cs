@@ -1186,8 +1186,8 @@ namespace TalbeNia.Controller
         }
         private void DoTenantAddressOpen()
         {
-            TenantAddressControlDialog TenantAddressControl = new TenantAddressControlDialog();
-            TenantAddressControl.ShowDialog();
+            using (TenantAddressControlDialog TenantAddressControl = new TenantAddressControlDialog())
+                TenantAddressControl.ShowDialog();
         }
         private void DoHWTestOpen()
         {

@@ -42,6 +42,14 @@ namespace TalbeNia.View
             {
                 components.Dispose();
             }
+            if (disposing)
+            {
+                ServiceManager.DeviceUnitService.DeviceAdded -= new EventHandler<DeviceAddedEventArgs>(DeviceUnitService_DeviceAdded);
+                foreach (DeviceUnit unit in _foundWifikitUnits.Values)
+                {
+                    unit.EntityUpdated -= new EventHandler<DataEntityEventArgs>(DeviceEntityUpdated);
+                }
+            }
             base.Dispose(disposing);
         }
 
@@ -406,7 +414,7 @@ namespace TalbeNia.View
             {
                 tempKey = 0;
             }
-            else if (Int32.TryParse(_uiTenantComboBox.Text, System.Globalization.NumberStyles.HexNumber, null, out tempKey))
+            else if (Int32.TryParse(_uiTenantComboBox.Text, System.Globalization.NumberStyles.HexNumber, null, out tempKey) && tempKey >= 0 && tempKey <= 0xF)
             {
                 tempKey = tempKey | 0x10;
             }
@@ -455,13 +463,14 @@ namespace TalbeNia.View
             if (_uiDeviceListView.SelectedItems.Count > 0)
             {
                 int index = _uiTenantComboBox.Items.IndexOf(_uiDeviceListView.FocusedItem.SubItems[2].Text);
-                if (index < 0) return;
 
                 _uiWiFiKitTextBox.Text = _uiDeviceListView.FocusedItem.SubItems[0].Text;
                 _uiMacAddrTextBox.Text = _uiDeviceListView.FocusedItem.SubItems[1].Text;
-                _uiTenantComboBox.SelectedIndex = index;
 
                 selectedWifikitAddress = (NAddress)_uiDeviceListView.FocusedItem.SubItems[0].Tag;
+
+                if (index < 0) return;
+                _uiTenantComboBox.SelectedIndex = index;
             }
             else
             {
