@@ -553,10 +553,10 @@ namespace TalbeNia.View
                 || e.Value.Value.GetType() == typeof(int)
                 ||e.Value.Value.GetType() == typeof(System.Drawing.Bitmap))
             {
-                // The first point fixes a series as text. It registers the value map, adds a band
+                // The first text value fixes a series as text. It registers the value map, adds a band
                 // and a placeholder label (1..1), then recalibrates, which gives the real band
                 // edges to every text series, old and new.
-                if (ptSeries.Points.Count == 0)
+                if (!_nonNumericGadgetValueMap.ContainsKey(seriesKey))
                 {
                     SetSeriesStyle(ptSeries, SeriesType.Text);
                     _nonNumericGadgetValueMap.Add(seriesKey, new Dictionary<string, int>());
