@@ -106,6 +106,7 @@ namespace TalbeNia.View
                 MessageBox.Show(LocalText.GetInstance().GetDomainText("MSGDevicePathNotFound"), "Error", MessageBoxButtons.OK);
                 return;
             }
+            _setBootloaderSize(_uiFilePath.Text);
 
             // Disabling the close button also marks the update as running. FormClosing checks this
             // flag to block closing.
@@ -124,8 +125,8 @@ namespace TalbeNia.View
             if (this.cb_baudrate.SelectedIndex == 1)
                 boundrate = 9600;
 
-            // Passes the bootloader size read when the file was chosen. A path typed in by hand,
-            // without the picker, keeps the last value, or 0 if no file was ever picked.
+            // Passes the bootloader size read from the file at the current path, whether it was
+            // picked or typed in by hand.
             _service.Update(_uiFilePath.Text, boundrate, _fileBootloaderSize);
         }
 
@@ -136,9 +137,10 @@ namespace TalbeNia.View
             {
                 MessageBox.Show(LocalText.GetInstance().GetDomainText("MSGDeviceUpdating"), "Warning", MessageBoxButtons.OK, MessageBoxIcon.Warning); 
                 e.Cancel = true;
+                return;
             }
 
-            // Runs even when the close was cancelled above.
+            // Runs only when the close goes ahead.
             _service.Reset();
         }
 
