@@ -178,7 +178,7 @@ namespace TalbeNia.Service
         private void UpdateProc(object sender, DoWorkEventArgs e)
         {
             NAddress target = NAddress.SelfBroadCast;
-            Thread.CurrentThread.Name = "UART update Proc";
+            if (Thread.CurrentThread.Name == null) Thread.CurrentThread.Name = "UART update Proc";
 
             #region Open communicator
             _communicator = new SerialCommunicator(9600, ServiceManager.ConfigService.SelectedPort);
@@ -355,7 +355,16 @@ namespace TalbeNia.Service
                     if (_fileBootloaderSize == 32) appDataOffset = APP_DATA_OFFSET_32K;
                     else appDataOffset = APP_DATA_OFFSET;
 
-                    byte[] data = GetDataBuffer(_filePath, appDataOffset);
+                    byte[] data;
+                    try
+                    {
+                        data = GetDataBuffer(_filePath, appDataOffset);
+                    }
+                    catch (Exception)
+                    {
+                        _updateWorker.ReportProgress(0, new SystemFeedbackArgs(LocalText.GetInstance().GetAppText("DlgUARTUpdate_Fail"), SystemFeedbackContext.Failed));
+                        break;
+                    }
                     // A trailing partial chunk counts as its own segment. For example, 2500 bytes
                     // gives 2 full segments of 1024 plus a remainder of 452, so segmentCount
                     // becomes 3.

@@ -414,7 +414,7 @@ namespace TalbeNia.Communicator
 		/// </summary>
 		private void SendQueueProc(object sender, DoWorkEventArgs e)
 		{
-			Thread.CurrentThread.Name = "SendQueueProc Thread";
+			if (Thread.CurrentThread.Name == null) Thread.CurrentThread.Name = "SendQueueProc Thread";
 			int skippedAsync = 0;
 			while (!this._backgroundWorker.CancellationPending && this._status != CommunicationStatus.Idle)
 			{
