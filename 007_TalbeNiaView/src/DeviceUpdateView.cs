@@ -343,12 +343,12 @@ namespace TalbeNia.View
                     if (unit == null || unit.DataEntities.ContainsKey("STR_ad_dbcode_micom_main") == false)
                         return false;
                     curModelNum = unit.DataEntities["STR_ad_dbcode_micom_main"].TextValue;
-                    curModelNum = curModelNum.Substring(0, 11);
+                    curModelNum = curModelNum.Length > 11 ? curModelNum.Substring(0, 11) : curModelNum;
                 }
                 else
                 {
                     curModelNum = unit.DataEntities["STR_ad_dbcode_micom_main"].TextValue;
-                    curModelNum = curModelNum.Substring(0, 11);
+                    curModelNum = curModelNum.Length > 11 ? curModelNum.Substring(0, 11) : curModelNum;
                 }
 
                 // first device
