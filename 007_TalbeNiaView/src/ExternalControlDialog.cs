@@ -23,6 +23,7 @@ namespace TalbeNia.View
             UpdateAddressList();
 
             ServiceManager.DeviceUnitService.DeviceAdded += new EventHandler<DeviceAddedEventArgs>(DeviceUnitService_DeviceAdded);
+            this.FormClosed += (sender, e) => ServiceManager.DeviceUnitService.DeviceAdded -= new EventHandler<DeviceAddedEventArgs>(DeviceUnitService_DeviceAdded);
         }
         #endregion
 
