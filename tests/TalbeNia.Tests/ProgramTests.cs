@@ -134,11 +134,13 @@ namespace TalbeNia.Tests
         [Fact]
         public void RecordFileGivenToTheProgramPlaysIntoTheGadgetPanes()
         {
-            // On the runner's thread, where the replay's worker posts its data.
+            // On the runner's thread, where the replay's worker posts its data. The program is made as Program makes it
+            // from its command line, which may hold more than the file.
             AsProgram(() =>
             {
-                MainFrame frame = new MainFrame();
-                new MainController(frame, Path.Combine(Application.StartupPath, "Samples", "DVMS.ndvr"));
+                Program.argstemp = new[] { Path.Combine(Application.StartupPath, "Samples", "DVMS.ndvr"), "extra" };
+                typeof(Program).GetMethod("OnCreateMainForm", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(new Program(), null);
+                MainFrame frame = Program.MainFrame;
                 frame.Show();
                 Assert.True(WaitFor(() => Controls(frame).OfType<DataGridView>().SelectMany(g => g.Rows.Cast<DataGridViewRow>()).SelectMany(r => r.Cells.Cast<DataGridViewCell>()).Any(c => Convert.ToString(c.Value).EndsWith("kgf/cm\u00B2")), 20));
                 frame.Close();

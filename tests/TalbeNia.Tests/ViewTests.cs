@@ -55,6 +55,10 @@ namespace TalbeNia.Tests
                 Assert.Equal(32, area.AxisY.Maximum);
                 CustomLabel band = area.AxisY.CustomLabels.Single();
                 Assert.Equal(new object[] { mode.FullName, 13.0, 32.0 }, new object[] { band.Text, band.From, band.To });
+
+                // A plotted value that turns to text (a sensor reading N/A) makes its series a text one with a band of its own.
+                Receive(pressure, double.NaN, "N/A");
+                Assert.Equal(new[] { mode.FullName, pressure.FullName }, area.AxisY.CustomLabels.Select(label => label.Text));
             }
         }
     }
