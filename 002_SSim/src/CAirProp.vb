@@ -83,8 +83,8 @@ Public Class CAirProp
             ' Keeps the temperature positive, since h2ostp divides by T and takes Log(T).
             If t1 <= 0 Then t1 = 0.1
         Next iter
-        ' Adds the last computed step to t1.
-        tsat = t1 + delt
+        ' Adds the last computed step to t1 unless the loop already applied it.
+        If iter <= 4 Then tsat = t1 + delt Else tsat = t1
     End Sub
 
     ''' <summary>
@@ -354,7 +354,7 @@ Public Class CAirProp
             ' Second derivative of saturation pressure: p * (d2 ln p/dT2) + p * (d ln p/dT)^2.
             ' Here -11600.4412 = -2 * 5800.2206.
             ibtpstp = pstpit * (-11600.4412 * tinverse ^ 3 + 0.000083529536 - 0.000000086712560 * t - 6.5459673 * tinverse ^ 2) + pstpit * pstpidtp * pstpidtp
-            If t >= 273.15 And t < 373.125 Then
+            If t >= 273.15 And t <= 373.125 Then
                 ' Derivative of the first dterm polynomial in h2osthif. For example, 2 *
                 ' 0.08134865 = 0.1626973, and 563.473 * 0.036 * ln(10) = 46.708 for the
                 ' exponential term.
@@ -437,9 +437,9 @@ Public Class CAirProp
             x2 = t
 
             ' Finds the knot interval holding t. The 0.01% widening lets a t that sits on a knot
-            ' match. The table ends at 645 K, so t must stay below about 645.06 K or i runs past
-            ' the table end.
-            For i = 1 To n0 - 1
+            ' match. The table ends at 645 K, so a t above about 645.06 K falls to the last
+            ' interval.
+            For i = 1 To n0 - 2
 
                 If x2 >= xtab(i) * 0.9999 And x2 <= xtab(i + 1) * 1.0001 Then Exit For
             Next i
@@ -518,7 +518,7 @@ Public Class CAirProp
         Else
 
             x2 = t
-            For i = 1 To n0 - 1
+            For i = 1 To n0 - 2
                 If x2 >= xtab(i) * 0.9999 And x2 <= xtab(i + 1) * 1.0001 Then Exit For
             Next
             fact = xtab(i + 1) - xtab(i)
