@@ -406,7 +406,7 @@ Loi:
                 Return (0)
             Case "AND", "OR"
                 Return (1)
-            Case "=", "<=", "<", ">=", ">"
+            Case "=", "<=", "<", ">=", ">", "<>"
                 Return (2)
             Case "+", "-"
                 Return (3)
