@@ -162,6 +162,7 @@
 
         'Discharge Enthalpy
         hdis = (wact - qw) / mract + he
+        Me.wact = wact
     End Sub
     ''' <summary>
     ''' The map value is multiplied by 0.000277778 (1/3600), turning a per-hour map into per-second,
