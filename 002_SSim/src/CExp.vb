@@ -46,9 +46,10 @@ Public Class CExp : Inherits CItem
 
 
     Public Overrides Function Calc(ByRef mr As Double, ByRef i As State, ByRef o As State) As State
-        Dim amass As Double
+        Dim amass As Double = mr
 
         Call Capillary(amass, i, o)
+        mr = amass
 
         Outlet.SetValue(o)
 
