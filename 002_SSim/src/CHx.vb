@@ -434,8 +434,10 @@ Public Class CHx
         ' specific volume.
         humx0 = 1.0# / (1 + humin0)
         r22 = va * humx0
-        ma = AirIn.Flowrate / r22
-        uain0 = AirIn.Flowrate / (w * h)
+        If AirIn Is Nothing = False Then
+            ma = AirIn.Flowrate / r22
+            uain0 = AirIn.Flowrate / (w * h)
+        End If
 
         Inlet.FlowFit(200)
 
@@ -746,7 +748,7 @@ Public Class CHx
                             Next
                             tube.ptrin /= sumRatio
                             tube.penrin /= sumRatio
-                            mdlMain.CurRef.PHTX(tube.pprin, tube.penrin, tube.ptrin, tube.pxin)
+                            CAirProp.h2osthif(tube.ptrin, tube.penrin)
                         End If
                     Else
                         Dim before As CTube = pass.TubeList(k - 1)
@@ -816,7 +818,7 @@ Public Class CHx
         CAirProp.h2ocpif(trin, cpw)
         ' cp is taken again at a mid temperature before the final outlet value. A positive q_sum
         ' warms the water.
-        trout = q_sum / cpw / mr
+        trout = trin + q_sum / cpw / mr
         Dim twMid As Double = (trin + trout) * 0.5
         CAirProp.h2ocpif(twMid, cpw)
         trout = trin + q_sum / cpw / mr
@@ -1071,7 +1073,7 @@ Public Class CHx
         If Double.IsNaN(ref) Then mdlMain.SimErr.AddErr("응축기 냉매량 계산중에 비체적 계산 오류가 발생했습니다." & vbCrLf & "냉매량 고정시 충진량이 많은지 검토 바랍니다.", Me)
     End Sub
 
-    Public Sub SimCondW(ByVal InitVal As Boolean, ByRef mr As Double, ByRef trin As Double, ByRef qsum As Double, ByVal trout As Double)
+    Public Sub SimCondW(ByVal InitVal As Boolean, ByRef mr As Double, ByRef trin As Double, ByRef qsum As Double, ByRef trout As Double)
 
         Dim mcpa As Double
         Dim cpa As Double
@@ -1186,18 +1188,18 @@ Public Class CHx
             End If
         Next
 
-        CAirProp.h2ocpif(trin, cpw)
-        trout = q_sum / cpw / mr
-        Dim twMid As Double = (trin + trout) * 0.5
-        CAirProp.h2ocpif(twMid, cpw)
-        trout = trin - q_sum / cpw / mr
-
         q_sum = 0
         For Each pass As CPass In PassList
             For Each tube As CTube In pass.TubeList
                 If tube.FlowRatio > 0 Then q_sum += tube.pq
             Next
         Next
+
+        CAirProp.h2ocpif(trin, cpw)
+        trout = q_sum / cpw / mr
+        Dim twMid As Double = (trin + trout) * 0.5
+        CAirProp.h2ocpif(twMid, cpw)
+        trout = trin - q_sum / cpw / mr
 
         CAirProp.maircp(humin0, cpa)
         cpa /= 1 + humin0
@@ -1293,10 +1295,9 @@ Public Class CHx
             Dim profSum As Double = 0
             For y As Integer = 0 To nt - 1
                 For x As Integer = 0 To DivCount - 1
-                    ' Row nr + 1 is read for the outlet humidity, so nr must stay at most 4 to
-                    ' keep inside ArrTube. Only DivCount columns are summed, so DivCount must be 1
-                    ' to 10 to stay inside profile2D.
-                    humout += ArrTube(nr + 1, y + 1).GetHumout()(x) * profile2D(y, x)
+                    ' The last row, nr, is read for the outlet humidity. Only DivCount columns are
+                    ' summed, so DivCount must be 1 to 10 to stay inside profile2D.
+                    humout += ArrTube(nr, y + 1).GetHumout()(x) * profile2D(y, x)
                     profSum += profile2D(y, x)
                 Next
             Next
