@@ -230,7 +230,7 @@ Public Class CItem
                     For i As Integer = 0 To Nl
                         ' Branches below the average drop gain flow and those above lose it,
                         ' scaled by 0.7/5; drops 80 and 120 with AvF 0.5 shift each by 0.014.
-                        md(i) = md(i) + AvF * (DpAvg - Dp(i)) / DpAvg * Ratio / 5
+                        If DpAvg <> 0 Then md(i) = md(i) + AvF * (DpAvg - Dp(i)) / DpAvg * Ratio / 5
                     Next
                     Wt = 0
                     For i As Integer = 0 To Nl
