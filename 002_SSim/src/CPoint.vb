@@ -265,10 +265,10 @@ Friend Class CPoint
 
     Public Function smax(ByVal p As Double, ByVal hc As Double) As Double
         Dim hm As Double
-        Dim etot As Double
+        Dim etot As Double = hc
         Dim sb As Double
         Dim sbmax As Double
-        Dim tt As Double
+        Dim tt As Double = CurRef.STT(p, 1)
         Dim tprev As Double
         Dim cfac As Double
         Dim tlow As Double
