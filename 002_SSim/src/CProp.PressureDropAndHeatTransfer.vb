@@ -363,6 +363,7 @@ Partial Public Class CProp
 
     Public Sub hcr3(ByRef t As Double, ByRef p As Double, ByRef g As Double, ByRef d As Double, ByRef ii As Integer, ByRef hc As Double)
         Dim vi, mui, muil, rei, pri, f As Double
+        Dim tsat As Double
 
         ' ii 1 and 2 return a fixed 2000 without any correlation.
         If ii = 1 Then    'use constants specified by user
@@ -372,6 +373,17 @@ Partial Public Class CProp
             hc = 2000
             Exit Sub
         Else
+            ' vi holds cp, mui viscosity and muil conductivity, taken for the phase at t and p.
+            Call STT(p, tsat, 0.0)
+            If t > tsat Then
+                Call CpG(t, p, vi)
+                Call MuG(t, mui)
+                Call kG(t, muil)
+            Else
+                Call CpF(t, vi)
+                Call MuF(t, mui)
+                Call kF(t, muil)
+            End If
             pri = mui * vi / muil
             rei = g * d / mui
             If rei <= 2300.0 Then
