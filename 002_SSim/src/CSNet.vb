@@ -202,7 +202,7 @@ Public Class CSNet
             End If
 
         Catch ex As Exception
-
+            Throw
         End Try
 
 
