@@ -383,7 +383,7 @@ Public Class CTube
 
             ' IsEnd is False until the last segment, so only that segment adds the U-bend pressure
             ' drop.
-            i = iEvapCalc(IsEnd)
+            i += iEvapCalc(IsEnd)
 
             dtain(ni) = tain
             dtaout(ni) = taout
@@ -425,9 +425,8 @@ Public Class CTube
             End If
         Next
 
-        ' i is overwritten on every pass, so the value returned is the count from the final
-        ' segment's call only. That is 0 or 1, because each path in the segment routine adds to i
-        ' at most once.
+        ' i adds up the counts from every segment's call. Each count is 0 or 1, because each path
+        ' in the segment routine adds to i at most once.
         Return i
     End Function
 
@@ -482,7 +481,7 @@ Public Class CTube
             'Last segment has the return bend
             If cnt = DivCount - 1 Then IsEnd = True
 
-            i = iEvapWCalc(IsEnd)
+            i += iEvapWCalc(IsEnd)
 
             dtain(ni) = tain
             dtaout(ni) = taout
@@ -575,7 +574,7 @@ Public Class CTube
             'Last segment has the return bend
             If cnt = DivCount - 1 Then IsEnd = True
 
-            i = iCondCalc(IsEnd)
+            i += iCondCalc(IsEnd)
 
             dtain(ni) = tain
             dhumin(ni) = humin
@@ -661,7 +660,7 @@ Public Class CTube
             'Last segment has the return bend
             If cnt = DivCount - 1 Then IsEnd = True
 
-            i = iCondWCalc(IsEnd)
+            i += iCondWCalc(IsEnd)
 
             dtain(ni) = tain
             dhumin(ni) = humin
@@ -1444,8 +1443,9 @@ DryTwoPhase:
         If humout > humtmp Then
             humout = humtmp
             qlat = ma * hfgw * (humin - humout)
-            ' Same rebalance as in iEvapCalc. Here enrout is not recomputed from the new q.
+            ' Same rebalance as in iEvapCalc. enrout follows from the new q.
             q = qlat + macpa * (tain - taout)
+            enrout = enrin + q / mr
             mdlMain.CurRef.PHTX(prout, enrout, trout, xout)
         End If
 
