@@ -65,8 +65,8 @@ Public Class CXNode
             Return mRefCharge
         End Get
         Set(ByVal value As Double)
-            Ch.value = mRefCharge
             mRefCharge = value
+            Ch.value = mRefCharge
         End Set
     End Property
     Public Function RefCalc(ByVal p As Double, ByVal t As Double) As Double
@@ -267,9 +267,10 @@ Public Class CXNode
             ' All public fields and properties, including the child tree, are written. Any
             ' failure is ignored and the caller gets no signal.
             Dim xmlser As New Xml.Serialization.XmlSerializer(GetType(CXNode))
-            Dim writer As New System.IO.StreamWriter(filename)
-            xmlser.Serialize(writer, Me)
-            writer.Close()
+            Using writer As New System.IO.StreamWriter(filename)
+                xmlser.Serialize(writer, Me)
+                writer.Close()
+            End Using
         Catch ex As Exception
         End Try
     End Sub
@@ -278,12 +279,13 @@ Public Class CXNode
         Dim XNode As New CXNode
         Try
             Dim xmlser As New Xml.Serialization.XmlSerializer(GetType(CXNode))
-            Dim reader As New System.IO.StreamReader(filename)
-            XNode = CType(xmlser.Deserialize(reader), CXNode)
-            ' Deserialized children are reinitialized recursively.
-            XNode.Initialize()
-            reader.Close()
-            reader.Dispose()
+            Using reader As New System.IO.StreamReader(filename)
+                XNode = CType(xmlser.Deserialize(reader), CXNode)
+                ' Deserialized children are reinitialized recursively.
+                XNode.Initialize()
+                reader.Close()
+                reader.Dispose()
+            End Using
         Catch ex As Exception
         End Try
         Return XNode
