@@ -10,9 +10,10 @@ Public Class Fin
         Dim XmlFin As Fin = Nothing
         Try
             Dim xmlser As New Xml.Serialization.XmlSerializer(GetType(Fin))
-            Dim reader As New System.IO.StreamReader(filename)
-            XmlFin = CType(xmlser.Deserialize(reader), Fin)
-            reader.Close()
+            Using reader As New System.IO.StreamReader(filename)
+                XmlFin = CType(xmlser.Deserialize(reader), Fin)
+                reader.Close()
+            End Using
         Catch ex As Exception
             XmlFin = Nothing
         End Try
