@@ -97,5 +97,6 @@ Public Class Result
                 opt = fj.GetData()
             End If
         End If
+        fj.Dispose()
     End Sub
 End Class
