@@ -126,6 +126,8 @@ Public Class CArg
 
             .Valid = Me.Valid
 
+            Array.Copy(Me.buffStr, .buffStr, Me.buffStr.Length)
+
         End With
         Return arg
     End Function
