@@ -43,9 +43,10 @@ Public Class clsOption
     Public Sub SaveXml(filename As String)
         Try
             Dim serializer As New XmlSerializer(GetType(clsOption))
-            Dim writer As New StreamWriter(filename)
-            serializer.Serialize(writer, Me)
-            writer.Close()
+            Using writer As New StreamWriter(filename)
+                serializer.Serialize(writer, Me)
+                writer.Close()
+            End Using
         Catch ex As Exception
         End Try
 
@@ -61,14 +62,15 @@ Public Class clsOption
         Dim ddd As New clsOption
         Try
             Dim serializer As New XmlSerializer(GetType(clsOption))
-            Dim reader As New StreamReader(filename)
-            ddd = serializer.Deserialize(reader)
-            For i As Integer = ddd.User.Count To 3
-                ddd.User.Add(New strtUserChannel)
-            Next
+            Using reader As New StreamReader(filename)
+                ddd = serializer.Deserialize(reader)
+                For i As Integer = ddd.User.Count To 3
+                    ddd.User.Add(New strtUserChannel)
+                Next
 
-            reader.Close()
-            reader.Dispose()
+                reader.Close()
+                reader.Dispose()
+            End Using
         Catch ex As Exception
 
         End Try
