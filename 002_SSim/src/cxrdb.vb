@@ -20,10 +20,11 @@ Public Class CXrDB
     Public Sub SaveXml(filename As String)
         Try
             Dim serializer As New XmlSerializer(GetType(CXrDB))
-            Dim writer As New StreamWriter(filename)
-            serializer.Serialize(writer, Me)
+            Using writer As New StreamWriter(filename)
+                serializer.Serialize(writer, Me)
 
-            writer.Close()
+                writer.Close()
+            End Using
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Exclamation, "파일 저장 오류")
         End Try
@@ -38,11 +39,12 @@ Public Class CXrDB
         Dim res As New CXrDB
         Try
             Dim serializer As New XmlSerializer(GetType(CXrDB))
-            Dim reader As New StreamReader(filename)
-            res = serializer.Deserialize(reader)
-            res.Initialize()
-            reader.Close()
-            reader.Dispose()
+            Using reader As New StreamReader(filename)
+                res = serializer.Deserialize(reader)
+                res.Initialize()
+                reader.Close()
+                reader.Dispose()
+            End Using
         Catch ex As Exception
 
         End Try
