@@ -63,8 +63,8 @@ Public Class dlgPipe
         ConnPipe = conn
         On Error Resume Next
         language = System.Threading.Thread.CurrentThread.CurrentUICulture
-        ' Only the exact culture "ko" gets Korean text; "ko-KR" falls through to English.
-        If (language.ToString = "ko") Then
+        ' Any Korean culture, such as "ko" or "ko-KR", gets Korean text; others get English.
+        If (language.TwoLetterISOLanguageName = "ko") Then
             Me.Text = "배관 정보"
             Label25.Text = "액관"
             Label2.Text = "가스관"
