@@ -68,6 +68,7 @@ Public Class frmRef
             DBLoading()
             dvmData.Calc()
             CondSim.RunAsync()
+            Exit Sub
         End If
 
 
@@ -555,6 +556,7 @@ Public Class frmRef
 
             If odvalues Is Nothing Then
                 Me.Close()
+                Exit Sub
             Else
                 Dim ecode As DataEntity = Nothing
 
@@ -900,7 +902,7 @@ Public Class frmRef
     ''' </summary>
     Private Sub Button3_Click_1(sender As System.Object, e As System.EventArgs) Handles Button3.Click
         Static outdoorClicks As Integer
-        If (outdoorClicks / 2) = 0 Then
+        If (outdoorClicks Mod 2) = 0 Then
             Dim mdl1 = New CModule With {.ProjectCode = 81, .OptionCode = 10}
             dvmData.OdCount += 1
             dvmData.MdlList(dvmData.OdCount - 1) = mdl1
