@@ -51,8 +51,8 @@ Public Class lstPipe
 
         language = Thread.CurrentThread.CurrentUICulture
 
-        ' Only the neutral name "ko" matches, so a specific culture such as "ko-KR" shows "L".
-        If language.ToString() = "ko" Then
+        ' Any Korean culture, neutral "ko" or specific such as "ko-KR", shows the Korean label.
+        If language.TwoLetterISOLanguageName = "ko" Then
             Label1.Text = "길이"
         Else
             Label1.Text = "L"
@@ -119,7 +119,7 @@ Public Class lstPipe
                 ComboBox1.SelectedIndex = 7
             End If
         End If
-        TextBox1.Text = pipe.length.ToString
+        TextBox1.Text = pipe.length.ToString(CultureInfo.InvariantCulture)
     End Sub
     ''' <summary>
     ''' Sizes are in mm and length is in m, so mm² times m is divided by 1000 to give litres. For a
