@@ -247,9 +247,9 @@ Public Structure State
         End If
     End Function
     Public Function OffsetXX(ByVal xx As Double) As Double
-        Dim ts, h2, h1, HFG, ps As Double
+        Dim ts, h2, h1, HFG As Double
         CurRef.STT(P, TS, 0.0)
-        CurRef.HG(TS, ps, H1)
+        CurRef.HG(TS, P, H1)
         CurRef.StHfG(TS, HFG)
         ' Target for quality xx, e.g. xx = 0.3 gives H1 - 0.7 * HFG. Unlike OffsetSubcool, H is
         ' also overwritten with the target.
