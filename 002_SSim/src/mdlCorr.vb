@@ -2649,11 +2649,11 @@ Public Module mdlCorr
         CurRef.VG(x, p, rhog)
 
         pr = mul * cp_Renamed / condf
+        rrho = (rhog / rhof) ^ 0.5
         gl = g * (1.0 - xi + xi * rrho)
         rel = gl * d / mul
         prlbar = condf / d
 
-        rrho = (rhog / rhof) ^ 0.5
         mubar = (mulbar / mul) ^ 0.1
 
         Select Case itube
