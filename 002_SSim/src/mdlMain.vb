@@ -46,10 +46,10 @@ Public Class COption
         Dim dt As New COption
         Try
             Dim Serializer As New System.Xml.Serialization.XmlSerializer(GetType(COption))
-            Dim Fs As New System.IO.StreamReader(filename)
-            ' Input that contains a DTD throws here and so falls through to the defaults below.
-            dt = CType(Serializer.Deserialize(System.Xml.XmlReader.Create(Fs, New System.Xml.XmlReaderSettings With {.DtdProcessing = System.Xml.DtdProcessing.Prohibit})), COption)
-            Fs.Close()
+            Using Fs As New System.IO.StreamReader(filename)
+                ' Input that contains a DTD throws here and so falls through to the defaults below.
+                dt = CType(Serializer.Deserialize(System.Xml.XmlReader.Create(Fs, New System.Xml.XmlReaderSettings With {.DtdProcessing = System.Xml.DtdProcessing.Prohibit})), COption)
+            End Using
         Catch ex As Exception
             If ShowMsg Then MsgBox(ex.Message, MsgBoxStyle.Exclamation, "파일 열기 오류")
             '시뮬레이션 실행을 위해 최소한의 값을 입력 
