@@ -34,9 +34,9 @@ Public Class COption
     Public Sub XmlSave(filename As String, Optional ShowMsg As Boolean = False)
         Try
             Dim Serializer As New System.Xml.Serialization.XmlSerializer(GetType(COption))
-            Dim Fs As New System.IO.StreamWriter(filename)
-            Serializer.Serialize(Fs, Me)
-            Fs.Close()
+            Using Fs As New System.IO.StreamWriter(filename)
+                Serializer.Serialize(Fs, Me)
+            End Using
         Catch ex As Exception
             If ShowMsg Then MsgBox(ex.Message, MsgBoxStyle.Exclamation, "파일 저장 오류")
         End Try
