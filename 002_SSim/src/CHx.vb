@@ -1196,7 +1196,7 @@ Public Class CHx
         Next
 
         CAirProp.h2ocpif(trin, cpw)
-        trout = q_sum / cpw / mr
+        trout = trin - q_sum / cpw / mr
         Dim twMid As Double = (trin + trout) * 0.5
         CAirProp.h2ocpif(twMid, cpw)
         trout = trin - q_sum / cpw / mr
