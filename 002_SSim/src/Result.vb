@@ -41,17 +41,17 @@ Public Class Result
 
             ' This is set first so any other value still shows Normal, though the back colour then
             ' stays as an earlier call left it.
-            lblJudgement.Text = IIf(language.ToString = "ko", "적정", "Normal")
+            lblJudgement.Text = IIf(language.TwoLetterISOLanguageName = "ko", "적정", "Normal")
             Select Case IsJudgeSim
                 Case enmJudgeDOE.Insufficient
-                    lblJudgement.Text = IIf(language.ToString = "ko", "부족", "Insufficient")
+                    lblJudgement.Text = IIf(language.TwoLetterISOLanguageName = "ko", "부족", "Insufficient")
                     ' The colours come from the hidden sample labels.
                     lblJudgement.BackColor = lblNGColor.BackColor
                 Case enmJudgeDOE.Normal
-                    lblJudgement.Text = IIf(language.ToString = "ko", "적정", "Normal")
+                    lblJudgement.Text = IIf(language.TwoLetterISOLanguageName = "ko", "적정", "Normal")
                     lblJudgement.BackColor = lblOKColor.BackColor
                 Case enmJudgeDOE.Excessive
-                    lblJudgement.Text = IIf(language.ToString = "ko", "과다", "Excessive")
+                    lblJudgement.Text = IIf(language.TwoLetterISOLanguageName = "ko", "과다", "Excessive")
                     lblJudgement.BackColor = Color.Blue
             End Select
         End With
@@ -74,9 +74,8 @@ Public Class Result
         chkMDL(3) = CheckBox4
 
         language = System.Threading.Thread.CurrentThread.CurrentUICulture
-        ' This matches only the neutral name "ko"; a specific culture such as ko-KR falls to
-        ' English.
-        If language.ToString = "ko" Then
+        ' Any Korean culture, neutral "ko" or specific such as "ko-KR", gets Korean labels.
+        If language.TwoLetterISOLanguageName = "ko" Then
             Label5.Text = "결과"
             Label7.Text = "판정"
         Else

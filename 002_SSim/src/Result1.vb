@@ -37,18 +37,18 @@ Public Class Result1
             lblRefRatio.Text = .RefRatio.value.ToString("0.0") & " %"
             ' If IsJudgeSim matches no case, the text stays "Normal" and the back colour keeps its
             ' previous value.
-            lblJudgement.Text = IIf(language.ToString = "ko", "적정", "Normal")
+            lblJudgement.Text = IIf(language.TwoLetterISOLanguageName = "ko", "적정", "Normal")
             Select Case IsJudgeSim
                 Case CI.enmJudgeDOE.Insufficient
-                    lblJudgement.Text = IIf(language.ToString = "ko", "부족", "Insufficient")
+                    lblJudgement.Text = IIf(language.TwoLetterISOLanguageName = "ko", "부족", "Insufficient")
                     ' The verdict colours come from the hidden lblNGColor and lblOKColor labels,
                     ' so they are set in the designer.
                     lblJudgement.BackColor = lblNGColor.BackColor
                 Case CI.enmJudgeDOE.Normal
-                    lblJudgement.Text = IIf(language.ToString = "ko", "적정", "Normal")
+                    lblJudgement.Text = IIf(language.TwoLetterISOLanguageName = "ko", "적정", "Normal")
                     lblJudgement.BackColor = lblOKColor.BackColor
                 Case CI.enmJudgeDOE.Excessive ''' 추가. 2012.10.11
-                    lblJudgement.Text = IIf(language.ToString = "ko", "과다", "Excessive")
+                    lblJudgement.Text = IIf(language.TwoLetterISOLanguageName = "ko", "과다", "Excessive")
                     lblJudgement.BackColor = System.Drawing.Color.Blue
             End Select
         End With
@@ -73,10 +73,10 @@ Public Class Result1
         lstpipe(6) = LstPipeDisplay8
 
         language = Thread.CurrentThread.CurrentUICulture
-        ' Only the neutral "ko" culture name matches exactly; "ko-KR" or any other name gets
-        ' English labels. The culture is read once here, so a later culture change does not
+        ' Any Korean culture, neutral "ko" or specific such as "ko-KR", gets Korean labels; any
+        ' other gets English. The culture is read once here, so a later culture change does not
         ' relabel the panel.
-        If language.ToString = "ko" Then
+        If language.TwoLetterISOLanguageName = "ko" Then
             Label5.Text = "결과"
             Label7.Text = "판정"
             Label44.Text = "배관"

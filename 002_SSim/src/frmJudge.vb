@@ -8,7 +8,7 @@ Public Class frmJudge
     Private num(3) As NumericUpDown
 
     Public Sub New()
-        Dim ko As Boolean = Threading.Thread.CurrentThread.CurrentUICulture.ToString = "ko"
+        Dim ko As Boolean = Threading.Thread.CurrentThread.CurrentUICulture.TwoLetterISOLanguageName = "ko"
         Dim names() As String = If(ko, {"DOE 하한", "DOE 상한", "SIM 하한", "SIM 상한"}, {"DOE Low", "DOE High", "SIM Low", "SIM High"})
         Text = If(ko, "판정 기준", "Judgement Criteria")
         FormBorderStyle = FormBorderStyle.FixedDialog

@@ -220,7 +220,7 @@ Public Class frmRef
             GetParameter(New TalbeNia.[Shared].RefrigerantResult(odo, idu))
             Me.btnEEPData.Enabled = True
             language = System.Threading.Thread.CurrentThread.CurrentUICulture
-            If language.ToString = "ko" Then
+            If language.TwoLetterISOLanguageName = "ko" Then
                 Me.btnEEPData.Text = "데이터 불러오기"
 
             Else
@@ -540,7 +540,7 @@ Public Class frmRef
             Dim mainDu = ServiceManager.DeviceUnitService.GetOutdoorMain
 
             If mainDu Is Nothing Then
-                If language.ToString = "ko" Then
+                If language.TwoLetterISOLanguageName = "ko" Then
                     MsgBox("통신이 되지 않습니다. 잠시 후 다시 열어 주세요", MsgBoxStyle.OkOnly, "S-NET Pro")
                 Else
                     MsgBox("Does not communication. Open again in a few minutes, please?", MsgBoxStyle.OkOnly, "S-NET Pro")
@@ -674,8 +674,8 @@ Public Class frmRef
         End If
     End Sub
     ''' <summary>
-    ''' The language is read once here. Only a culture named exactly "ko" gets Korean text; any
-    ''' other name, including "ko-KR", gets English.
+    ''' The language is read once here. Any Korean culture, such as "ko" or "ko-KR", gets Korean
+    ''' text; any other gets English.
     ''' </summary>
     Public Sub New()
 
@@ -683,7 +683,7 @@ Public Class frmRef
         InitializeComponent()
 
         language = System.Threading.Thread.CurrentThread.CurrentUICulture
-        If language.ToString = "ko" Then
+        If language.TwoLetterISOLanguageName = "ko" Then
             Me.gbRef.Text = "냉매량 검지"
             Me.gbRun.Text = "냉매량점검 운전현황"
             Me.Text = "냉매량 검지"
@@ -807,7 +807,7 @@ Public Class frmRef
         If RefrigerantResult = 0 Then
             ' Step 15 is shown as not executed, the same as step 0.
             If (RefrigerantProcess = 0) Or (RefrigerantProcess = 15) Then
-                lblRunStatus.Text = IIf(language.ToString = "ko", "미실시", "Not executed")
+                lblRunStatus.Text = IIf(language.TwoLetterISOLanguageName = "ko", "미실시", "Not executed")
                 _result = "미실시"
                 lblTime.Text = "--"
                 Me.btnEEPData.Enabled = False
@@ -816,7 +816,7 @@ Public Class frmRef
 
             Else
                 If RefrigerantProcess > 0 Then
-                    lblRunStatus.Text = IIf(language.ToString = "ko", String.Format(" {0}/8 단계", RefrigerantProcess), String.Format(" {0}/8 Step", RefrigerantProcess))
+                    lblRunStatus.Text = IIf(language.TwoLetterISOLanguageName = "ko", String.Format(" {0}/8 단계", RefrigerantProcess), String.Format(" {0}/8 Step", RefrigerantProcess))
 
                     lblTime.Text = CI.SecondToStr(sw.Elapsed)
                     Me.btnEEPData.Enabled = False
@@ -832,10 +832,10 @@ Public Class frmRef
             ' A normal completion with the step at 0 or 8 and above is the only case in which this
             ' timer enables Data Import.
             If RefrigerantResult = 1 Then
-                lblRunStatus.Text = IIf(language.ToString = "ko", "정상완료", "Complete")
+                lblRunStatus.Text = IIf(language.TwoLetterISOLanguageName = "ko", "정상완료", "Complete")
                 _result = "정상완료"
                 If RefrigerantProcess > 0 And RefrigerantProcess < 8 Then
-                    lblRunStatus.Text = IIf(language.ToString = "ko", String.Format(" {0}/8 단계", RefrigerantProcess), String.Format(" {0}/8 Step", RefrigerantProcess))
+                    lblRunStatus.Text = IIf(language.TwoLetterISOLanguageName = "ko", String.Format(" {0}/8 단계", RefrigerantProcess), String.Format(" {0}/8 Step", RefrigerantProcess))
 
                     lblTime.Text = CI.SecondToStr(sw.Elapsed)
                     Me.btnEEPData.Enabled = False
@@ -851,10 +851,10 @@ Public Class frmRef
 
             Else
                 If RefrigerantResult = 2 Then
-                    lblRunStatus.Text = IIf(language.ToString = "ko", "판정불가", "Indeterminate")
+                    lblRunStatus.Text = IIf(language.TwoLetterISOLanguageName = "ko", "판정불가", "Indeterminate")
                     _result = "판정불가"
                     If RefrigerantProcess > 0 And RefrigerantProcess < 8 Then
-                        lblRunStatus.Text = IIf(language.ToString = "ko", String.Format(" {0}/8 단계", RefrigerantProcess), String.Format(" {0}/8 Step", RefrigerantProcess))
+                        lblRunStatus.Text = IIf(language.TwoLetterISOLanguageName = "ko", String.Format(" {0}/8 단계", RefrigerantProcess), String.Format(" {0}/8 Step", RefrigerantProcess))
 
                         lblTime.Text = CI.SecondToStr(sw.Elapsed)
                         Me.btnEEPData.Enabled = False
@@ -869,10 +869,10 @@ Public Class frmRef
                     End If
                 Else
                     If RefrigerantResult = 3 Then
-                        lblRunStatus.Text = IIf(language.ToString = "ko", "과냉도 확보불가", "Subcool Lack")
+                        lblRunStatus.Text = IIf(language.TwoLetterISOLanguageName = "ko", "과냉도 확보불가", "Subcool Lack")
                         _result = "과냉도 확보불가"
                         If RefrigerantProcess > 0 And RefrigerantProcess < 8 Then
-                            lblRunStatus.Text = IIf(language.ToString = "ko", String.Format(" {0}/8 단계", RefrigerantProcess), String.Format(" {0}/8 Step", RefrigerantProcess))
+                            lblRunStatus.Text = IIf(language.TwoLetterISOLanguageName = "ko", String.Format(" {0}/8 단계", RefrigerantProcess), String.Format(" {0}/8 Step", RefrigerantProcess))
 
                             lblTime.Text = CI.SecondToStr(sw.Elapsed)
                             Me.btnEEPData.Enabled = False
