@@ -385,20 +385,27 @@ namespace TalbeNia.Tests
             DeviceTests.Connect();
             Assert.True(DeviceTests.WaitFor(() => ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.Indoor).All(u => u.DataEntities.ContainsKey("VAR_in_capacity_absolute")), 10));
             // The simulator's window is modal: a timer on this thread starts its Data Import and closes it at the verdict.
+            // It runs on a Korean system, whose UI culture is the specific ko-KR.
             bool imported = false;
+            string title = null;
             DateTime end = DateTime.Now.AddSeconds(120);
             System.Windows.Forms.Timer user = new System.Windows.Forms.Timer { Interval = 200, Enabled = true };
             user.Tick += (sender, e) =>
             {
                 SSim.frmRef view = Application.OpenForms.OfType<SSim.frmRef>().FirstOrDefault();
                 Control import = view == null ? null : view.Controls.Find("btnEEPData", true)[0];
+                if (view != null) title = view.Text;
                 if (view != null && (imported && view.Result != SSim.enmResult.NotCalculated || DateTime.Now > end)) view.Close();
                 else if (import != null && import.Enabled && !imported) { imported = true; ((Button)import).PerformClick(); }
             };
             // The ribbon's "Refrigerant Detect" runs this controller method; it uses the services alone, so no frame is made.
             MainController controller = (MainController)System.Runtime.Serialization.FormatterServices.GetUninitializedObject(typeof(MainController));
+            System.Globalization.CultureInfo culture = Thread.CurrentThread.CurrentUICulture;
+            Thread.CurrentThread.CurrentUICulture = new System.Globalization.CultureInfo("ko-KR");
             typeof(MainController).GetMethod("DoNewRefrigentDetectOpen", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(controller, null);
+            Thread.CurrentThread.CurrentUICulture = culture;
             user.Dispose();
+            Assert.Equal("냉매량 검지", title);
             Assert.Equal(LocalText.GetInstance().GetAppText("RefResult_Normal"), ServiceManager.ReportDataService.getRefrigerantResult());
             ServiceManager.EndProject();
         }
