@@ -91,7 +91,8 @@ namespace TalbeNia.Service
                 if (_excelWriter != null)
                 {
                     _excelWriter.Close();
-                    _rawdataWriter.Close();
+                    // The raw-data file is opened only by CreateRawDataFile, so it may be absent.
+                    _rawdataWriter?.Close();
                     _excelWriter = null;
                     _rawdataWriter = null;
                 }
