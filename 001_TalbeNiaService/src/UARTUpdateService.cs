@@ -443,7 +443,7 @@ namespace TalbeNia.Service
                         Crp resetCrp = new Crp(resetPacket);
                         _communicator.Send(resetCrp);
                         resetCrp.TransactionFinishWaitHandle.WaitOne();
-                        _updateWorker.ReportProgress(0, new SystemFeedbackArgs(LocalText.GetInstance().GetAppText("Dlg_Update_SuccessDownload"), SystemFeedbackContext.Failed, null, 100));
+                        _updateWorker.ReportProgress(0, new SystemFeedbackArgs(LocalText.GetInstance().GetAppText("Dlg_Update_SuccessDownload"), SystemFeedbackContext.Finished, null, 100));
                     }
 
                     break;

@@ -26,15 +26,15 @@ namespace TalbeNia.View
         }
 
         /// <summary>
-        /// The service's progress and messages land here. Only an Aborted context re-enables the
-        /// buttons and resets the service.
+        /// The service's progress and messages land here. A Failed or Finished context ends the
+        /// run: it re-enables the buttons and resets the service.
         /// </summary>
         void _service_SystemFeedbackReceived(object sender, SystemFeedbackArgs e)
         {
             _uiMessageLabel.Text = e.SystemMessage;
             _uiProgressBar.Value = e.Progress;
 
-            if (e.Context == SystemFeedbackContext.Failed)
+            if (e.Context == SystemFeedbackContext.Failed || e.Context == SystemFeedbackContext.Finished)
             {
                 _uiCloseButton.Enabled = true;
                 _uiStartButton.Enabled = true;
