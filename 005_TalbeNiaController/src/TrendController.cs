@@ -350,6 +350,9 @@ namespace TalbeNia.Controller
                         //zoom을 초기화
                         _zoomTopBox.Text = "";
                         _zoomBottomBox.Text = "";
+                        // Setting the text raises no exit-edit event, so the bounds are cleared here.
+                        _zoomTop = double.NaN;
+                        _zoomBottom = double.NaN;
                         _periodComboBox.Text = "";
                     }
                 }
