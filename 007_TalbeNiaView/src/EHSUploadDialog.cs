@@ -245,8 +245,9 @@ namespace TalbeNia.View
                             foreach (GadgetEntity myEntity in item.GadgetEntities)
                             {
                                 // An empty cell still uses up its row, which keeps later rows
-                                // aligned with later entities.
-                                if (lstValues[lstcount]==null)
+                                // aligned with later entities. Entities past the sheet's last row
+                                // are skipped like empty cells.
+                                if (lstcount >= lstValues.Count || lstValues[lstcount]==null)
                                 {
                                     lstcount++;
                                     continue;
@@ -283,6 +284,7 @@ namespace TalbeNia.View
                             {
                                 result = true;
                             }
+                            Pkt.MessageSetList.Clear();
                         }
                     }
                 }
