@@ -118,7 +118,7 @@ namespace TalbeNia.View
                 // matched by that text. The two formats must stay identical or nothing will match.
                 model = model.Substring(0, 3) + ConvertToDecimal(productGroup) + "." + ConvertToDecimal(addr);
 
-                if ((cmbbx_OutdoorUnitAddress.SelectedItem as ComboboxItem).Text == model)
+                if ((cmbbx_OutdoorUnitAddress.SelectedItem as ComboboxItem)?.Text == model)
                 {
                     foreach (DeviceUnit deicehunit in ctrlUnit.DeviceUnits.Values)
                     {
@@ -142,6 +142,13 @@ namespace TalbeNia.View
                         }
                     }
                 }
+            }
+            // No listed outdoor unit matches the selection (or nothing is selected), so there is
+            // no unit to send to.
+            if (deviceunit == null)
+            {
+                MessageBox.Show("Command Failed");
+                return;
             }
             // The packet goes to the last matching outdoor unit found in the loop. Value 0x02
             // selects the test run on this message.
@@ -183,7 +190,7 @@ namespace TalbeNia.View
                 model = model.Substring(0, 3) + ConvertToDecimal(productGroup) + "." + ConvertToDecimal(addr);
 
                 // Matches on display text, the same way the test-run handler does.
-                if ((cmbbx_OutdoorUnitAddress2.SelectedItem as ComboboxItem).Text == model)
+                if ((cmbbx_OutdoorUnitAddress2.SelectedItem as ComboboxItem)?.Text == model)
                 {
                     foreach (DeviceUnit deicehunit in ctrlUnit.DeviceUnits.Values)
                     {
@@ -204,6 +211,11 @@ namespace TalbeNia.View
                         }
                     }
                 }
+            }
+            if (deviceunit == null)
+            {
+                MessageBox.Show("Command Failed");
+                return;
             }
             // Same message as the test run, but with value 0x03.
             NPacket packet = NPacket.Create(deviceunit.Address, NPacketType.Normal, NDataType.Write, 0x8081, 0x03);
