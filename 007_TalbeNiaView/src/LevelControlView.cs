@@ -287,12 +287,17 @@ namespace TalbeNia.View
         /// One handler serves every Apply button. It rebuilds the packed int from the fields and
         /// sends one SetGet packet for the matching EEPROM item. Fields are combined with +, not |.
         /// A level above 255 therefore carries into the next field, so each level must stay within
-        /// 0-255. int.Parse and double.Parse throw on empty or non-numeric text. This applies to
-        /// fields left blank because the unit lacked that entity.
+        /// 0-255. A group with a blank field, left blank because the unit lacked that entity,
+        /// sends nothing. int.Parse and double.Parse throw on non-numeric text.
         /// </summary>
         private void _uiApplyButton_MouseClick(object sender, MouseEventArgs e)
         {
             Button sendingButton = sender as Button;
+            foreach (Control textCtrl in sendingButton.Parent.Controls)
+            {
+                if (textCtrl is TextBox && textCtrl.Text == "")
+                    return;
+            }
             // The outdoor limit uses the same EEPROM item as the indoor mode limit. It is
             // addressed to the first outdoor unit found with "Main". If there is none, nothing is
             // sent.
@@ -308,8 +313,8 @@ namespace TalbeNia.View
                 int data = int.Parse(_uiCommandLevelOutdoor.Text);
                 data += int.Parse(_uiSettingLevelOutdoor.Text) << 8;
                 // The combo index goes into the upper 16 bits. If nothing is selected,
-                // SelectedIndex is -1. Shifted left, that sets the high bits instead of sending 0.
-                data += _uiOutdoorLevelCombo.SelectedIndex << 16;
+                // SelectedIndex is -1 and 0 is sent.
+                data += Math.Max(_uiOutdoorLevelCombo.SelectedIndex, 0) << 16;
 
                 NPacket packet =
                             NPacket.Create(outdoor.Address,
@@ -415,7 +420,7 @@ namespace TalbeNia.View
                 {
                     data = int.Parse(_uiCommandLevelModeRestriction.Text);
                     data += int.Parse(_uiSettingLevelModeRestriction.Text) << 8;
-                    data += _uiModeRestrictionCombo.SelectedIndex  << 16;
+                    data += Math.Max(_uiModeRestrictionCombo.SelectedIndex, 0)  << 16;
 
                     NPacket packet =
                             NPacket.Create(selectedUnit.Address,
