@@ -293,8 +293,9 @@ namespace TalbeNia.View
 
             int cnt = 0;
 
-            // This waits for the five labels to be filled, at most 9 sleeps of one second each,
-            // then continues anyway with whatever is present.
+            // The labels are filled by DeviceEntityUpdated on this (the window's) thread, so this
+            // lets the pending updates in, at most 9 times, then continues anyway with whatever
+            // is present. The pipe-rate label is only filled below, so all 9 are taken.
             while (true)
             {
                 if ((!lb_pipeRate.Text.Equals(string.Empty)) && (!lb_judgementA_1.Text.Equals(string.Empty))
@@ -308,7 +309,7 @@ namespace TalbeNia.View
                     ++cnt;
                     if (cnt < 10)
                     {
-                        Thread.Sleep(1000);
+                        Application.DoEvents();
                     }
                     else
                     {
@@ -544,9 +545,10 @@ namespace TalbeNia.View
             lb_f1Value.Text = f1Value.ToString();
             lb_f2Value.Text = f2Value.ToString();
             lb_Fvalue.Text = f_value.ToString();
-            // These reads index the option entities directly, unlike the ContainsKey checks above.
-            label12.Text = outDevice.DataEntities["BoptID_Drop"].TextValue;
-            label14.Text = outDevice.DataEntities["BoptID_PipeLen"].TextValue;
+            if (outDevice.DataEntities.ContainsKey("BoptID_Drop"))
+                label12.Text = outDevice.DataEntities["BoptID_Drop"].TextValue;
+            if (outDevice.DataEntities.ContainsKey("BoptID_PipeLen"))
+                label14.Text = outDevice.DataEntities["BoptID_PipeLen"].TextValue;
             
             // 계산 공식
             result = (moduleAvg - moduleAvg * pipeRate / 100) + (f_value * pipeRate);
