@@ -264,14 +264,15 @@ Public Class CXNode
     End Function
     Public Sub SaveXml(ByVal filename As String)
         Try
-            ' All public fields and properties, including the child tree, are written. Any
-            ' failure is ignored and the caller gets no signal.
+            ' All public fields and properties, including the child tree, are written. A
+            ' failure is shown to the user, as CXrDB.SaveXml does.
             Dim xmlser As New Xml.Serialization.XmlSerializer(GetType(CXNode))
             Using writer As New System.IO.StreamWriter(filename)
                 xmlser.Serialize(writer, Me)
                 writer.Close()
             End Using
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "파일 저장 오류")
         End Try
     End Sub
     Public Shared Function Load(ByVal filename As String) As CXNode

@@ -37,8 +37,8 @@ Public Class clsOption
     Public SIMHigh As Single = 60
 
     ''' <summary>
-    ''' Any write or serialization error is caught and ignored, so callers get no signal that
-    ''' nothing was saved.
+    ''' Any write or serialization error is shown to the user in a message box, as
+    ''' CXrDB.SaveXml does.
     ''' </summary>
     Public Sub SaveXml(filename As String)
         Try
@@ -48,6 +48,7 @@ Public Class clsOption
                 writer.Close()
             End Using
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "파일 저장 오류")
         End Try
 
     End Sub
