@@ -217,6 +217,72 @@ namespace TalbeNia.Tests
             FileInfo file = new DirectoryInfo(ServiceManager.ConfigService.GetRecordFolderPath()).GetFiles("*-EEPROM.xls", SearchOption.AllDirectories)
                 .Single(f => f.LastWriteTime >= start);
             Assert.True(file.Length > 0);
+
+            // A second backup, without a raw-data file as before, opens a new file of its own.
+            Thread.Sleep(1000);
+            progress = 0;
+            history.RequestOutdoorBackupData(EepromHistoryOperation.ErrorCycle);
+            Assert.True(WaitFor(() => progress == 100, 60));
+            Assert.Equal(2, new DirectoryInfo(ServiceManager.ConfigService.GetRecordFolderPath()).GetFiles("*-EEPROM.xls", SearchOption.AllDirectories)
+                .Count(f => f.LastWriteTime >= start));
+            ServiceManager.EndProject();
+        }
+
+        [Fact]
+        public void NewRefrigerantCheckJudgesAtOnceAUnitWithoutPipeLengthOption()
+        {
+            Connect();
+            DeviceUnit outdoor = ServiceManager.DeviceUnitService.GetOutdoorMain();
+            Assert.True(WaitFor(() => outdoor.DataEntities.ContainsKey("BoptID_PipeLen"), 10));
+            // A unit whose option holds no pipe-length entity.
+            outdoor.DataEntities.Remove("BoptID_PipeLen");
+            // The check's window is modal: a timer on this thread runs it and closes it at the verdict.
+            TimeSpan took = TimeSpan.MaxValue;
+            Exception error = null;
+            System.Windows.Forms.Timer user = new System.Windows.Forms.Timer { Interval = 200, Enabled = true };
+            user.Tick += (sender, e) =>
+            {
+                Form view = Application.OpenForms.OfType<TalbeNia.View.NewRefCheckView>().FirstOrDefault();
+                if (view == null || !view.Visible) return;
+                user.Enabled = false;
+                DateTime start = DateTime.Now;
+                try { ((Button)view.Controls.Find("btn_CheckResult", true)[0]).PerformClick(); }
+                catch (Exception ex) { error = ex; }
+                took = DateTime.Now - start;
+                view.Close();
+            };
+            // The ribbon's "Refrigerant Detect" runs this controller method.
+            MainController controller = (MainController)System.Runtime.Serialization.FormatterServices.GetUninitializedObject(typeof(MainController));
+            typeof(MainController).GetMethod("DoNewRefrigentDetectOpen", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(controller, null);
+            user.Dispose();
+            Assert.Null(error);
+            Assert.Equal(LocalText.GetInstance().GetAppText("RefResult_Normal"), ServiceManager.ReportDataService.getRefrigerantResult());
+            Assert.True(took < TimeSpan.FromSeconds(5), took.ToString());
+            ServiceManager.EndProject();
+        }
+
+        [Fact]
+        public void LevelSettingSendsNothingForABlankGroupAndModeIndexZeroWhenNoneIsChosen()
+        {
+            Connect();
+            DeviceUnit indoor = ServiceManager.DeviceUnitService.GetDeviceUnit(NAddress.Parse("20.00.00"));
+            Assert.True(WaitFor(() => indoor.DataEntities.ContainsKey("LVAR_ad_install_level_operation_mode_only"), 10));
+            TalbeNia.View.LevelControlView view = new TalbeNia.View.LevelControlView();
+            view.Show();
+            Func<string, Control> control = name => view.Controls.Find(name, true)[0];
+            ((ComboBox)control("_uiDeviceListCombo")).SelectedItem = indoor;
+            Action apply = () => typeof(TalbeNia.View.LevelControlView).GetMethod("_uiApplyButton_MouseClick", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance)
+                .Invoke(view, new object[] { control("_uiApplyModeRestrictButton"), new MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0) });
+
+            // A level left blank, as for a unit without the entity.
+            control("_uiCommandLevelModeRestriction").Text = "";
+            apply();
+            // No mode chosen, as when the unit had no limit stored.
+            control("_uiCommandLevelModeRestriction").Text = "3";
+            ((ComboBox)control("_uiModeRestrictionCombo")).SelectedIndex = -1;
+            apply();
+            Assert.True(WaitFor(() => indoor.DataEntities["LVAR_ad_install_level_operation_mode_only"].NumericValue == 0x0103, 10));
+            view.Close();
             ServiceManager.EndProject();
         }
 
@@ -231,8 +297,9 @@ namespace TalbeNia.Tests
             uart.SystemFeedbackReceived += (sender, e) => last = e;
 
             uart.Update(HexFile(), 115200, 16);
-            Assert.True(WaitFor(() => last != null && last.Context == SystemFeedbackContext.Failed, 180));
+            Assert.True(WaitFor(() => last != null && (last.Context == SystemFeedbackContext.Failed || last.Context == SystemFeedbackContext.Finished), 180));
             Assert.Equal("Dlg_Update_SuccessDownload", last.SystemMessage);
+            Assert.Equal(SystemFeedbackContext.Finished, last.Context);
             Assert.Equal(100, last.Progress);
             // As the view does on closing: the port goes back to the bus.
             uart.Reset();
@@ -453,6 +520,32 @@ namespace TalbeNia.Tests
 
             fsv.Menu.MenuBar.Items.Cast<ToolStripItem>().Single(i => i.Text == "Read FSV").PerformClick();
             Assert.True(DeviceTests.WaitFor(() => hydro.DataEntities.ContainsKey("VAR_IN_FSV_MSG_424A"), 10));
+            ServiceManager.EndProject();
+        }
+
+        [Fact]
+        public void FieldSettingsImportWritesTheRowsOfASheetShorterThanTheFrame()
+        {
+            DeviceTests.Connect("EHS Mono Split", 1);
+            DeviceUnit hydro = ServiceManager.DeviceUnitService.FindDeviceUnits(NAddress.AddressClass.Indoor, "EhsMono").Single();
+            Assert.True(DeviceTests.WaitFor(() => hydro.DataEntities.ContainsKey("VAR_in_model_information"), 10));
+            // A header row and values for the first three of the frame's six settings, in column 5.
+            C1.C1Excel.C1XLBook book = new C1.C1Excel.C1XLBook();
+            C1.C1Excel.XLSheet sheet = book.Sheets.Add("FSV");
+            sheet[0, 5].Value = "Value";
+            for (int row = 1; row <= 3; row++) sheet[row, 5].Value = 40.0 + row;
+            string file = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() + ".xls");
+            book.Save(file);
+
+            TalbeNia.View.EHSUploadDialog upload = new TalbeNia.View.EHSUploadDialog(EHSEvents.ImportAllMonoFsv);
+            typeof(TalbeNia.View.EHSUploadDialog).GetField("FileName", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).SetValue(upload, file);
+            typeof(TalbeNia.View.EHSUploadDialog).GetMethod("btn_Upload_Click", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(upload, new object[] { null, EventArgs.Empty });
+            Assert.True(upload.IsSuccess);
+
+            GadgetFrame fsv = ServiceManager.DisplayService.Frames.OfType<GadgetFrame>().Single(f => f.ID == "ID_EHS_Mono_Split_FSV");
+            fsv.Menu.MenuBar.Items.Cast<ToolStripItem>().Single(i => i.Text == "Read FSV").PerformClick();
+            Assert.True(DeviceTests.WaitFor(() => hydro.DataEntities.ContainsKey("VAR_IN_FSV_MSG_424C") && hydro.DataEntities["VAR_IN_FSV_MSG_424A"].NumericValue == 41
+                && hydro.DataEntities["VAR_IN_FSV_MSG_424C"].NumericValue == 43, 10));
             ServiceManager.EndProject();
         }
 
