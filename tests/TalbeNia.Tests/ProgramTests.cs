@@ -148,6 +148,34 @@ namespace TalbeNia.Tests
         }
 
         [Fact]
+        public void ANewTrendAfterTheLastOneClosedTakesOnlyTheZoomBoundsEnteredForIt()
+        {
+            OnThreadOfItsOwn(() =>
+            {
+                MainFrame frame = OpenProject("DVM S");
+                Action<string, string> enter = (key, text) =>
+                {
+                    Infragistics.Win.UltraWinToolbars.TextBoxTool box = (Infragistics.Win.UltraWinToolbars.TextBoxTool)frame._uiRibbonManager.Tools[key];
+                    box.Text = text;
+                    typeof(Infragistics.Win.UltraWinToolbars.ToolBase).GetMethod("RaiseExitEditMode", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(box, null);
+                };
+                Click(frame, "New Trend");
+                enter("ZoomTop", "50");
+                enter("ZoomBottom", "10");
+                DockableControlPane chart = frame._ultraDockManager.ControlPanes.Cast<DockableControlPane>().Single(p => p.Control is ITrendView);
+                typeof(DockableControlPane).GetMethod("CloseByUser", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(chart, null);
+
+                Click(frame, "New Trend");
+                enter("ZoomBottom", "10");
+                Click(frame, "ApplyBoundary");
+                // The new chart's value axis starts at 10 and keeps no top of the closed one.
+                Dundas.Charting.WinControl.AxisDataView view = Controls(frame).OfType<Dundas.Charting.WinControl.Chart>().Single().ChartAreas[0].AxisY.View;
+                Assert.Equal(double.NaN, (double)typeof(Dundas.Charting.WinControl.AxisDataView).GetField("Max", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(view));
+                frame.Close();
+            });
+        }
+
+        [Fact]
         public void ClosingSavesTheLayoutThatTheNextOpenRestores()
         {
             string saved = null;
